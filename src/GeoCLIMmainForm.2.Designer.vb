@@ -1,0 +1,52 @@
+Partial Class GeoCLIMmainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuItemInterpolate As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemBNAtoShapefile As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemExtractGridStats As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemWindowGrids As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemViewMaps As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem53 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem52 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem51 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemCopySamplesToGeoCLIMDirectory As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemValidateRFE As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemImproveManyRainfallEstimates As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemClimateTrendsAnalysis As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemGeoStatistics As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemViewVariogram As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemKriging As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemGISfileConversions As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemBil2AsciiCSV As System.Windows.Forms.MenuItem
+    Friend WithEvents Timer3 As System.Windows.Forms.Timer
+    Friend WithEvents MenuItemGridListOperations As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem65 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemDeleteRegion As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemDefineOutputsToSave As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemRenameFiles As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemEnhancedWRSIforecast As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemReclassifyGrid As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemRainfallClimatologicalAnalysis As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemAnalyzeDrySpells As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemClearTempFiles As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemNDVItools As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemSmoothOutNDVI As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemNDVImetrics As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemReprojection As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemReprojectGrids As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemEditAutoRunSettings As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemDefineUploadOptions As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemViewNDVI As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemImportAVHRR As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemClimatologicalSOSEOSLGP As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemAdvanced As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem54 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemClusteringKmeansRecursive As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemMaskGridWithVector As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemFindPredictorRegions As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemGridTimeSeriesClimatologies As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemCalcAnomalies As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemVectorToRaster As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem58 As System.Windows.Forms.MenuItem
+End Class

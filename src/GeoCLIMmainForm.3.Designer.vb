@@ -1,0 +1,49 @@
+Partial Class GeoCLIMmainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuItemShapefileToBNA As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemConvertRainRateToRainTotals As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemBilToXYZcsv As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemFloatToInteger As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemResample As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem55 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem57 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem60 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemDisaggregateTemp As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemCalcCropCycleFromHeatUnits As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemcalcCropCycleFromDEM As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemCalcPreviousYearAnoms As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemCalcLGPFromPercentileWRSI As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemLowPassFilter As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemDekadToPentad As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemEditColorTable As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem61 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemRenameSimXToPPTx As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem68 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemReadTiff As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemViewRainfallSummaries As System.Windows.Forms.MenuItem
+    Friend WithEvents ToolStripMapTools As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButtonViewSpatialData As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonExtractStats As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStrip3 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButtonBatchAssistant As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonBatchTextEditor As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStrip2 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButtonClimatologicalRainfallAnalysis As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButtonImportArchives As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonDownload As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonOutputOptions As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonViewAvailableData As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonWaterBalanceSetup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonIRE As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BottomToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents TopToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents RightToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents LeftToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents ContentPanel As System.Windows.Forms.ToolStripContentPanel
+    Friend WithEvents MenuItemStartGuide As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemUnivDelToBil As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemEditDownloadSettings As System.Windows.Forms.MenuItem
+End Class

@@ -1,0 +1,49 @@
+Partial Class frmSpatialDataViewer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButtonZoomIn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButtonZoomOut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonPan As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonZoomRect As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonZoomExtent As System.Windows.Forms.ToolStripButton
+    Friend WithEvents OpenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VectorMapToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomINToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomOutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UseMaskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetMaskImageNameToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImportVectorFileToMaskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveAsGraphicToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents StatusLabel_Latitude As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents StatusLabel_Longitude As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripButtonIdentify As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButtonDisplayVector As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonDisplayRaster As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ContextMenuStripLegend As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItemMoveUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemMoveDown As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusLabel_Value As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButtonSaveGraphic As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ShowMapTitleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowLegendToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditMapTitleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButtonEditVertex As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonEditSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonEditNew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonStartEditing As System.Windows.Forms.ToolStripButton
+End Class
