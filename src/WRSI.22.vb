@@ -1,4 +1,4 @@
-Module WRSI
+Partial Module WRSI
 
 
     ''' <summary>

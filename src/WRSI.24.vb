@@ -1,10 +1,8 @@
 Imports gisfunctionsWRSI
 
-Module WRSI
+Partial Module WRSI
     Public UserModelSettings As UserSetting '<-- has to be declared as public in a module, in a fashion that is accesible by ALL forms in the Solution
     Public Settings4Outputs As OutputConfiguration
-    Public mainform As GeoCLIMmainForm
-    Public ProgramSettingsFilesDirectory As String
     ''' <summary>
     ''' These checks read UserModelSettings, so it must be loaded first.
     ''' </summary>

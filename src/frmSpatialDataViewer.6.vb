@@ -9,7 +9,6 @@ Imports gisfunctions.gisTypes
 Partial Public Class frmSpatialDataViewer
     Inherits System.Windows.Forms.Form
 
-    Public Property VectorMapIndexBeingEdited As Integer
 
 
     Private Sub ToolStripButtonIdentify_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonIdentify.Click

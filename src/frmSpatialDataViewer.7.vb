@@ -6,7 +6,6 @@ Partial Public Class frmSpatialDataViewer
 
     ' Editing variables
 
-    Public Property VectorMapIndexBeingEdited As Integer
 
 #Region "editing"
 
