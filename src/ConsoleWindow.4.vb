@@ -55,7 +55,7 @@ Partial Public Class ConsoleWindow
          Dim p_errorline As Integer
          Dim p_InCrossValData As String
          Dim p_InCrossValTitle As String
-         Dim p_ArrayForGraph(,) As Double
+         Dim p_ArrayForGraph() As Double
          Dim p_rc3 As Integer
          Dim p_labelline As String
          Dim PredictedTitle As String

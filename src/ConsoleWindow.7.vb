@@ -15,9 +15,6 @@ Partial Public Class ConsoleWindow
         Sub UnbiasRFE(ByVal aDekDate As [DekDate], ByVal inputdateformat As String, ByVal inputprefix As String, ByVal inputsuffix As String, ByVal inputdir As String, ByVal outputdateformat As String, ByVal outputprefix As String, ByVal outputsuffix As String, ByVal outputdir As String, Optional ByVal MissingValueFrom As Integer = -9999, Optional ByVal MissingValueTo As Integer = -9999, Optional ByVal epsilon As Double = 10, Optional ByVal maxratio As Double = 3, Optional ByVal fclimdir As String = "", Optional ByVal fclimdateformat As String = "", Optional ByVal fclimprefix As String = "", Optional ByVal fclimsuffix As String = "", Optional ByVal rfeavgdir As String = "", Optional ByVal rfeavgdateformat As String = "", Optional ByVal rfeavgprefix As String = "", Optional ByVal rfeavgsuffix As String = "", Optional ByVal highres As Boolean = False)
             Dim isfclim, isrfeavg As Boolean
             Dim fclimfile, rfeavgfile, rfefile, outputfile As String
-            Dim inputhdr As gisfunctions.gisTypes.BilHeader
-            Dim inputvals() As Short
-            Dim GridAlgebra1 As gisfunctions.GridAlgebra
 
             ' Custom paths are used only when all four parts are given. Otherwise the default
             ' folder under WRSIDataFolder with the "EK" format is used.
@@ -45,6 +42,39 @@ Partial Public Class ConsoleWindow
             outputfile = outputdir & DateFunctions.MakeDekadDateFileName(outputdateformat, aDekDate, outputprefix, outputsuffix)
             If Not Microsoft.VisualBasic.Right(inputdir, 1) = "\" Then inputdir += "\"
             rfefile = inputdir & DateFunctions.MakeDekadDateFileName(inputdateformat, aDekDate, inputprefix, inputsuffix)
+            UnbiasRFE(rfefile, fclimfile, rfeavgfile, outputfile, MissingValueFrom, MissingValueTo, epsilon, maxratio, highres)
+        End Sub
+
+        ''' <summary>
+        ''' The pentad form of the dekad overload. The default grids are unbiasing\fclimpt\fclimptPT.bil
+        ''' and unbiasing\rfeavgpt\rfeavgptPT.bil; there is no high-resolution pentad climatology.
+        ''' </summary>
+        Sub UnbiasRFE(ByVal aPentadDate As PentadDate, ByVal inputdateformat As String, ByVal inputprefix As String, ByVal inputsuffix As String, ByVal inputdir As String, ByVal outputdateformat As String, ByVal outputprefix As String, ByVal outputsuffix As String, ByVal outputdir As String, Optional ByVal MissingValueFrom As Integer = -9999, Optional ByVal MissingValueTo As Integer = -9999, Optional ByVal epsilon As Double = 10, Optional ByVal maxratio As Double = 3, Optional ByVal fclimdir As String = "", Optional ByVal fclimdateformat As String = "", Optional ByVal fclimprefix As String = "", Optional ByVal fclimsuffix As String = "", Optional ByVal rfeavgdir As String = "", Optional ByVal rfeavgdateformat As String = "", Optional ByVal rfeavgprefix As String = "", Optional ByVal rfeavgsuffix As String = "", Optional ByVal highres As Boolean = False)
+            Dim fclimfile As String = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\unbiasing\fclimpt\" & DateFunctions.MakePentadDateFileName("PT", aPentadDate, "fclimpt", ".bil")
+            Dim rfeavgfile As String = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\unbiasing\rfeavgpt\" & DateFunctions.MakePentadDateFileName("PT", aPentadDate, "rfeavgpt", ".bil")
+            If Not (fclimdir = "" Or fclimdateformat = "" Or fclimprefix = "" Or fclimsuffix = "") Then
+                If Not Microsoft.VisualBasic.Right(fclimdir, 1) = "\" Then fclimdir += "\"
+                fclimfile = fclimdir & DateFunctions.MakePentadDateFileName(fclimdateformat, aPentadDate, fclimprefix, fclimsuffix)
+            End If
+            If Not (rfeavgdir = "" Or rfeavgdateformat = "" Or rfeavgprefix = "" Or rfeavgsuffix = "") Then
+                If Not Microsoft.VisualBasic.Right(rfeavgdir, 1) = "\" Then rfeavgdir += "\"
+                rfeavgfile = rfeavgdir & DateFunctions.MakePentadDateFileName(rfeavgdateformat, aPentadDate, rfeavgprefix, rfeavgsuffix)
+            End If
+            If Not Microsoft.VisualBasic.Right(outputdir, 1) = "\" Then outputdir += "\"
+            If Not Microsoft.VisualBasic.Right(inputdir, 1) = "\" Then inputdir += "\"
+            UnbiasRFE(inputdir & DateFunctions.MakePentadDateFileName(inputdateformat, aPentadDate, inputprefix, inputsuffix), fclimfile, rfeavgfile,
+                      outputdir & DateFunctions.MakePentadDateFileName(outputdateformat, aPentadDate, outputprefix, outputsuffix), MissingValueFrom, MissingValueTo, epsilon, maxratio, highres)
+        End Sub
+
+        ''' <summary>
+        ''' Unbiases one rainfall grid with the given climatology (fclim) and average (rfeavg) grids
+        ''' into outputfile; the date overloads name these files and call this one.
+        ''' </summary>
+        Sub UnbiasRFE(ByVal rfefile As String, ByVal fclimfile As String, ByVal rfeavgfile As String, ByVal outputfile As String, Optional ByVal MissingValueFrom As Integer = -9999, Optional ByVal MissingValueTo As Integer = -9999, Optional ByVal epsilon As Double = 10, Optional ByVal maxratio As Double = 3, Optional ByVal highres As Boolean = False)
+            Dim outputdir As String = Path.GetDirectoryName(outputfile) & Path.DirectorySeparatorChar
+            Dim inputhdr As gisfunctions.gisTypes.BilHeader
+            Dim inputvals() As Short
+            Dim GridAlgebra1 As gisfunctions.GridAlgebra
             inputhdr = gisfunctions.MapIO.ReadBil_HeaderFile(rfefile)
             gisfunctions.MapIO.ReadAnyBilImageTo1D_ShortArray(rfefile, inputvals)
             ' Both climate grids must exist. Otherwise nothing is written and only a message is

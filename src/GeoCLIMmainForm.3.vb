@@ -75,9 +75,13 @@ Partial Public Class GeoCLIMmainForm
         End Try
 
         ' Passing True waits for regsvr32 to finish, so the components are registered before
-        ' anything below uses them. /s suppresses the result message boxes.
-        ret = Shell("regsvr32 /s """ & System.AppDomain.CurrentDomain.BaseDirectory & "albersInverse.dll""", 6, True)
-        ret2 = Shell("regsvr32 /s """ & System.AppDomain.CurrentDomain.BaseDirectory & "Windisp2Bil.dll""", 1, True)
+        ' anything below uses them. /s suppresses the result message boxes. Where regsvr32 cannot
+        ' be run, the failure is swallowed like the one above, so startup continues.
+        Try
+            ret = Shell("regsvr32 /s """ & System.AppDomain.CurrentDomain.BaseDirectory & "albersInverse.dll""", 6, True)
+            ret2 = Shell("regsvr32 /s """ & System.AppDomain.CurrentDomain.BaseDirectory & "Windisp2Bil.dll""", 1, True)
+        Catch ex As Exception
+        End Try
 
         If File.Exists(ProgramApplicationDataDirectory & "regions\FirstTime") Then
             ForceUserToSelectARegion()

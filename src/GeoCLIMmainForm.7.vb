@@ -449,7 +449,7 @@ Partial Public Class GeoCLIMmainForm
                 For d = 1 To 12
                     Dim currentdate As MonthDate = MakeMonthDate(d, thismonth)
                     outputfile = outputfolder & MakeMonthDateFileName("YYYYMM", currentdate, dataname, ".bil")
-                    WriteArrayToBilFile(outputfile, PrecipDailyArray(d).VarShortArray, NewBilHeader)
+                    MapIO.writeArrayToBilFile(outputfile, PrecipDailyArray(d).VarShortArray, NewBilHeader)
                 Next d
             Next i
         End If

@@ -5,6 +5,7 @@ Imports GeoCLIMv1.ColorTableInfo
 Imports System.Math
 
 Imports gisfunctions
+Imports gisfunctions.MapIO
 Partial Module GraphicFuncsFree
 
 #Region "Creating Map Graphics"
@@ -56,19 +57,19 @@ Partial Module GraphicFuncsFree
                 Case ImageDataType.ByteType
                     ' The 2-D grid is flattened to one list before percentiles are taken, so every
                     ' pixel counts once.
-                    ValueSet.aByte = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.ByteArray())
+                    ValueSet.aByte = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.ByteArray)
                     ClassBreaksI = CalculatePercentiles(ValueSet.aByte, numclasses)
                 Case ImageDataType.Short
-                    ValueSet.aShort = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.ShortArray())
+                    ValueSet.aShort = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.ShortArray)
                     ClassBreaksI = CalculatePercentiles(ValueSet.aShort, numclasses)
                 Case ImageDataType.Integer
-                    ValueSet.aInteger = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.IntegerArray())
+                    ValueSet.aInteger = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.IntegerArray)
                     ClassBreaksI = CalculatePercentiles(ValueSet.aInteger, numclasses)
                 Case ImageDataType.Float
-                    ValueSet.aSingle = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.SingleArray())
+                    ValueSet.aSingle = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.SingleArray)
                     ClassBreaks = CalculatePercentiles(ValueSet.aSingle, numclasses)
                 Case ImageDataType.Long
-                    ValueSet.aLong = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.LongArray())
+                    ValueSet.aLong = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.LongArray)
                     ClassBreaksI = CalculatePercentiles(ValueSet.aLong, numclasses)
             End Select
         ElseIf ColorRampType = 4 Then
@@ -81,22 +82,22 @@ Partial Module GraphicFuncsFree
 
             Select Case aRasterMapSet.RasterDataType
                 Case ImageDataType.ByteType
-                    TempValues.aByte = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.ByteArray())
+                    TempValues.aByte = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.ByteArray)
                     UniqueValues = GetUniqueArrayValues(TempValues.aByte)
                     ClassBreaksI = UniqueValues
                 Case ImageDataType.Short
-                    TempValues.aShort = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.ShortArray())
+                    TempValues.aShort = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.ShortArray)
                     UniqueValues = GetUniqueArrayValues(TempValues.aShort)
                     ClassBreaksI = UniqueValues
                 Case ImageDataType.Integer
-                    TempValues.aInteger = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.IntegerArray())
+                    TempValues.aInteger = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.IntegerArray)
                     UniqueValues = GetUniqueArrayValues(TempValues.aInteger)
                     ClassBreaksI = UniqueValues
                 Case ImageDataType.Float
-                    TempValues.aSingle = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.SingleArray())
+                    TempValues.aSingle = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.SingleArray)
                     UniqueFloat = GetUniqueArrayValues(TempValues.aSingle)
                 Case ImageDataType.Long
-                    TempValues.aLong = ProgrammingUtilities.Convert2dArrayTo1dArray(aRasterMapSet.LongArray())
+                    TempValues.aLong = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.LongArray)
                     UniqueLong = GetUniqueArrayValues(TempValues.aLong)
             End Select
             numclasses = UniqueValues.GetUpperBound(0)

@@ -100,7 +100,7 @@ Partial Module GraphicFuncsFree
     Public Sub AdjustZoomAfterDrag(ByVal changeDimension As Double, ByVal fromForm As frmSpatialDataViewer)
 
         GetFreeNewDragZoom(changeDimension, fromForm)
-        CallFreeGenericPainter0(fromForm)
+        fromForm.PictureBox1.Refresh()
 
     End Sub
 
@@ -113,7 +113,7 @@ Partial Module GraphicFuncsFree
             If fromForm.ZoomInActive Or fromForm.ZoomPanActive Or fromForm.ZoomOutActive Then
 
                 CalculateFreeZoom(e, fromForm)
-                CallFreeGenericPainter0(fromForm)
+                fromForm.PictureBox1.Refresh()
 
             End If
             If fromForm.ZoomRectActive Then

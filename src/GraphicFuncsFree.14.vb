@@ -14,7 +14,7 @@ Partial Module GraphicFuncsFree
     ''' ramps. These must match the values from ConvertColorRampTextToInteger. A code with no Case
     ''' returns the default ColorTableInfo.
     ''' </summary>
-    Public Function ReadColorRampToColorTableInfo(ByVal ColorRamp As Integer, ByVal classbreaks() As Integer) As gisfunctions.gisTypes.ColorTableInfo
+    Public Function ReadColorRampToColorTableInfo(ByVal ColorRamp As Integer, ByVal classbreaks() As Integer) As ColorTableInfo
 
         Select Case ColorRamp
 
@@ -56,7 +56,7 @@ Partial Module GraphicFuncsFree
     ''' Matching ignores case because of ToLower. A Nothing ColorRamp throws, and an unlisted name
     ''' returns the default ColorTableInfo.
     ''' </summary>
-    Public Function ReadColorRampToColorTableInfo(ByVal ColorRamp As String, ByVal classbreaks() As Integer) As gisfunctions.gisTypes.ColorTableInfo
+    Public Function ReadColorRampToColorTableInfo(ByVal ColorRamp As String, ByVal classbreaks() As Integer) As ColorTableInfo
 
         Select Case ColorRamp.ToLower
 
@@ -115,7 +115,7 @@ Partial Module GraphicFuncsFree
     ''' Takes the same names as ReadColorRampToColorTableInfo but builds one entry per unique value
     ''' through MakeUniqueValuesColorRamp.
     ''' </summary>
-    Public Function ReadUniqueValuesColorRampToColorTableInfo(ByVal ColorRamp As String, ByVal classbreaks() As Integer) As gisfunctions.gisTypes.ColorTableInfo
+    Public Function ReadUniqueValuesColorRampToColorTableInfo(ByVal ColorRamp As String, ByVal classbreaks() As Integer) As ColorTableInfo
         Select Case ColorRamp.ToLower
 
             Case "red"
@@ -268,7 +268,7 @@ Partial Module GraphicFuncsFree
     ''' bound, not the length. Only columns 1 to 6 of each row are filled: from, to, red, green,
     ''' blue, alpha.
     ''' </summary>
-    Public Function ReadCatGraphicsToColorTableInfo(ByVal aclrinfo() As gisfunctions.gisTypes.CategoryGraphics) As gisfunctions.gisTypes.ColorTableInfo
+    Public Function ReadCatGraphicsToColorTableInfo(ByVal aclrinfo() As gisfunctions.gisTypes.CategoryGraphics) As ColorTableInfo
         Dim aColorInfo As ColorTableInfo
 
         aColorInfo.ColorTableNumVals = aclrinfo.GetUpperBound(0)
@@ -301,38 +301,40 @@ Partial Module GraphicFuncsFree
         Dim tmp As String = sr.ReadLine
         Dim sa() As String
         Dim c As Integer
+        Dim cats() As gisfunctions.gisTypes.CategoryGraphics
 
         ' Element 0 stays a default entry so categories start at index 1. A file with only a
         ' header returns an array holding just that element.
-        ReDim ReadColorTableToCatGraphics(0)
+        ReDim cats(0)
 
         Do Until sr.EndOfStream = True
 
             tmp = sr.ReadLine
             If tmp <> "" Then
                 c += 1
-                ReDim Preserve ReadColorTableToCatGraphics(c)
+                ReDim Preserve cats(c)
                 sa = tmp.Split(Chr(9))
-                ReadColorTableToCatGraphics(c).FromValue = sa(0)
-                ReadColorTableToCatGraphics(c).ToValue = sa(1)
-                ReadColorTableToCatGraphics(c).FillRed = sa(2)
-                ReadColorTableToCatGraphics(c).FillGreen = sa(3)
-                ReadColorTableToCatGraphics(c).FillBlue = sa(4)
+                cats(c).FromValue = sa(0)
+                cats(c).ToValue = sa(1)
+                cats(c).FillRed = sa(2)
+                cats(c).FillGreen = sa(3)
+                cats(c).FillBlue = sa(4)
                 ' The file has no alpha or outline columns, so every category gets opaque fill, a
                 ' 1-pixel opaque black line and hidden size-4 points.
-                ReadColorTableToCatGraphics(c).FillAlpha = 255
-                ReadColorTableToCatGraphics(c).LineRed = 0
-                ReadColorTableToCatGraphics(c).LineGreen = 0
-                ReadColorTableToCatGraphics(c).LineBlue = 0
-                ReadColorTableToCatGraphics(c).LineAlpha = 255
-                ReadColorTableToCatGraphics(c).LineThickness = 1
-                ReadColorTableToCatGraphics(c).PointSize = 4
-                ReadColorTableToCatGraphics(c).ShowPoint = False
-                ReadColorTableToCatGraphics(c).CategoryLabel = sa(5)
+                cats(c).FillAlpha = 255
+                cats(c).LineRed = 0
+                cats(c).LineGreen = 0
+                cats(c).LineBlue = 0
+                cats(c).LineAlpha = 255
+                cats(c).LineThickness = 1
+                cats(c).PointSize = 4
+                cats(c).ShowPoint = False
+                cats(c).CategoryLabel = sa(5)
             End If
         Loop
 
         sr.Close()
+        Return cats
 
     End Function
 

@@ -37,7 +37,7 @@ Partial Module GraphicFuncsFree
 
     'To draw any vector map set on the drawing device provided
 
-    Public Sub draw_free_vectormap(ByVal g1 As Graphics, ByRef aMapSet As VectorMapSet, ByVal fromForm As frmSpatialDataViewer, ByVal MapIdx As Integer, ByVal FeatureIndexBeingEdited As Integer)
+    Public Sub draw_free_vectormap(ByVal g1 As Graphics, ByRef aMapSet As VectorMapSet, ByVal fromForm As frmSpatialDataViewer, ByVal MapIdx As Integer, Optional ByVal FeatureIndexBeingEdited As Integer = 0)
 
         Dim currX, currY As Single
         Dim prevX, prevY As Single

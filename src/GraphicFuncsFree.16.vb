@@ -11,35 +11,14 @@ Partial Module GraphicFuncsFree
 
 
         Dim i As Integer
-        Dim strFormat_center, strFormat_vert_center As StringFormat
-        Dim textbrush As SolidBrush
         Dim ft As Font
         Dim x_var As Integer
 
         Dim xydata(,) As Integer = agraph.xyplot
         ft = New Font("Times New Roman", 10)
-        textbrush = New SolidBrush(Color.Black)
-        Dim boldpen As Pen = New Pen(Color.Black, 3)
-        Dim axspen As Pen = New Pen(Color.Black, 1)
         Dim datpens() As Pen
-        Dim linepen As Pen = New Pen(Color.Blue, 1)
 
-        ' Clears the whole picture box first so earlier drawings never show through.
-        g.FillRectangle(Brushes.White, 0, 0, agraph.PictureBox1.Width, agraph.PictureBox1.Height)
-        ' formatting for rotated text strings
-        strFormat_center = New System.Drawing.StringFormat
-        strFormat_vert_center = New System.Drawing.StringFormat
-        strFormat_center.Alignment = StringAlignment.Center
-        strFormat_center.LineAlignment = StringAlignment.Center
-        strFormat_vert_center.Alignment = StringAlignment.Center
-        strFormat_vert_center.LineAlignment = StringAlignment.Center
-        strFormat_vert_center.FormatFlags = StringFormatFlags.DirectionVertical
-        ' draw title and axis labels
-        g.DrawString(agraph.title, ft, Brushes.Black, agraph.PictureBox1.Width / 2, 15, strFormat_center)
-        g.DrawString(agraph.label_x, ft, Brushes.Black, CInt(agraph.PictureBox1.Width / 2), CInt(agraph.PictureBox1.Height - 10), strFormat_center)
-        g.DrawString(agraph.label_y, ft, Brushes.Black, 5, CInt(agraph.PictureBox1.Height / 2), strFormat_vert_center)
-        g.DrawLine(axspen, agraph.xdisp_min, agraph.ydisp_min, agraph.xdisp_min, agraph.ydisp_max)
-        g.DrawLine(axspen, agraph.xdisp_min, agraph.ydisp_min, agraph.xdisp_max, agraph.ydisp_min)
+        PaintGraphFrame(g, agraph, ft)
         ' draw data lines
         ReDim datpens(agraph.NumberOfGraphs)
         For i = 1 To agraph.NumberOfGraphs
@@ -56,17 +35,6 @@ Partial Module GraphicFuncsFree
                 End If
 
             Next
-        Next
-        ' draw x and y scales
-
-        For X_Var = 0 To agraph.xscale.GetUpperBound(1)
-            ' Each tick runs from 2 pixels below the axis to 5 above it.
-            g.DrawLine(axspen, CInt(agraph.xscale(2, X_Var)), agraph.ydisp_min + 2, CInt(agraph.xscale(2, X_Var)), agraph.ydisp_min - 5)
-            g.DrawString(CStr(Math.Round(agraph.xscale(1, X_Var), 2)), ft, textbrush, agraph.xscale(2, X_Var), agraph.ydisp_min + 10, strFormat_center)
-        Next
-        For Y_Var = 0 To agraph.yscale.GetUpperBound(1)
-            g.DrawLine(axspen, agraph.xdisp_min + 5, CInt(agraph.yscale(2, Y_Var)), agraph.xdisp_min - 5, CInt(agraph.yscale(2, Y_Var)))
-            g.DrawString(CStr(Math.Round(agraph.yscale(1, Y_Var), 2)), ft, textbrush, agraph.xdisp_min - 15, agraph.yscale(2, Y_Var), strFormat_vert_center)
         Next
 
         ' draw legend
@@ -86,6 +54,56 @@ Partial Module GraphicFuncsFree
         For X_Var = 1 To agraph.NumberOfGraphs
             ' Entries are spaced 20 pixels apart, starting one step below legheight.
             g.DrawString(agraph.GraphNames(X_Var), ft, New SolidBrush(agraph.GraphColors(X_Var)), legxstart, legheight + (X_Var * 20))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The scatter graph MakeGraphFromArray builds: one 5x5 square per point of xyplot (column 1
+    ''' the x pixel, column 2 the y pixel). Rows left at 0,0 are points with a missing value.
+    ''' </summary>
+    Public Sub paint_graph(ByVal g As Graphics, ByVal agraph As frmGraphDisplay)
+        Dim xydata(,) As Integer = agraph.xyplot
+        PaintGraphFrame(g, agraph, New Font("Times New Roman", 10))
+        For i As Integer = 1 To xydata.GetUpperBound(0)
+            If xydata(i, 1) <> 0 Or xydata(i, 2) <> 0 Then g.DrawRectangle(Pens.Blue, xydata(i, 1) - 2, xydata(i, 2) - 2, 5, 5)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' White background, title, axis labels, both axes and their ticks, shared by the graph
+    ''' painters.
+    ''' </summary>
+    Private Sub PaintGraphFrame(ByVal g As Graphics, ByVal agraph As frmGraphDisplay, ByVal ft As Font)
+        Dim strFormat_center, strFormat_vert_center As StringFormat
+        Dim textbrush As SolidBrush = New SolidBrush(Color.Black)
+        Dim axspen As Pen = New Pen(Color.Black, 1)
+
+        ' Clears the whole picture box first so earlier drawings never show through.
+        g.FillRectangle(Brushes.White, 0, 0, agraph.PictureBox1.Width, agraph.PictureBox1.Height)
+        ' formatting for rotated text strings
+        strFormat_center = New System.Drawing.StringFormat
+        strFormat_vert_center = New System.Drawing.StringFormat
+        strFormat_center.Alignment = StringAlignment.Center
+        strFormat_center.LineAlignment = StringAlignment.Center
+        strFormat_vert_center.Alignment = StringAlignment.Center
+        strFormat_vert_center.LineAlignment = StringAlignment.Center
+        strFormat_vert_center.FormatFlags = StringFormatFlags.DirectionVertical
+        ' draw title and axis labels
+        g.DrawString(agraph.title, ft, Brushes.Black, agraph.PictureBox1.Width / 2, 15, strFormat_center)
+        g.DrawString(agraph.label_x, ft, Brushes.Black, CInt(agraph.PictureBox1.Width / 2), CInt(agraph.PictureBox1.Height - 10), strFormat_center)
+        g.DrawString(agraph.label_y, ft, Brushes.Black, 5, CInt(agraph.PictureBox1.Height / 2), strFormat_vert_center)
+        g.DrawLine(axspen, agraph.xdisp_min, agraph.ydisp_min, agraph.xdisp_min, agraph.ydisp_max)
+        g.DrawLine(axspen, agraph.xdisp_min, agraph.ydisp_min, agraph.xdisp_max, agraph.ydisp_min)
+        ' draw x and y scales
+
+        For X_Var = 0 To agraph.xscale.GetUpperBound(1)
+            ' Each tick runs from 2 pixels below the axis to 5 above it.
+            g.DrawLine(axspen, CInt(agraph.xscale(2, X_Var)), agraph.ydisp_min + 2, CInt(agraph.xscale(2, X_Var)), agraph.ydisp_min - 5)
+            g.DrawString(CStr(Math.Round(agraph.xscale(1, X_Var), 2)), ft, textbrush, agraph.xscale(2, X_Var), agraph.ydisp_min + 10, strFormat_center)
+        Next
+        For Y_Var = 0 To agraph.yscale.GetUpperBound(1)
+            g.DrawLine(axspen, agraph.xdisp_min + 5, CInt(agraph.yscale(2, Y_Var)), agraph.xdisp_min - 5, CInt(agraph.yscale(2, Y_Var)))
+            g.DrawString(CStr(Math.Round(agraph.yscale(1, Y_Var), 2)), ft, textbrush, agraph.xdisp_min - 15, agraph.yscale(2, Y_Var), strFormat_vert_center)
         Next
     End Sub
     Public Sub SaveColorTableInfoToColorTableFile(ByVal colortableinfos As ColorTableInfo, ByVal afile As String)

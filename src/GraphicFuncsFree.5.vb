@@ -1,3 +1,4 @@
+Imports gisfunctions
 Imports GeoCLIMv1.GraphicFuncs
 Imports GeoCLIMv1.FileFunctions
 Imports gisfunctions.gisTypes

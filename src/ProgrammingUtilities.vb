@@ -336,4 +336,29 @@ Module ProgrammingUtilities
 
     End Function
 
+    ''' <summary>
+    ''' Reads a list file of "label,path" lines, as the list builder saves it, into an array whose
+    ''' row 1 holds the labels and row 2 the paths, one column a line.
+    ''' </summary>
+    Public Function LoadListFileToArray(ByVal strfile As String) As String(,)
+        Dim fs As New System.IO.FileStream(strfile, IO.FileMode.Open)
+        Dim sr As New System.IO.StreamReader(fs)
+        Dim strsplit() As String
+        Dim strline As String
+        Dim imagesarray(,) As String = Nothing
+        Dim i As Integer = 0
+        Do While Not (sr.EndOfStream)
+            i += 1
+            strline = sr.ReadLine
+            ' A line needs at least one comma, or reading its path fails; fields after the
+            ' second are dropped, and a path containing a comma is cut there.
+            strsplit = strline.Split(","c)
+            ReDim Preserve imagesarray(2, i - 1)
+            imagesarray(1, i - 1) = strsplit(0)
+            imagesarray(2, i - 1) = strsplit(1)
+        Loop
+        sr.Close()
+        Return imagesarray
+    End Function
+
 End Module

@@ -50,5 +50,48 @@ Public Enum WBoutputType
     wrsi03dek = 42
     wrsi06dek = 43
     eos = 44
+    ''' <summary>
+    ''' Other names of the members above, as the map titles and colour tables call them.
+    ''' ToString may give either name of such a value.
+    ''' </summary>
+    ETP = pet
+    WRSIanomaly = wrsianom
+    SOSanomaly = sosanom
+    CumWaterBalance_ActET = totaet
+    CumWaterBalance_Deficit = totwaterdef
+    CumWaterBalance_Requirement = totwr
+    CumWaterBalance_Surplus = totwatsurp
+    MaxWaterDeficit = maxwaterdef
+    MaxWaterSurplus = maxwatersurp
+    FirstWiltDate = wilt1
+    SecondWiltDate = wilt2
+    PWDate = permwilt
+    SoilWaterIndex = swi
+    CropPhenology = pctseason
+    WRSI_SameperiodLastSeason = wrsianomprev
+    CumWaterBalance_InitialStage_ActualET = iniActEvap
+    CumWaterBalance_InitialStage_WaterRequire = iniWatRqmt
+    CumWaterBalance_InitialStage_Deficit = iniDeficit
+    CumWaterBalance_InitialStage_Surplus = iniSurplus
+    CumWaterBalance_InitialStage_WRSI = iniPartWSI
+    CumWaterBalance_VegetativeStage_ActualET = vegActEvap
+    CumWaterBalance_VegetativeStage_WaterRequire = vegWatRqmt
+    CumWaterBalance_VegetativeStage_Deficit = vegDeficit
+    CumWaterBalance_VegetativeStage_Surplus = vegSurplus
+    CumWaterBalance_VegetativeStage_WRSI = vegPartWSI
+    CumWaterBalance_FloweringStage_ActualET = flwActEvap
+    CumWaterBalance_FloweringStage_WaterRequire = flwWatRqmt
+    CumWaterBalance_FloweringStage_Deficit = flwDeficit
+    CumWaterBalance_FloweringStage_Surplus = flwSurplus
+    CumWaterBalance_FloweringStage_WRSI = flwPartWSI
+    CumWaterBalance_RipeningStage_ActualET = ripActEvap
+    CumWaterBalance_RipeningStage_WaterRequire = ripWatRqmt
+    CumWaterBalance_RipeningStage_Deficit = ripDeficit
+    CumWaterBalance_RipeningStage_Surplus = ripSurplus
+    CumWaterBalance_RipeningStage_WRSI = ripPartWSI
+    WRSI_1dekCumWaterBalance = wrsi01dek
+    WRSI_3dekCumWaterBalance = wrsi03dek
+    WRSI_6dekCumWaterBalance = wrsi06dek
+    EndOfSeason = eos
 
 End Enum

@@ -30,7 +30,7 @@ Partial Module WRSI
             For newpentad As Integer = 0 To 35
                 Dim newdek As New DekDate
                 newdek = DateFunctions.AddDekads(stadek, newpentad)
-                Dim infile As String = UserModelSettings.UserRegionSet.WRSIDataFolder() & "\" & fileprefix & "\" & DateFunctions.MakeDekadDateFileName(indateformat, newdek, infilerad, changefile)
+                Dim infile As String = UserModelSettings.UserRegionSet.WRSIDataFolder & "\" & fileprefix & "\" & DateFunctions.MakeDekadDateFileName(indateformat, newdek, infilerad, changefile)
                 Dim ogheader As New gisTypes.BilHeader
                 ' Both outputs reuse this header, so the pentad rasters keep the dekad raster's
                 ' size and georeference.

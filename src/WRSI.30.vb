@@ -5,6 +5,8 @@ Imports GeoCLIMv1.gisfunctions.MapIO
 Imports GeoCLIMv1.gisfunctions.Stats
 Imports GeoCLIMv1.gisfunctions.ProgrammingUtilities
 Imports GeoCLIMv1.gisfunctions.gisTypes
+Imports gisfunctions.gisTypes
+Imports gisfunctions.MapIO
 
 
 

@@ -110,10 +110,9 @@ Partial Module WRSI
 
                     Try
                         If VarName <> vbNullString Then
-                            ' A bare file name with no folder part gives an empty directory name.
-                            ' That fails the existence check, so the folder must be given and must
-                            ' already exist. Only the directory is checked, not the file itself.
-                            If Directory.Exists(Path.GetDirectoryName(VarName)) Then
+                            ' The file's folder must be given and must already exist. Only the
+                            ' directory is checked, not the file itself.
+                            If Directory.Exists(Path.GetDirectoryName(VarPath)) Then
                                 br.SetVarFileName(VarName, VarPath)
                             Else
                                 ErrorMessage += "setfilename Error" & vbCrLf

@@ -464,9 +464,9 @@ Partial Module WRSI
         Dim tempPentad_end0 As PentadDate = Dekad2Pentad(tempdek_end0)
         numpentads = Subtract2Pentads(tempPentad_end0, tempPentad_start0) + 24
         Dim numTimeElements4Calc As Integer
-        ' Any TimeDuration other than Dekadal or Pentad returns 0.
+        ' Any TimeDuration other than Dekad or Pentad returns 0.
         Select Case TimeDuration
-            Case TimeInterval.Dekadal
+            Case TimeInterval.Dekad
                 numTimeElements4Calc = numTimeElements
             Case TimeInterval.Pentad
                 numTimeElements4Calc = numpentads

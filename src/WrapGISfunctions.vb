@@ -199,7 +199,7 @@ Public Class WrapGISfunctions
         StartTime = Now
         ThreadComplete = False
         mainargs.Cointerpolate3deksAndWrite(stnsfilename, delimiter, minstns, maxstns, maxdist, maxeffectivedist, forcedlongRangeValue, maxRatio, fuzz_factor, pow_wt, missingvalue_from, missingvalue_to, bg3dekfiles, output3dekfiles, outputfile, cointerptype, int_algorithm, int_algorithm_dekad, forcedLongRangeValueDekad, WriteCoInterpStats, stngridarray, outputstatsfile, appendtoexistingfile, crossvalarray, stncrossvalarray, ulx, uly, lrx, lry)
-        If WriteCoInterpStats = True Then
+        If WriteCoInterpStats = True AndAlso mainargs.ErrorMessage = "" Then
             'display basiics versus grid with stn values list plot
             Dim stngridplot As New frmGraphDisplay
             stngridplot.title = "Comparison between Station and Grid: " & System.IO.Path.GetFileNameWithoutExtension(outputfile)
@@ -244,8 +244,8 @@ Public Class WrapGISfunctions
         ThreadComplete = False
         mainargs.InterpolateAndWrite(stnsfilename, delimiter, minstns, maxstns, maxdist, maxeffectivedist, forcedlongRangeValue, fuzz_factor, pow_wt, missingvalue_from, missingvalue_to, outputstatsfile, appendtoexistingfile, outputfile, crossvalarray, int_algorithm, WriteCoInterpStats, outpixelsize, sampleoutputfile, ulx, uly, lrx, lry)
         ' The cross-validation graph is drawn from crossvalarray as InterpolateAndWrite left
-        ' it.
-        If WriteCoInterpStats = True Then
+        ' it, only when that succeeded.
+        If WriteCoInterpStats = True AndAlso mainargs.ErrorMessage = "" Then
             Dim crossvalplot As New frmGraphDisplay
             crossvalplot.title = "Cross Validation: " & System.IO.Path.GetFileNameWithoutExtension(outputfile)
             crossvalplot.label_x = "Interpolated Station"
@@ -258,6 +258,10 @@ Public Class WrapGISfunctions
             crossvalplot.SaveCurrentGraph(crossvalgraphfilename)
         End If
 
+        If Not mainargs.ErrorMessage = "" Then
+            ErrorMessage = mainargs.ErrorMessage
+        End If
+        mainargs.ErrorMessage = ""
         ThreadComplete = True
         EndTime = Now
     End Sub

@@ -43,7 +43,7 @@ Public Class frmBilToXYZcsv
 
             'if no output folder is given, the folder of the images is used
             If txtOutputFolder.Text = "" Then
-                outpath = System.IO.Path.GetDirectoryName(ImageListArray(2, 1))
+                outpath = System.IO.Path.GetDirectoryName(ImageListArray(2, 0))
             Else
                 outpath = txtOutputFolder.Text
             End If

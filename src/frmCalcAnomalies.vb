@@ -291,37 +291,13 @@ Public Class frmCalcAnomalies
         Dim numdeks As Integer
 
         If cmbCurrDateFormat.SelectedIndex <= 3 Then
-            numdeks = CalculateNumDeksDifference()
+            numdeks = CalculateNumDeksDifference(Me)
         Else
             numdeks = CalculateNumMonthsDifference()
 
         End If
 
     End Sub
-
-    ''' <summary>
-    ''' Val turns empty combo text into 0 instead of throwing. The count is written to txtNumDekads,
-    ''' which fires txtNumDekads_TextChanged.
-    ''' </summary>
-    Private Function CalculateNumDeksDifference() As Integer
-        Dim FromDek As DekDate
-        Dim ToDek As DekDate
-        Dim NumDeksInt As Integer
-
-        FromDek.Dekad = CInt(Val(cmbDekadFrom.Text))
-        FromDek.Month = CInt(Val(cmbMonthFrom.Text))
-        FromDek.Year = CInt(Val(cmbYearFrom.Text))
-        ToDek.Dekad = CInt(Val(cmbDekadTo.Text))
-        ToDek.Month = CInt(Val(cmbMonthTo.Text))
-        ToDek.Year = CInt(Val(cmbYearTo.Text))
-
-        ' The argument order is To, then From.
-        NumDeksInt = DateFunctions.Subtract2Dekads(ToDek, FromDek)
-        txtNumDekads.Text = CStr(NumDeksInt)
-
-        Return NumDeksInt
-
-    End Function
 
     Private Function CalculateNumMonthsDifference() As Integer
         Dim FromMonth As MonthDate
@@ -737,7 +713,7 @@ Public Class frmCalcAnomalies
 
         'Read Config File
 
-        XMLFile = WRSI.ProgramSettingsFilesDirectory()
+        XMLFile = WRSI.ProgramSettingsFilesDirectory
         ' Plain concatenation, so the directory string must already end with a separator.
         m_inifilenamestr = XMLFile & "calcanomalies.ini"
 
@@ -783,7 +759,7 @@ Public Class frmCalcAnomalies
         'Write Config File
 
         Dim XMLFile As String
-        XMLFile = WRSI.ProgramSettingsFilesDirectory()
+        XMLFile = WRSI.ProgramSettingsFilesDirectory
         m_inifilenamestr = XMLFile & "calcanomalies.ini"
         Dim afs As New FileStream(m_inifilenamestr, FileMode.Create, FileAccess.Write, FileShare.Read)
         Dim asw As New StreamWriter(afs)
@@ -1344,7 +1320,7 @@ Public Class frmCalcAnomalies
         Dim numdeks As Integer
 
         If cmbCurrDateFormat.SelectedIndex <= 3 Then
-            numdeks = CalculateNumDeksDifference()
+            numdeks = CalculateNumDeksDifference(Me)
         Else
             numdeks = CalculateNumMonthsDifference()
 

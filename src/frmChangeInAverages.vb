@@ -155,13 +155,13 @@ Public Class frmChangeInAverages
             ' appear in the title or file name.
             timeintervalLabel = ListBox1SelectedItems(0) & "_to_" & ListBox1SelectedItems(ListBox1SelectedItemsCount - 1)
             Dim tempTitle As String = "Change in average " & cmbAnalysisParameterText & " over the " & timeintervalLabel & " season, comparing average for " & lstYears2(0) & "-" & lstYears2(lstYears2.GetUpperBound(0)) & " minus " & lstYears1(0) & "-" & lstYears1(lstYears1.GetUpperBound(0))
-            ' For example, "rfeavgs_chg2001-2010minus1981-1990Jan_Dek1_to_Mar_Dek3.bil". The
+            ' For example, "pptavgs_chg2001-2010minus1981-1990Jan_Dek1_to_Mar_Dek3.bil". The
             ' folder gets its trailing backslash at 877.
             Dim tempFileName As String = txtOutputFolderText & prmtr.ToString & "avgs_chg" & lstYears2(0) & "-" & lstYears2(lstYears2.GetUpperBound(0)) & "minus" & lstYears1(0) & "-" & lstYears1(lstYears1.GetUpperBound(0)) & timeintervalLabel & ".bil"
             writeArrayToOptimumIntBilFile(tempFileName, datvals3, curBilHead)
 
             Select Case prmtr
-                Case ClimateDataType.rfe, ClimateDataType.eta
+                Case ClimateDataType.ppt, ClimateDataType.pet
                     colorcodefile = ProgramApplicationDataDirectory & "colors\COUNT_negative_to_positive_units200.clr"
                 Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
                     colorcodefile = ProgramApplicationDataDirectory & "colors\COUNT_negative_to_positive_units5x100.clr"
@@ -193,7 +193,7 @@ Public Class frmChangeInAverages
             FreeMapDisplays(mapindex).ShowMapTitle = True
 
             Select Case prmtr
-                Case ClimateDataType.rfe, ClimateDataType.eta
+                Case ClimateDataType.ppt, ClimateDataType.pet
                     Call DisplayFreeMapGraphic(FreeMapDisplays(mapindex), tempFileName, colorcodefile, True, False, poRegSet.defaultMaskName, True, "mm/decade")
                 Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
                     Call DisplayFreeMapGraphic(FreeMapDisplays(mapindex), tempFileName, colorcodefile, True, False, poRegSet.defaultMaskName, True, "degrees/decade")
@@ -300,7 +300,7 @@ Public Class frmChangeInAverages
                 lstOutput(calc_tmpyr) = txtOutputFolderText
 
                 Select Case prmtr
-                    Case ClimateDataType.rfe, ClimateDataType.eta
+                    Case ClimateDataType.ppt, ClimateDataType.pet
                         lstOutput(calc_tmpyr) += "\" & prmtr.ToString & "sum" & lstYears(calc_tmpyr) & timeintervalLabel & ".bil"
                     Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
                         lstOutput(calc_tmpyr) += "\" & prmtr.ToString & "avg" & lstYears(calc_tmpyr) & timeintervalLabel & ".bil"
@@ -418,7 +418,7 @@ Public Class frmChangeInAverages
                     Dim i1 As New ImageAlgebraFunctions
 
                     Select Case cmbAnalysisParameterSelectedIndex + 1
-                        Case ClimateDataType.rfe, ClimateDataType.eta
+                        Case ClimateDataType.ppt, ClimateDataType.pet
                             ' Rainfall and ET are summed over the selected periods, and
                             ' temperatures are averaged. lstOutput(calc_tmpyr) is the name given
                             ' to that year's result, which is read back as input at 1198.
@@ -470,8 +470,8 @@ Public Class frmChangeInAverages
                         lstInputFiles(i) = lstOutput(i)
                     Next
                     Dim img As New ImageAlgebraFunctions
-                    ' For example, rfe with 1981-1990 and Jan_Dek1 to Mar_Dek3 gives
-                    ' "rfe_avgJan_Dek1_to_Mar_Dek3_1981to1990.bil" in the output folder.
+                    ' For example, ppt with 1981-1990 and Jan_Dek1 to Mar_Dek3 gives
+                    ' "ppt_avgJan_Dek1_to_Mar_Dek3_1981to1990.bil" in the output folder.
                     tempFileName = outputdir & prmtr.ToString & "_avg" & timeintervalLabel & "_" & lstYears(0) & "to" & lstYears(lstYears.GetUpperBound(0)) & ".bil"
 
                     ImageListFunctionsNew(lstInputFiles, "average", poly, tempFileName, curBilHead, missingvaluefrom, noData, noData, 0, True)

@@ -41,7 +41,7 @@ Partial Public Class frmClimatologicalAnalysis
         ' type. With no item selected the index is -1, giving 0, which is only handled if no data
         ' type has that value.
         Select Case selectedDataType
-            Case ClimateDataType.cdt_Rainfall
+            Case ClimateDataType.ppt
                 dataFolder = WRSI.PPTdataset.DataFolder
                 ' An unset data folder leaves the lists empty and txtDataFolder unchanged.
                 If IsNothing(dataFolder) Then Exit Sub
@@ -51,7 +51,7 @@ Partial Public Class frmClimatologicalAnalysis
                 End If
                 dataLayerYears = GetYearsWithValidFilesFromUserDataset(WRSI.PPTdataset, cmbRegion.Text)
                 dataFileType = GetTimeIntervalFromDataset(WRSI.PPTdataset)
-            Case ClimateDataType.cdt_TAVG
+            Case ClimateDataType.tav
                 dataFolder = WRSI.TAVdataset.DataFolder
                 If IsNothing(dataFolder) Then Exit Sub
                 If dataFolder.EndsWith("\") = False Then
@@ -59,7 +59,7 @@ Partial Public Class frmClimatologicalAnalysis
                 End If
                 dataLayerYears = GetYearsWithValidFilesFromUserDataset(WRSI.TAVdataset, cmbRegion.Text)
                 dataFileType = GetTimeIntervalFromDataset(WRSI.TAVdataset)
-            Case ClimateDataType.cdt_TMAX
+            Case ClimateDataType.tmx
                 dataFolder = WRSI.TMXdataset.DataFolder
                 If IsNothing(dataFolder) Then Exit Sub
                 If dataFolder.EndsWith("\") = False Then
@@ -67,7 +67,7 @@ Partial Public Class frmClimatologicalAnalysis
                 End If
                 dataLayerYears = GetYearsWithValidFilesFromUserDataset(WRSI.TMXdataset, cmbRegion.Text)
                 dataFileType = GetTimeIntervalFromDataset(WRSI.TMXdataset)
-            Case ClimateDataType.cdt_TMIN
+            Case ClimateDataType.tmn
                 dataFolder = WRSI.TMNdataset.DataFolder
                 If IsNothing(dataFolder) Then Exit Sub
                 If dataFolder.EndsWith("\") = False Then
@@ -75,7 +75,7 @@ Partial Public Class frmClimatologicalAnalysis
                 End If
                 dataLayerYears = GetYearsWithValidFilesFromUserDataset(WRSI.TMNdataset, cmbRegion.Text)
                 dataFileType = GetTimeIntervalFromDataset(WRSI.TMNdataset)
-            Case ClimateDataType.cdt_PET
+            Case ClimateDataType.pet
                 dataFolder = WRSI.PETdataset.DataFolder
                 If IsNothing(dataFolder) Then Exit Sub
                 If dataFolder.EndsWith("\") = False Then

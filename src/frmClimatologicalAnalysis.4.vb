@@ -5,7 +5,7 @@ Partial Public Class frmClimatologicalAnalysis
 
     ''' <summary>
     ''' Builds one seasonal raster per selected year from the selected periods: a total for
-    ''' rainfall and PET, an average for EVI, NDVI and temperature. It then computes the chosen
+    ''' rainfall and PET, an average for temperature. It then computes the chosen
     ''' statistic across those yearly rasters, masks the result to the region, writes it, maps
     ''' it and logs the files created. At least two years and at least one period must be
     ''' selected.
@@ -153,9 +153,9 @@ Partial Public Class frmClimatologicalAnalysis
 
                 Select Case AnalysisDataType
 
-                    Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                    Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
 
-                        ' SPI is refused for EVI, NDVI and temperature, so only rainfall-type
+                        ' SPI is refused for temperature, so only rainfall-type
                         ' totals reach the SPI branch.
                         If cmbAnalysisMethodText = "SPI" Then
 
@@ -183,7 +183,7 @@ Partial Public Class frmClimatologicalAnalysis
                             ' year in this name is relied on when the years are read back.
                             NewAnalysisDates(cnt) = NewAnalysisDates(cnt) & "\" & AnalysisDataType.ToString & "sum" & lstYearsSelectedItems(cnt) & AnalysisData2 & ".bil"
 
-                        Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                        Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
                             NewAnalysisDates(cnt) = NewAnalysisDates(cnt) & "\" & AnalysisDataType.ToString & "avg" & lstYearsSelectedItems(cnt) & AnalysisData2 & ".bil"
 
                     End Select
@@ -351,15 +351,15 @@ Partial Public Class frmClimatologicalAnalysis
                         Select Case AnalysisDataType
 
                             Case ClimateDataType.ppt, ClimateDataType.pet
-                                ' Rainfall and PET years are totals over the periods; EVI,
-                                ' NDVI and temperature years are averages. The result goes to
+                                ' Rainfall and PET years are totals over the periods;
+                                ' temperature years are averages. The result goes to
                                 ' NewAnalysisDates(cnt), and the statistics below read those
                                 ' files back.
                                 gisfunctions.ImageAlgebraFunctions.ImageListFunctionsNew(Analysis_Array0, "sum",
                                        YearlyOutputArray, NewAnalysisDates(cnt), RegionBil,
                                      SelectedDataset.DataMissingFrom, SelectedDataset.DataMissingTo, -9999, 50, True, False)
 
-                            Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                            Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
                                 gisfunctions.ImageAlgebraFunctions.ImageListFunctionsNew(Analysis_Array0, "average",
                                        YearlyOutputArray, NewAnalysisDates(cnt), RegionBil,
                                     -1, SelectedDataset.DataMissingFrom, SelectedDataset.DataMissingTo, 50, True, False)
@@ -793,7 +793,7 @@ Partial Public Class frmClimatologicalAnalysis
 
                                     End If
 
-                                Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                                Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
 
                                     Slope_colorfilepath = WRSI.ProgramApplicationDataDirectory & "colors\COUNT_negative_to_positive_units5x100.clr"
 
@@ -861,12 +861,12 @@ Partial Public Class frmClimatologicalAnalysis
                                         Case ClimateDataType.ppt, ClimateDataType.pet
 
                                             ' Unit labels are mm for rainfall and PET and
-                                            ' degrees for EVI, NDVI and temperature, per decade
+                                            ' degrees for temperature, per decade
                                             ' or per season depending on the checkbox.
                                             DisplayFreeMapGraphic(FreeMapDisplays(newmapdisplay), slope_file, Slope_colorfilepath, True, False, NewAnalysisRegion.defaultMaskName, True,
                                                                    "mm/decade", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
 
-                                        Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                                        Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
 
                                             DisplayFreeMapGraphic(FreeMapDisplays(newmapdisplay), slope_file, Slope_colorfilepath, True, False, NewAnalysisRegion.defaultMaskName, True,
                                                                   "degrees/decade", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
@@ -881,7 +881,7 @@ Partial Public Class frmClimatologicalAnalysis
                                             DisplayFreeMapGraphic(FreeMapDisplays(newmapdisplay), slope_file, Slope_colorfilepath, True, False, NewAnalysisRegion.defaultMaskName, True,
                                                                    "mm/season", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
 
-                                        Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                                        Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
 
                                             DisplayFreeMapGraphic(FreeMapDisplays(newmapdisplay), slope_file, Slope_colorfilepath, True, False, NewAnalysisRegion.defaultMaskName, True,
                                                                   "degrees/season", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
@@ -949,7 +949,7 @@ Partial Public Class frmClimatologicalAnalysis
                                             DisplayFreeMapGraphic(FreeMapDisplays(newmapdisplay), slope_file, Slope_colorfilepath, True, False, NewAnalysisRegion.defaultMaskName, True,
                                                                   "mm/decade", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
 
-                                        Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                                        Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
 
                                             DisplayFreeMapGraphic(FreeMapDisplays(newmapdisplay), slope_file, Slope_colorfilepath, True, False, NewAnalysisRegion.defaultMaskName, True,
                                                                   "degrees/decade", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
@@ -965,7 +965,7 @@ Partial Public Class frmClimatologicalAnalysis
                                             DisplayFreeMapGraphic(FreeMapDisplays(newmapdisplay), slope_file, Slope_colorfilepath, True, False, NewAnalysisRegion.defaultMaskName, True,
                                                                   "mm/season", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
 
-                                        Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                                        Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
 
                                             DisplayFreeMapGraphic(FreeMapDisplays(newmapdisplay), slope_file, Slope_colorfilepath, True, False, NewAnalysisRegion.defaultMaskName, True,
                                                                   "degrees/season", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
@@ -994,7 +994,7 @@ Partial Public Class frmClimatologicalAnalysis
                                         Slope_colorfilepath = WRSI.ProgramApplicationDataDirectory & "colors\DRFE_VHIGH.CLR"
                                     End If
 
-                                Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                                Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
                                     Slope_colorfilepath = WRSI.ProgramApplicationDataDirectory & "colors\temperature.CLR"
 
                             End Select
@@ -1087,7 +1087,7 @@ Partial Public Class frmClimatologicalAnalysis
                         Case ClimateDataType.ppt, ClimateDataType.pet
                             AverageOutputText = cmbAnalysisParameterText & " " & cmbAnalysisMethodText & " calculated for totals over " & AnalysisData1 & " using years: "
 
-                        Case ClimateDataType.evi, ClimateDataType.ndvi, ClimateDataType.tmp
+                        Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
                             AverageOutputText = cmbAnalysisParameterText & " " & cmbAnalysisMethodText & " calculated for averages over " & AnalysisData1 & " using years: "
 
                     End Select

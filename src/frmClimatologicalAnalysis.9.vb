@@ -109,7 +109,7 @@ Partial Public Class frmClimatologicalAnalysis
                         DekadPntstrs1(0) = "_Dek"
                         ' Splitting on "_Dek" leaves the month part in element 0, passed to
                         ' MMM2MM, and the dekad number in element 1.
-                        DekPntstr = Me.ListBox1SelectedItems.Item(i).ToString.Split(DekadPntstrs1, StringSplitOptions.RemoveEmptyEntries)
+                        DekPntstr = Me.ListBox1SelectedItems(i).ToString.Split(DekadPntstrs1, StringSplitOptions.RemoveEmptyEntries)
                         SelectedDekDate = DateFunctions.MakeDekDate(DekPntstr(1), DateFunctions.MMM2MM(DekPntstr(0)), 2000)
                         ' This period code is the suffix of every input pattern and output name
                         ' for the current pass.
@@ -117,7 +117,7 @@ Partial Public Class frmClimatologicalAnalysis
                     ElseIf Me.cmbTimeIntervalText.ToLower = "pentad" Then
                         Dim DekadPntstrs1(0) As String
                         DekadPntstrs1(0) = "_Pen"
-                        DekPntstr = Me.ListBox1SelectedItems.Item(i).ToString.Split(DekadPntstrs1, StringSplitOptions.RemoveEmptyEntries)
+                        DekPntstr = Me.ListBox1SelectedItems(i).ToString.Split(DekadPntstrs1, StringSplitOptions.RemoveEmptyEntries)
                         pentad = DateFunctions.MakePentadDate(DekPntstr(1), DateFunctions.MMM2MM(DekPntstr(0)), 2000)
                         DekPnts = ProgrammingUtilities.justify2digitstr(DateFunctions.YMP2PT(pentad))
                     End If

@@ -406,7 +406,7 @@ Public Class frmEditSOSLGPWHC
         End If
         If EditMask Then
             ' UseDefaultMask is Boolean, so these two cases cover every value.
-            Select Case UserSettingsCopy.UseDefaultMask()
+            Select Case UserSettingsCopy.UseDefaultMask
                 Case False
                     radioSOSfile.Checked = True
                     txtSOSfile.Text = UserSettingsCopy.MaskName

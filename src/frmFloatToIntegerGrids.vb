@@ -38,7 +38,7 @@ Public Class frmFloatToIntegerGrids
             If (txtOutputFolder.Text = "") Then
                 ' With the folder box empty, outputs go to the folder of the image at column 1 of
                 ' the list.
-                OutputFolder = IO.Path.GetDirectoryName(ImageListArray(2, 1))
+                OutputFolder = IO.Path.GetDirectoryName(ImageListArray(2, 0))
             Else : OutputFolder = txtOutputFolder.Text
             End If
             ' Output paths are built by plain concatenation below, so the folder must end with a

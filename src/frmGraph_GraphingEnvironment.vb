@@ -50,7 +50,7 @@ Public Class frmGraph_GraphingEnvironment
                 gisfunctions.MapIO.ReadVectorFile(VectorMap, txtVectorMap.Text)
                 'Get vector map fields
                 cmbVectorField.Items.Clear()
-                For j = 1 To VectorMap.MapDataTable.Columns.Count
+                For j = 0 To VectorMap.MapDataTable.Columns.Count - 1
                     cmbVectorField.Items.Add(VectorMap.MapDataTable.Columns(j).ColumnName)
                 Next
             End If
@@ -97,7 +97,7 @@ Public Class frmGraph_GraphingEnvironment
                 gisfunctions.MapIO.ReadVectorFile(VectorMap, txtVectorMap.Text)
                 'Get vector map fields
                 cmbVectorField.Items.Clear()
-                For j = 1 To VectorMap.MapDataTable.Columns.Count
+                For j = 0 To VectorMap.MapDataTable.Columns.Count - 1
                     cmbVectorField.Items.Add(VectorMap.MapDataTable.Columns(j).ColumnName)
                 Next
             End If
@@ -183,7 +183,7 @@ Public Class frmGraph_GraphingEnvironment
                 gisfunctions.MapIO.ReadVectorFile(VectorMap, txtVectorMap.Text)
                 'Get vector map fields
                 cmbVectorField.Items.Clear()
-                For j = 1 To VectorMap.MapDataTable.Columns.Count
+                For j = 0 To VectorMap.MapDataTable.Columns.Count - 1
                     cmbVectorField.Items.Add(VectorMap.MapDataTable.Columns(j).ColumnName)
                 Next
             End If
@@ -233,7 +233,7 @@ Public Class frmGraph_GraphingEnvironment
             'Get vector map fields
             cmbVectorField.Items.Clear()
             Dim j As Integer
-            For j = 1 To VectorMap.MapDataTable.Columns.Count
+            For j = 0 To VectorMap.MapDataTable.Columns.Count - 1
                 cmbVectorField.Items.Add(VectorMap.MapDataTable.Columns(j).ColumnName)
             Next
 

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class frmRasterFileListBuilder
+Partial Class frmListBuilder
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -178,7 +178,7 @@ Partial Class frmRasterFileListBuilder
         Me.ColumnHeaderFileName.Text = "FileName"
         Me.ColumnHeaderFileName.Width = 340
         '
-        'frmRasterFileListBuilder
+        'frmListBuilder
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -197,7 +197,7 @@ Partial Class frmRasterFileListBuilder
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.btnbrowseRaster)
-        Me.Name = "frmRasterFileListBuilder"
+        Me.Name = "frmListBuilder"
         Me.Text = "Raster File List Builder"
         Me.ResumeLayout(False)
         Me.PerformLayout()

@@ -2,7 +2,21 @@
 ''' Dialog that keeps an ordered list of rows: column 0 is the row label and column 1 the full file
 ''' path, saved one row per line as "label,path".
 ''' </summary>
-Public Class frmRasterFileListBuilder
+Public Class frmListBuilder
+    ''' <summary>
+    ''' Set by the caller before showing: a list file to open, or a list in the listarray layout
+    ''' (the array wins when both are set), and a file filter for Browse.
+    ''' </summary>
+    Public OpenWithFile As String
+    Public OpenWithArray(,) As String
+    Public FilesFilter As String
+    ''' <summary>
+    ''' Read by the caller after the dialog closes: the list file name shown in the dialog, and the
+    ''' rows with row 1 the labels and row 2 the paths, one column per file from column 0 (Nothing
+    ''' for an empty list). Cancel returns both as they were when the dialog opened.
+    ''' </summary>
+    Public filename As String
+    Public listarray(,) As String
     Dim imagetype As Integer
     ''' <summary>
     ''' Row 1 holds labels and row 2 paths, with one column per file; row 0 is never filled. Files
@@ -16,7 +30,11 @@ Public Class frmRasterFileListBuilder
     Private Sub btnbrowseRaster_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnbrowseRaster.Click
         OpenFileDialog1.CheckFileExists = True
         OpenFileDialog1.Title = "Please select Raster files for extraction"
-        OpenFileDialog1.Filter = "BIL image files (*.bil)|*.bil|Windisp image files (*.*)|*.*|All files (*.*)|*.*"
+        If String.IsNullOrEmpty(FilesFilter) Then
+            OpenFileDialog1.Filter = "BIL image files (*.bil)|*.bil|Windisp image files (*.*)|*.*|All files (*.*)|*.*"
+        Else
+            OpenFileDialog1.Filter = FilesFilter
+        End If
         OpenFileDialog1.Multiselect = True
         OpenFileDialog1.FileName = ""
         Dim filenames(,) As String
@@ -114,6 +132,14 @@ Public Class frmRasterFileListBuilder
         ColumnWidths(2) = 340
         ' Makes Apply default to numbering rows.
         cmbFixRowNames.SelectedIndex = 0
+        If Not IsNothing(OpenWithArray) Then
+            ShowList(OpenWithArray)
+        ElseIf Not String.IsNullOrEmpty(OpenWithFile) AndAlso IO.File.Exists(OpenWithFile) Then
+            txtImageListFile.Text = OpenWithFile
+            LoadListFile(OpenWithFile)
+        End If
+        filename = txtImageListFile.Text
+        listarray = ListToArray()
     End Sub
 
     Private Sub cmdDeleteFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDeleteFiles.Click
@@ -151,36 +177,42 @@ Public Class frmRasterFileListBuilder
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             strfile = OpenFileDialog1.FileName
             txtImageListFile.Text = OpenFileDialog1.FileName
-            ListView1.BeginUpdate()
-            ' Loading replaces the list rather than appending to it.
-            ListView1.Items.Clear()
-            Dim fs As New System.IO.FileStream(strfile, IO.FileMode.Open)
-            Dim sr As New System.IO.StreamReader(fs)
-            Dim strsplit() As String
-            Dim strline As String
-            Dim j, k As Integer
-            Dim lstvwitem As ListViewItem
-            ReDim imagesarray(2, 0)
-            Dim i As Integer = 0
-            Do While Not (sr.EndOfStream)
-                i += 1
-                strline = sr.ReadLine
-                ' A line needs at least one comma, or reading its path fails; fields after the
-                ' second are dropped, and a path containing a comma is cut there.
-                strsplit = strline.Split(","c)
-                ReDim Preserve imagesarray(2, i - 1)
-                imagesarray(1, i - 1) = strsplit(0)
-                imagesarray(2, i - 1) = strsplit(1)
-                lstvwitem = New ListViewItem(imagesarray(1, i - 1))
-                For j = 2 To imagesarray.GetUpperBound(0)
-                    lstvwitem.SubItems.Add(imagesarray(j, i - 1))
-                Next
-                ListView1.Items.Add(lstvwitem)
-            Loop
-            ListView1.EndUpdate()
-            sr.Close()
+            LoadListFile(strfile)
         End If
     End Sub
+
+    Private Sub LoadListFile(ByVal strfile As String)
+        imagesarray = LoadListFileToArray(strfile)
+        ShowList(imagesarray)
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the rows with the columns of a list array (row 1 labels, row 2 paths); Nothing empties
+    ''' the list.
+    ''' </summary>
+    Private Sub ShowList(ByVal alist(,) As String)
+        ListView1.BeginUpdate()
+        ' Loading replaces the list rather than appending to it.
+        ListView1.Items.Clear()
+        If Not IsNothing(alist) Then
+            For i As Integer = 0 To alist.GetUpperBound(1)
+                Dim lstvwitem As New ListViewItem(alist(1, i))
+                lstvwitem.SubItems.Add(alist(2, i))
+                ListView1.Items.Add(lstvwitem)
+            Next
+        End If
+        ListView1.EndUpdate()
+    End Sub
+
+    Private Function ListToArray() As String(,)
+        If ListView1.Items.Count = 0 Then Return Nothing
+        Dim alist(2, ListView1.Items.Count - 1) As String
+        For i As Integer = 0 To ListView1.Items.Count - 1
+            alist(1, i) = ListView1.Items(i).SubItems(0).Text
+            alist(2, i) = ListView1.Items(i).SubItems(1).Text
+        Next
+        Return alist
+    End Function
 
     Private Sub cmdSaveImageListFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSaveImageListFile.Click
         SaveFileDialog1.CheckFileExists = False
@@ -234,6 +266,8 @@ Public Class frmRasterFileListBuilder
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        filename = txtImageListFile.Text
+        listarray = ListToArray()
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub

@@ -1451,7 +1451,7 @@ Public Class frmRegressSingleModel
         ' Model variables are looked up by column name in this table. Every predictor of the model
         ' must be one of CurrentPredictorColNames, or the DataRow lookup throws.
         cropTable = ReadDataTables.ReadColRowArrayToDataTable(CurrentPredictorAverages, CurrentPredictorColNames, False)
-        LastRow = cropTable.Rows(1)
+        LastRow = cropTable.Rows(0)
         CurrentYieldEstimate = Solutions(FeaturePosInTable).SolnCoeffs(1, 1)
         ' Forecast is the constant plus each coefficient times the current value of its predictor,
         ' the same form used by the graph and by cross-validation.

@@ -33,7 +33,7 @@ Public Class frmResampleGrids
             Dim OutputPath As String
             If Me.txtOutputFolder.Text = "" Then
                 ' With no output folder, results go to the folder of list entry 1.
-                OutputPath = Path.GetDirectoryName(Me.ImageListArray(2, 1))
+                OutputPath = Path.GetDirectoryName(Me.ImageListArray(2, 0))
             Else
                 OutputPath = Me.txtOutputFolder.Text
             End If

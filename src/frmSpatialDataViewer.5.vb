@@ -1,3 +1,5 @@
+Imports _ImageDataType = gisfunctions.gisTypes.ImageDataType
+Imports gisfunctions.gisTypes
 Partial Class frmSpatialDataViewer
     Inherits System.Windows.Forms.Form
 
@@ -59,17 +61,17 @@ Partial Class frmSpatialDataViewer
                 End If
                 ' Cell values exist only for image maps. With a vector map selected, the value
                 ' label is cleared.
-                If MapDisplayDataType.Item(SelectedMap) = ImageDataType._Image Then
+                If MapDisplayDataType(SelectedMap) = ImageDataType._Image Then
                     Dim zx As Double
                     Dim zy As Double
                     Dim zcol As Double
                     Dim zrow As Double
                     Dim zf As Double
-                    zx = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageZoomULxGeo    'image UL corner x coordinate with zoom, UL corner at closest minimumgridlinesX
-                    zy = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageZoomULyGeo    'image UL corner y coordinate with zoom, UL corner at closest minimumgridlinesY
-                    zcol = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageULzoomCol   'image ul corner col in image with zoom
-                    zrow = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageULzoomRow   'image ul corner row in image with zoom
-                    zf = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageZoomFactor    'ZoomFactor for image in UL of form [x,y]
+                    zx = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageZoomULxGeo    'image UL corner x coordinate with zoom, UL corner at closest minimumgridlinesX
+                    zy = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageZoomULyGeo    'image UL corner y coordinate with zoom, UL corner at closest minimumgridlinesY
+                    zcol = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomCol   'image ul corner col in image with zoom
+                    zrow = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomRow   'image ul corner row in image with zoom
+                    zf = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageZoomFactor    'ZoomFactor for image in UL of form [x,y]
 
                     Dim ix As Integer
                     Dim iy As Integer
@@ -83,42 +85,42 @@ Partial Class frmSpatialDataViewer
                     iy = CInt(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Y + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Height * (e.Y - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Height)
                     Dim ncolzoom As Integer
                     Dim nrowzoom As Integer
-                    ncolzoom = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageLRzoomCol - RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageULzoomCol + 1     '// number of columns in zoom image
-                    nrowzoom = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageLRzoomRow - RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageULzoomRow + 1   '// number of rows in zoom image
+                    ncolzoom = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageLRzoomCol - RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomCol + 1     '// number of columns in zoom image
+                    nrowzoom = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageLRzoomRow - RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomRow + 1   '// number of rows in zoom image
                     ' Because of that rounding, a cursor on the right or bottom edge of
                     ' Target_Rect can yield ncols or nrows, one past the last cell, so the
                     ' index tests against the header dimensions are needed as well as the
                     ' pixel tests. Both sets of tests include the upper edge.
                     If (e.X >= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Left And e.X <= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Left + Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Width And e.Y >= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y And e.Y <= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y + Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Height And ix >= 0 And iy >= 0 And ix <= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).ImageHdr.ncols - 1 And iy <= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).ImageHdr.nrows - 1) Then
 
-                        Select Case RasterMaps(MapDisplayIndex.Item(SelectedMap)).RasterDataType
+                        Select Case RasterMaps(MapDisplayIndex(SelectedMap)).RasterDataType
                             Case _ImageDataType.ByteValue
                                 ' This second test is against the array's own bounds, in case
                                 ' the header is larger than the allocated array. When it
                                 ' fails, or RasterDataType matches no case, MapValue keeps its
                                 ' initial 0 and "Value: 0" is shown rather than a blank.
-                                If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).ByteArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).ByteArray.GetUpperBound(1)) Then
-                                    MapValue = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ByteArray(ix, iy)
+                                If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).ByteArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).ByteArray.GetUpperBound(1)) Then
+                                    MapValue = RasterMaps(MapDisplayIndex(SelectedMap)).ByteArray(ix, iy)
                                 End If
                             Case _ImageDataType.ShortValue
-                                If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).ShortArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).ShortArray.GetUpperBound(1)) Then
-                                    MapValue = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ShortArray(ix, iy)
+                                If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).ShortArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).ShortArray.GetUpperBound(1)) Then
+                                    MapValue = RasterMaps(MapDisplayIndex(SelectedMap)).ShortArray(ix, iy)
                                 End If
                             Case _ImageDataType.IntegerValue
-                                If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).IntegerArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).IntegerArray.GetUpperBound(1)) Then
-                                    MapValue = RasterMaps(MapDisplayIndex.Item(SelectedMap)).IntegerArray(ix, iy)
+                                If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray.GetUpperBound(1)) Then
+                                    MapValue = RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(ix, iy)
                                 End If
                             Case _ImageDataType.LongValue
-                                If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).LongArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).LongArray.GetUpperBound(1)) Then
-                                    MapValue = RasterMaps(MapDisplayIndex.Item(SelectedMap)).LongArray(ix, iy)
+                                If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).LongArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).LongArray.GetUpperBound(1)) Then
+                                    MapValue = RasterMaps(MapDisplayIndex(SelectedMap)).LongArray(ix, iy)
                                 End If
                             Case _ImageDataType.SingleValue
-                                If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).SingleArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).SingleArray.GetUpperBound(1)) Then
-                                    MapValue = RasterMaps(MapDisplayIndex.Item(SelectedMap)).SingleArray(ix, iy)
+                                If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).SingleArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).SingleArray.GetUpperBound(1)) Then
+                                    MapValue = RasterMaps(MapDisplayIndex(SelectedMap)).SingleArray(ix, iy)
                                 End If
                             Case _ImageDataType.DoubleValue
-                                If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).DoubleArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).DoubleArray.GetUpperBound(1)) Then
-                                    MapValue = RasterMaps(MapDisplayIndex.Item(SelectedMap)).DoubleArray(ix, iy)
+                                If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).DoubleArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).DoubleArray.GetUpperBound(1)) Then
+                                    MapValue = RasterMaps(MapDisplayIndex(SelectedMap)).DoubleArray(ix, iy)
                                 End If
                         End Select
                         ' MapValue is a Double, so Long cells above 2^53 in magnitude may be
@@ -189,18 +191,18 @@ Partial Class frmSpatialDataViewer
                     StatusLabel_Longitude.Text = "Long: " & LongVal
                     ' Painting applies only to image maps. With a vector map selected, the
                     ' value label is cleared and nothing is written.
-                    If MapDisplayDataType.Item(SelectedMap) = ImageDataType._Image Then
+                    If MapDisplayDataType(SelectedMap) = ImageDataType._Image Then
 
                         Dim zx As Double
                         Dim zy As Double
                         Dim zcol As Double
                         Dim zrow As Double
                         Dim zf As Double
-                        zx = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageZoomULxGeo    'image UL corner x coordinate with zoom, UL corner at closest minimumgridlinesX
-                        zy = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageZoomULyGeo    'image UL corner y coordinate with zoom, UL corner at closest minimumgridlinesY
-                        zcol = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageULzoomCol   'image ul corner col in image with zoom
-                        zrow = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageULzoomRow   'image ul corner row in image with zoom
-                        zf = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageZoomFactor    'ZoomFactor for image in UL of form [x,y]
+                        zx = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageZoomULxGeo    'image UL corner x coordinate with zoom, UL corner at closest minimumgridlinesX
+                        zy = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageZoomULyGeo    'image UL corner y coordinate with zoom, UL corner at closest minimumgridlinesY
+                        zcol = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomCol   'image ul corner col in image with zoom
+                        zrow = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomRow   'image ul corner row in image with zoom
+                        zf = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageZoomFactor    'ZoomFactor for image in UL of form [x,y]
 
                         Dim ix As Integer
                         Dim iy As Integer
@@ -208,12 +210,12 @@ Partial Class frmSpatialDataViewer
                         iy = CInt(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Y + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Height * (e.Y - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Height)
                         Dim ncolzoom As Integer
                         Dim nrowzoom As Integer
-                        ncolzoom = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageLRzoomCol - RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageULzoomCol + 1     '// number of columns in zoom image
-                        nrowzoom = RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageLRzoomRow - RasterMaps(MapDisplayIndex.Item(SelectedMap)).ZoomParams.ImageULzoomRow + 1   '// number of rows in zoom image
+                        ncolzoom = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageLRzoomCol - RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomCol + 1     '// number of columns in zoom image
+                        nrowzoom = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageLRzoomRow - RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomRow + 1   '// number of rows in zoom image
                         If (e.X >= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Left And e.X <= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Left + Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Width And e.Y >= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y And e.Y <= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y + Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Height And ix >= 0 And iy >= 0 And ix <= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).ImageHdr.ncols - 1 And iy <= Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).ImageHdr.nrows - 1) Then
-                            Select Case RasterMaps(MapDisplayIndex.Item(SelectedMap)).RasterDataType
+                            Select Case RasterMaps(MapDisplayIndex(SelectedMap)).RasterDataType
                                 Case _ImageDataType.ByteValue
-                                    If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).ByteArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).ByteArray.GetUpperBound(1)) Then
+                                    If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).ByteArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).ByteArray.GetUpperBound(1)) Then
                                         ' A value outside the range writes nothing and raises
                                         ' a message. The range test comes before any write, so
                                         ' the assignment cannot overflow a Byte.
@@ -221,7 +223,7 @@ Partial Class frmSpatialDataViewer
                                             ' The centre cell is written here and again by the
                                             ' loop at offset (0, 0). For the other types the
                                             ' loop alone covers it.
-                                            RasterMaps(MapDisplayIndex.Item(SelectedMap)).ByteArray(ix, iy) = RasterEditValue
+                                            RasterMaps(MapDisplayIndex(SelectedMap)).ByteArray(ix, iy) = RasterEditValue
                                             ' Only a brush size above 1 paints a neighbourhood.
                                             ' Offsets run from -size to +size on both axes, so
                                             ' size 2 writes a 5 x 5 block of 25 cells and size 3
@@ -243,7 +245,7 @@ Partial Class frmSpatialDataViewer
                                                             ' same square centred on the cursor: the cells are
                                                             ' written one by one but drawn as one square.
                                                             BS = CInt(RasterEditBrushSize * 2 * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
-                                                            RasterMaps(MapDisplayIndex.Item(SelectedMap)).ByteArray(ix + iix, iy + iiy) = RasterEditValue
+                                                            RasterMaps(MapDisplayIndex(SelectedMap)).ByteArray(ix + iix, iy + iiy) = RasterEditValue
                                                             Dim mX As Single
                                                             Dim mY As Single
                                                             ' Shifts the square back by half its side so it is
@@ -256,7 +258,7 @@ Partial Class frmSpatialDataViewer
                                                     Next
                                                 Next
                                             Else
-                                                RasterMaps(MapDisplayIndex.Item(SelectedMap)).ByteArray(ix, iy) = RasterEditValue
+                                                RasterMaps(MapDisplayIndex(SelectedMap)).ByteArray(ix, iy) = RasterEditValue
                                                 Dim BS As Integer
                                                 ' The single-cell square is size * ZoomFactor * xdim
                                                 ' pixels, without the factor 2 used for the block.
@@ -275,7 +277,7 @@ Partial Class frmSpatialDataViewer
                                         End If
                                     End If
                                 Case _ImageDataType.ShortValue
-                                    If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).ShortArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).ShortArray.GetUpperBound(1)) Then
+                                    If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).ShortArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).ShortArray.GetUpperBound(1)) Then
                                         ' Short cells are not written before the brush test.
                                         ' The block or single-cell branch below writes them,
                                         ' and CShort gets a value already known to fit.
@@ -288,7 +290,7 @@ Partial Class frmSpatialDataViewer
                                                             Dim mX As Single
                                                             Dim mY As Single
                                                             BS = CInt(RasterEditBrushSize * 2 * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
-                                                            RasterMaps(MapDisplayIndex.Item(SelectedMap)).ShortArray(ix + iix, iy + iiy) = CShort(RasterEditValue)
+                                                            RasterMaps(MapDisplayIndex(SelectedMap)).ShortArray(ix + iix, iy + iiy) = CShort(RasterEditValue)
                                                             mX = CSng(e.X - 0.5 * BS)
                                                             mY = CSng(e.Y - 0.5 * BS)
                                                             gr.FillRectangle(RasterEditBrush, mX, mY, BS, BS)
@@ -296,7 +298,7 @@ Partial Class frmSpatialDataViewer
                                                     Next
                                                 Next
                                             Else
-                                                RasterMaps(MapDisplayIndex.Item(SelectedMap)).ShortArray(ix, iy) = CShort(RasterEditValue)
+                                                RasterMaps(MapDisplayIndex(SelectedMap)).ShortArray(ix, iy) = CShort(RasterEditValue)
                                                 Dim BS As Integer
                                                 BS = CInt(RasterEditBrushSize * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
                                                 Dim mX As Single
@@ -311,7 +313,7 @@ Partial Class frmSpatialDataViewer
                                         End If
                                     End If
                                 Case _ImageDataType.IntegerValue
-                                    If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).IntegerArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).IntegerArray.GetUpperBound(1)) Then
+                                    If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray.GetUpperBound(1)) Then
                                         If RasterEditValue >= Integer.MinValue And RasterEditValue <= Integer.MaxValue Then
                                             If RasterEditBrushSize > 1 Then
                                                 For iix As Integer = -1 * RasterEditBrushSize To RasterEditBrushSize
@@ -321,7 +323,7 @@ Partial Class frmSpatialDataViewer
                                                             Dim mX As Single
                                                             Dim mY As Single
                                                             BS = CInt(RasterEditBrushSize * 2 * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
-                                                            RasterMaps(MapDisplayIndex.Item(SelectedMap)).IntegerArray(ix + iix, iy + iiy) = CInt(RasterEditValue)
+                                                            RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(ix + iix, iy + iiy) = CInt(RasterEditValue)
                                                             mX = CSng(e.X - 0.5 * BS)
                                                             mY = CSng(e.Y - 0.5 * BS)
                                                             gr.FillRectangle(RasterEditBrush, mX, mY, BS, BS)
@@ -329,7 +331,7 @@ Partial Class frmSpatialDataViewer
                                                     Next
                                                 Next
                                             Else
-                                                RasterMaps(MapDisplayIndex.Item(SelectedMap)).IntegerArray(ix, iy) = CInt(RasterEditValue)
+                                                RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(ix, iy) = CInt(RasterEditValue)
                                                 Dim BS As Integer
                                                 BS = CInt(RasterEditBrushSize * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
                                                 Dim mX As Single
@@ -343,7 +345,7 @@ Partial Class frmSpatialDataViewer
                                         End If
                                     End If
                                 Case _ImageDataType.LongValue
-                                    If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).LongArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).LongArray.GetUpperBound(1)) Then
+                                    If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).LongArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).LongArray.GetUpperBound(1)) Then
                                         If RasterEditValue >= Long.MinValue And RasterEditValue <= Long.MaxValue Then
                                             If RasterEditBrushSize > 1 Then
                                                 For iix As Integer = -1 * RasterEditBrushSize To RasterEditBrushSize
@@ -353,7 +355,7 @@ Partial Class frmSpatialDataViewer
                                                             Dim mX As Single
                                                             Dim mY As Single
                                                             BS = CInt(RasterEditBrushSize * 2 * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
-                                                            RasterMaps(MapDisplayIndex.Item(SelectedMap)).LongArray(ix + iix, iy + iiy) = CLng(RasterEditValue)
+                                                            RasterMaps(MapDisplayIndex(SelectedMap)).LongArray(ix + iix, iy + iiy) = CLng(RasterEditValue)
                                                             mX = CSng(e.X - 0.5 * BS)
                                                             mY = CSng(e.Y - 0.5 * BS)
                                                             gr.FillRectangle(RasterEditBrush, mX, mY, BS, BS)
@@ -361,7 +363,7 @@ Partial Class frmSpatialDataViewer
                                                     Next
                                                 Next
                                             Else
-                                                RasterMaps(MapDisplayIndex.Item(SelectedMap)).LongArray(ix, iy) = CLng(RasterEditValue)
+                                                RasterMaps(MapDisplayIndex(SelectedMap)).LongArray(ix, iy) = CLng(RasterEditValue)
                                                 Dim BS As Integer
                                                 BS = CInt(RasterEditBrushSize * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
                                                 Dim mX As Single
@@ -375,7 +377,7 @@ Partial Class frmSpatialDataViewer
                                         End If
                                     End If
                                 Case _ImageDataType.SingleValue
-                                    If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).SingleArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).SingleArray.GetUpperBound(1)) Then
+                                    If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).SingleArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).SingleArray.GetUpperBound(1)) Then
                                         ' Single and Double maps take their value from
                                         ' RasterSingleEditValue and RasterDoubleEditValue.
                                         ' RasterEditValue is used only by the four integer
@@ -391,7 +393,7 @@ Partial Class frmSpatialDataViewer
                                                             Dim mX As Single
                                                             Dim mY As Single
                                                             BS = CInt(RasterEditBrushSize * 2 * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
-                                                            RasterMaps(MapDisplayIndex.Item(SelectedMap)).SingleArray(ix + iix, iy + iiy) = RasterSingleEditValue
+                                                            RasterMaps(MapDisplayIndex(SelectedMap)).SingleArray(ix + iix, iy + iiy) = RasterSingleEditValue
                                                             mX = CSng(e.X - 0.5 * BS)
                                                             mY = CSng(e.Y - 0.5 * BS)
                                                             gr.FillRectangle(RasterEditBrush, mX, mY, BS, BS)
@@ -399,7 +401,7 @@ Partial Class frmSpatialDataViewer
                                                     Next
                                                 Next
                                             Else
-                                                RasterMaps(MapDisplayIndex.Item(SelectedMap)).SingleArray(ix, iy) = RasterSingleEditValue
+                                                RasterMaps(MapDisplayIndex(SelectedMap)).SingleArray(ix, iy) = RasterSingleEditValue
                                                 Dim BS As Integer
                                                 BS = CInt(RasterEditBrushSize * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
                                                 Dim mX As Single
@@ -413,7 +415,7 @@ Partial Class frmSpatialDataViewer
                                         End If
                                     End If
                                 Case _ImageDataType.DoubleValue
-                                    If (ix <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).DoubleArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex.Item(SelectedMap)).DoubleArray.GetUpperBound(1)) Then
+                                    If (ix <= RasterMaps(MapDisplayIndex(SelectedMap)).DoubleArray.GetUpperBound(0) AndAlso iy <= RasterMaps(MapDisplayIndex(SelectedMap)).DoubleArray.GetUpperBound(1)) Then
                                         ' Only NaN and the two infinities fail this test;
                                         ' every finite Double passes.
                                         If RasterDoubleEditValue >= Double.MinValue And RasterDoubleEditValue <= Double.MaxValue Then
@@ -425,7 +427,7 @@ Partial Class frmSpatialDataViewer
                                                             Dim mX As Single
                                                             Dim mY As Single
                                                             BS = CInt(RasterEditBrushSize * 2 * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
-                                                            RasterMaps(MapDisplayIndex.Item(SelectedMap)).DoubleArray(ix + iix, iy + iiy) = RasterDoubleEditValue
+                                                            RasterMaps(MapDisplayIndex(SelectedMap)).DoubleArray(ix + iix, iy + iiy) = RasterDoubleEditValue
                                                             mX = CSng(e.X - 0.5 * BS)
                                                             mY = CSng(e.Y - 0.5 * BS)
                                                             gr.FillRectangle(RasterEditBrush, mX, mY, BS, BS)
@@ -433,7 +435,7 @@ Partial Class frmSpatialDataViewer
                                                     Next
                                                 Next
                                             Else
-                                                RasterMaps(MapDisplayIndex.Item(SelectedMap)).DoubleArray(ix, iy) = RasterDoubleEditValue
+                                                RasterMaps(MapDisplayIndex(SelectedMap)).DoubleArray(ix, iy) = RasterDoubleEditValue
                                                 Dim BS As Integer
                                                 BS = CInt(RasterEditBrushSize * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
                                                 Dim mX As Single

@@ -206,10 +206,10 @@ Partial Public Class frmSpatialDataViewer
         'if necessary create subfeaturearrays
         Dim Step1 As Integer = VectorMaps(VectorMapIndexBeingEdited).NumFeatures
         ' Each feature is rebuilt as one subfeature: row k, column 1 gets the feature's vertex
-        ' count and start index. The arrays are set to Nothing first because ReDim Preserve may
-        ' only change the last dimension of an existing array, while a Nothing array can take any
-        ' shape. With NumFeatures = 3 both arrays become (0 To 3, 0 To 1), and only rows 1 to 3 of
-        ' column 1 are filled.
+        ' count and offset 1 (the part starts at the feature's first vertex). The arrays are set
+        ' to Nothing first because ReDim Preserve may only change the last dimension of an
+        ' existing array, while a Nothing array can take any shape. With NumFeatures = 3 both
+        ' arrays become (0 To 3, 0 To 1), and only rows 1 to 3 of column 1 are filled.
         VectorMaps(VectorMapIndexBeingEdited).featureSubFeatureNumVertices = Nothing
         VectorMaps(VectorMapIndexBeingEdited).featureSubFeatureIndex = Nothing
 
@@ -218,7 +218,7 @@ Partial Public Class frmSpatialDataViewer
 
         For k As Integer = 1 To Step1
             VectorMaps(VectorMapIndexBeingEdited).featureSubFeatureNumVertices(k, 1) = VectorMaps(VectorMapIndexBeingEdited).featureNumberOfVertices(k)
-            VectorMaps(VectorMapIndexBeingEdited).featureSubFeatureIndex(k, 1) = VectorMaps(VectorMapIndexBeingEdited).featureIndex(k)
+            VectorMaps(VectorMapIndexBeingEdited).featureSubFeatureIndex(k, 1) = 1
         Next
 
         ' Attribute edits made in the identify form replace the whole map set, because
@@ -245,6 +245,13 @@ Partial Public Class frmSpatialDataViewer
         SaveVectorThread.ApartmentState = Threading.ApartmentState.STA
         SaveVectorThread.Start()
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes the edited map to its shapefile; runs on the thread started by the save button.
+    ''' </summary>
+    Private Sub SaveNewVectorFileLastPart()
+        MapIO.WriteShapefile(VectorMaps(VectorMapIndexBeingEdited), VectorMaps(VectorMapIndexBeingEdited).MapFileName)
     End Sub
 
     Private Sub ToolStripButtonNewVectorFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonNewVectorFile.Click

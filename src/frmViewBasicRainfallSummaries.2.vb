@@ -60,7 +60,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' This body is repeated in five other combo handlers, so any change to the prefix or count
     ''' logic has to be made in all six.
     ''' </summary>
-    Private Sub cmbYearTo_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub cmbYearTo_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbYearTo.SelectedIndexChanged
         Dim NumDeks As Integer
         Dim tstring As String
 
@@ -71,7 +71,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         ElseIf cmbTimeInterval.SelectedIndex = 1 Then
             NumDeks = CalculateNumPentadsDifference()
         ElseIf cmbTimeInterval.SelectedIndex = 2 Then
-            NumDeks = CalculateNumDeksDifference()
+            NumDeks = CalculateNumDeksDifference(Me)
         ElseIf cmbTimeInterval.SelectedIndex = 3 Then
             NumDeks = CalculateNumMonthsDifference()
         End If
@@ -89,7 +89,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub cmbMonthTo_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub cmbMonthTo_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbMonthTo.SelectedIndexChanged
         Dim NumDeks As Integer
         Dim tstring As String
 
@@ -98,7 +98,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         ElseIf cmbTimeInterval.SelectedIndex = 1 Then
             NumDeks = CalculateNumPentadsDifference()
         ElseIf cmbTimeInterval.SelectedIndex = 2 Then
-            NumDeks = CalculateNumDeksDifference()
+            NumDeks = CalculateNumDeksDifference(Me)
         ElseIf cmbTimeInterval.SelectedIndex = 3 Then
             NumDeks = CalculateNumMonthsDifference()
         End If
@@ -113,7 +113,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub cmbDekadTo_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub cmbDekadTo_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbDekadTo.SelectedIndexChanged
         Dim NumDeks As Integer
         Dim tstring As String
 
@@ -122,7 +122,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         ElseIf cmbTimeInterval.SelectedIndex = 1 Then
             NumDeks = CalculateNumPentadsDifference()
         ElseIf cmbTimeInterval.SelectedIndex = 2 Then
-            NumDeks = CalculateNumDeksDifference()
+            NumDeks = CalculateNumDeksDifference(Me)
         ElseIf cmbTimeInterval.SelectedIndex = 3 Then
             NumDeks = CalculateNumMonthsDifference()
         End If
@@ -137,7 +137,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub cmbYearFrom_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub cmbYearFrom_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbYearFrom.SelectedIndexChanged
         Dim NumDeks As Integer
         Dim tstring As String
 
@@ -146,7 +146,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         ElseIf cmbTimeInterval.SelectedIndex = 1 Then
             NumDeks = CalculateNumPentadsDifference()
         ElseIf cmbTimeInterval.SelectedIndex = 2 Then
-            NumDeks = CalculateNumDeksDifference()
+            NumDeks = CalculateNumDeksDifference(Me)
         ElseIf cmbTimeInterval.SelectedIndex = 3 Then
             NumDeks = CalculateNumMonthsDifference()
         End If
@@ -161,7 +161,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub cmbMonthFrom_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub cmbMonthFrom_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbMonthFrom.SelectedIndexChanged
         Dim NumDeks As Integer
         Dim tstring As String
 
@@ -170,7 +170,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         ElseIf cmbTimeInterval.SelectedIndex = 1 Then
             NumDeks = CalculateNumPentadsDifference()
         ElseIf cmbTimeInterval.SelectedIndex = 2 Then
-            NumDeks = CalculateNumDeksDifference()
+            NumDeks = CalculateNumDeksDifference(Me)
         ElseIf cmbTimeInterval.SelectedIndex = 3 Then
             NumDeks = CalculateNumMonthsDifference()
         End If
@@ -185,7 +185,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub cmbDekadFrom_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub cmbDekadFrom_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbDekadFrom.SelectedIndexChanged
         Dim NumDeks As Integer
         Dim tstring As String
 
@@ -204,7 +204,7 @@ Partial Public Class frmViewBasicRainfallSummaries
             FromDayGlobal = ((CInt(cmbDekadFrom.Text) * 5) - 3)
             ToDayGlobal = ((CInt(cmbDekadTo.Text) * 5) - 3)
         ElseIf cmbTimeInterval.SelectedIndex = 2 Then
-            NumDeks = CalculateNumDeksDifference()
+            NumDeks = CalculateNumDeksDifference(Me)
             FromDayGlobal = ((CInt(cmbDekadFrom.Text) * 10) - 3)
             ToDayGlobal = ((CInt(cmbDekadTo.Text) * 10) - 3)
         ElseIf cmbTimeInterval.SelectedIndex = 3 Then
@@ -227,7 +227,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' Works backwards from the end date: the typed count is subtracted from it and the result
     ''' fills the start combos. The end fields are never changed here.
     ''' </summary>
-    Private Sub txtNumDekads_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtNumDekads_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles txtNumDekads.KeyUp
         If cmbTimeInterval.SelectedIndex = 0 Then
             Dim DayTo As ADate
             DayTo.Day = Val(cmbDekadTo.Text)

@@ -12,7 +12,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' and hands the file lists to the console run. Any failed check shows a message and returns
     ''' before the run starts.
     ''' </summary>
-    Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
 
         Dim con As New ConsoleWindow
 

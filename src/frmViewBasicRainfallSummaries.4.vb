@@ -5,11 +5,11 @@ Imports ProgrammingUtilities
 Partial Public Class frmViewBasicRainfallSummaries
     Inherits System.Windows.Forms.Form
 
-    Private Sub txtNumDekads_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtNumDekads_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNumDekads.TextChanged
 
     End Sub
 
-    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 
     End Sub
 
@@ -26,7 +26,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' unchecked" test then re-checks the box, so unchecking the selected one is undone and one
     ''' summary type is always chosen.
     ''' </summary>
-    Private Sub chkTotal_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkTotal_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkTotal.CheckedChanged
         If (chkTotal.Checked = True) Then
             chkAverage.Checked = False
             chkPctAvg.Checked = False
@@ -41,7 +41,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub chkAverage_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkAverage_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAverage.CheckedChanged
         If (chkAverage.Checked = True) Then
             chkTotal.Checked = False
             chkPctAvg.Checked = False
@@ -54,7 +54,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub chkDiffAvg_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkDiffAvg_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDiffAvg.CheckedChanged
         If (chkDiffAvg.Checked = True) Then
             chkTotal.Checked = False
             chkPctAvg.Checked = False
@@ -71,7 +71,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' Only percent-of-average shows the max-percent input. The other three handlers hide it only
     ''' when their own box becomes checked. Clearing them from here never hides it again.
     ''' </summary>
-    Private Sub chkPctAvg_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkPctAvg_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkPctAvg.CheckedChanged
         If (chkPctAvg.Checked = True) Then
             lblMaxPct.Visible = True
             txtMaxPct.Visible = True
@@ -84,7 +84,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub btnBrowseVectorFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBrowseVectorFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseVectorFile.Click
         ' OpenFileDialog1 is shared with the mask browser, so title, filter and file name are
         ' reset on every use. Otherwise the last choice and filter would carry over.
         OpenFileDialog1.CheckFileExists = True
@@ -97,7 +97,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub btnBrowseMask_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBrowseMask_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseMask.Click
         OpenFileDialog1.CheckFileExists = True
         OpenFileDialog1.Title = "Please select mask file"
         OpenFileDialog1.Filter = "Bil Files (*.bil)|*.bil|All files (*.*)|*.*"
@@ -108,7 +108,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub btnBrowseOutputFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBrowseOutputFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseOutputFolder.Click
         ' The dialog opens at the folder already typed in. With no new-folder button, the user can
         ' only pick a folder that exists.
         FolderBrowserDialog1.ShowNewFolderButton = False
@@ -118,7 +118,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub chkSeasonStart_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkSeasonStart_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSeasonStart.CheckedChanged
         ' The season start is copied into From only when the box becomes checked. Unchecking
         ' leaves From as it is.
         If chkSeasonStart.Checked Then
@@ -133,7 +133,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' hidden), no join, inside/outside choice shown with outside preselected, and apply-changes
     ''' forced off. The mask box changes only on OK.
     ''' </summary>
-    Private Sub btnVectorMask_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnVectorMask_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVectorMask.Click
         Dim afrm As New frmImportVectortoRaster
         afrm.ConvertType = "Mask"
         afrm.Label1.Text = "Select Vector File to import into Mask File"
@@ -155,7 +155,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' Single-period mode disables the To range, the count and the season start, and enables the
     ''' show and step buttons. Leaving the mode reverses each of these.
     ''' </summary>
-    Private Sub chk1dekadOnly_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chk1dekadOnly_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk1dekadOnly.CheckedChanged
         If chk1dekadOnly.Checked Then
             lblFrom.Text = "Dekad"
             cmbDekadTo.Enabled = False
@@ -184,7 +184,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         End If
     End Sub
 
-    Private Sub btnNextDekad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnNextDekad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNextDekad.Click
         ' The interval index picks the date type: 0 daily (ADate), 1 pentad, 2 dekad, 3 monthly.
         ' The dekad combo holds the day or pentad number for the first two, and the monthly branch
         ' leaves it untouched.
@@ -267,7 +267,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' This mirrors btnNextDekad_Click, stepping back one period instead of forward. The same index
     ''' mapping, string forms and From/To rules apply.
     ''' </summary>
-    Private Sub btnPreviousDekad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnPreviousDekad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPreviousDekad.Click
         If cmbTimeInterval.SelectedIndex = 0 Then
             Dim current As ADate
             current.Day = CInt(cmbDekadFrom.Text)

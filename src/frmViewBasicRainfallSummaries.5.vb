@@ -9,7 +9,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' checks the region. It then derives percentage-of-average and difference grids, applies
     ''' the mask, writes four .bil files to the temp folder, and displays each checked output.
     ''' </summary>
-    Private Sub btnShow1dekad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnShow1dekad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShow1dekad.Click
         If ViewingNDVI Then Show1Dekad_NDVI() : Exit Sub
 
         Dim g As New GridAlgebra()

@@ -298,7 +298,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' Only the direction of the change is used. Any rise steps forward one period and any fall
     ''' steps back one, whatever the size of the jump.
     ''' </summary>
-    Private Sub FromDekNumericUpDown_ValueChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub FromDekNumericUpDown_ValueChanged(sender As System.Object, e As System.EventArgs) Handles FromDekNumericUpDown.ValueChanged
         ' Index 3 is monthly, 2 is ten-day and 1 is five-day; any other index, including -1, is
         ' handled as daily.
         If cmbTimeInterval.SelectedIndex = 3 Then 'monthly
@@ -375,7 +375,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' This mirrors the From stepper for the To date. Daily stepping runs only at index 0, so index
     ''' -1 changes nothing except the stored value.
     ''' </summary>
-    Private Sub ToDekNumericUpDown_ValueChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub ToDekNumericUpDown_ValueChanged(sender As System.Object, e As System.EventArgs) Handles ToDekNumericUpDown.ValueChanged
         If cmbTimeInterval.SelectedIndex = 3 Then 'monthly
             Dim inmonthdate, outmonthdate As MonthDate
             inmonthdate.Month = cmbMonthTo.Text

@@ -5,7 +5,7 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' Time step index 0 is day, 1 is pentad, 2 is dekad and 3 is month. Any other index leaves the
     ''' form unchanged.
     ''' </summary>
-    Private Sub cmbTimeInterval_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbTimeInterval_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbTimeInterval.SelectedIndexChanged
         If cmbTimeInterval.SelectedIndex = 0 Then
             chk1dekadOnly.Text = "1 day only"
             cmbDekadFrom.Enabled = True

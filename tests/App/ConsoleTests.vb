@@ -1,0 +1,160 @@
+Imports System.Windows.Forms
+Imports GeoCLIMv1
+Imports gisfunctions
+Imports gisfunctions.gisTypes
+
+''' <summary>
+''' Each test opens a ConsoleWindow the way its caller does and checks the files the job leaves.
+''' Paths are lower case because the batch reader lower-cases its arguments.
+''' </summary>
+Public Class ConsoleTests
+
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "consoletests_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Grid As New BilHeader With {.ncols = 2, .nrows = 1, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 0.5}
+
+    Public Sub New()
+        Directory.CreateDirectory(Dir)
+    End Sub
+
+    Private Function WriteGrid(ByVal name As String, ByVal cells() As Short) As String
+        MapIO.writeArrayToBilFile(Path.Combine(Dir, name), cells, Grid)
+        Return Path.Combine(Dir, name)
+    End Function
+
+    Private Shared Function ReadGrid(ByVal file As String) As Single()
+        Dim cells() As Single = Nothing
+        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
+        Return cells
+    End Function
+
+    ''' <summary>Shows the window modally, as the callers do; a job still running after 60 s fails the test.</summary>
+    Private Shared Sub ShowDialogUntilDone(ByVal console As ConsoleWindow)
+        console.CloseWhenDone = True
+        Using limit As New Timer With {.Interval = 60000}
+            AddHandler limit.Tick, Sub() console.Close()
+            limit.Start()
+            console.ShowDialog()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BatchFileWithGridAlgebraBlock_SavesItsGrid()
+        ' The batch player first refreshes the user settings: a region file and a set analysis
+        ' region keep it from asking the user for a region. Its reader needs the keyword list
+        ' that the program sets up at start.
+        WRSI.KEYWORDS = New DictionaryEntry(0) {}
+        WRSI.ProgramSettingsFilesDirectory = Dir & Path.DirectorySeparatorChar
+        WRSI.ProgramApplicationDataDirectory = Dir & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(Path.Combine(Dir, "regions"))
+        File.WriteAllText(Path.Combine(Dir, "regions", "test.region"), "")
+        WRSI.UserModelSettings.AnalysisRegion = "none"
+        Dim rain As String = WriteGrid("rain.bil", {1S, 3S})
+        Dim batchfile As String = Path.Combine(Dir, "double.gbl")
+        File.WriteAllLines(batchfile, {"BEGIN GRIDALGEBRA", "rain=""" & rain & """", "double=rain*2",
+                                       "SAVE double """ & Path.Combine(Dir, "double.bil") & """", "END GRIDALGEBRA"})
+        Dim console As New ConsoleWindow With {.processfunction = "WRSIbatch"}
+        console.wrapper.theProcess = "WRSIbatch"
+        console.wrapper.batchcommandsfile = batchfile
+
+        ShowDialogUntilDone(console)
+
+        Assert.Equal(New Single() {2, 6}, ReadGrid(Path.Combine(Dir, "double.bil")))
+    End Sub
+
+    ''' <summary>
+    ''' A CA rainfall archive, CA05011.zip in Dir holding a grid, its header and a readme,
+    ''' described as the CA rainfall import does: renamed to ppt200501 in Dir/ppt.
+    ''' </summary>
+    Private Function CaRainArchive() As compressionDataInfo()
+        Using zip As New Ionic.Zip.ZipFile
+            zip.AddEntry("CA05011.bil", New Byte() {7, 0, 9, 0})
+            zip.AddEntry("CA05011.hdr", "nrows 1")
+            zip.AddEntry("readme.txt", "not a grid")
+            zip.Save(Path.Combine(Dir, "CA05011.zip"))
+        End Using
+        Dim info(1) As compressionDataInfo
+        With info(1)
+            .CompressionFormat = "zip"
+            .CompressedFileDirectory = Dir & Path.DirectorySeparatorChar
+            .CompressedFileName = "CA05011.zip"
+            .UncompressedDatadirectory = Path.Combine(Dir, "temp") & Path.DirectorySeparatorChar
+            .UncompressedDataIsDekad = True
+            .UncompressedDataPrefix = "CA"
+            .UncompressedDataDateFormat = "YYMMK"
+            .UncompressedDataSuffix = ""
+            .FinalDataDirectory = Path.Combine(Dir, "ppt") & Path.DirectorySeparatorChar
+            .FinalDataPrefix = "ppt"
+            .FinalDataDateFormat = "YYYYEK"
+            .FinalDataSuffix = ".bil"
+            .ReferenceDekDate = New DekDate With {.Year = 2005, .Month = 1, .Dekad = 1}
+        End With
+        Return info
+    End Function
+
+    Private Sub AssertRenamedCaRain()
+        Assert.Equal(New Byte() {7, 0, 9, 0}, File.ReadAllBytes(Path.Combine(Dir, "ppt", "ppt200501.bil")))
+        Assert.Equal("nrows 1", File.ReadAllText(Path.Combine(Dir, "ppt", "ppt200501.hdr")))
+        Assert.True(File.Exists(Path.Combine(Dir, "temp", "readme.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub ExtractRename_MovesTheArchivedGridToTheDatasetName()
+        ShowDialogUntilDone(New ConsoleWindow With {.processfunction = "extract-rename", .alldecompressioninfo = CaRainArchive()})
+
+        AssertRenamedCaRain()
+    End Sub
+
+    <Fact>
+    Public Sub Download_FetchesOverHttpFromAHostWithAPortAndRenames()
+        Dim info() As compressionDataInfo = CaRainArchive()
+        Dim archive() As Byte = File.ReadAllBytes(Path.Combine(Dir, "CA05011.zip"))
+        Dim download(1) As ftpDataInfo
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        download(1).RemoteHost = "http://127.0.0.1:" & port
+        download(1).RemoteDirectory = "/rain/"
+        download(1).FileName = "CA05011.zip"
+        download(1).LocalDirectory = Path.Combine(Dir, "download") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(download(1).LocalDirectory)
+        info(1).CompressedFileDirectory = download(1).LocalDirectory
+        Using server As New Net.HttpListener
+            server.Prefixes.Add("http://127.0.0.1:" & port & "/rain/")
+            server.Start()
+            server.BeginGetContext(Sub(result)
+                                       Dim response As Net.HttpListenerResponse = server.EndGetContext(result).Response
+                                       response.OutputStream.Write(archive, 0, archive.Length)
+                                       response.Close()
+                                   End Sub, Nothing)
+
+            ShowDialogUntilDone(New ConsoleWindow With {.processfunction = "download-extract-rename-or-sum_up", .allftpdownloadinfo = download, .alldecompressioninfo = info})
+        End Using
+
+        AssertRenamedCaRain()
+    End Sub
+
+    <Fact>
+    Public Sub RainfallSummariesOfTwoDekads_GiveTotalAndAverageGrids()
+        ' The dialog's OK button hands the job over this way: Show, then Close at once.
+        Dim console As New ConsoleWindow With {.processfunction = "viewrainfallsummaries", .CloseWhenDone = True}
+        With console.wrapper
+            .theProcess = "viewrainfallsummaries"
+            .rainsumm_currentrainfallFiles_ = {Nothing, WriteGrid("cur1.bil", {10S, 20S}), WriteGrid("cur2.bil", {5S, 0S})}
+            .rainsumm_averagerainfallFiles_ = {Nothing, WriteGrid("avg1.bil", {4S, 4S}), WriteGrid("avg2.bil", {6S, 6S})}
+            .rainsumm_outputdir_ = Dir & Path.DirectorySeparatorChar
+            .rainsumm_outputprefix_ = "r"
+            .rainsumm_timeinterval = "dekad"
+            .rainsumm_viewtotal = True
+            .rainsumm_mask = ""
+            .RainfallAnalysisHeader = Grid
+        End With
+
+        console.Show()
+        console.Close()
+
+        Assert.Equal(New Single() {15, 20}, ReadGrid(console.wrapper.rainsumm_outputdir_ & "rsum.bil"))
+        Assert.Equal(New Single() {10, 10}, ReadGrid(console.wrapper.rainsumm_outputdir_ & "ravg.bil"))
+    End Sub
+
+End Class
