@@ -214,7 +214,7 @@ Partial Public Class GeoCLIMmainForm
         website.Font = font1
         website.ForeColor = Color.Blue
         ' Image.FromFile throws if help\about.PNG is missing beside the executable.
-        pctpiccontainer.Image = Image.FromFile(Application.StartupPath & "\help\about.PNG")
+        pctpiccontainer.Image = Image.FromFile(IO.Path.Combine(Application.StartupPath, "help", "about.PNG"))
         pctpiccontainer.Location = New Point(1, 1)
         website.Location = New Point(170, 422)
         frmaboutGeoCLIM.Text = "About"
@@ -228,9 +228,8 @@ Partial Public Class GeoCLIMmainForm
     Private Sub MenuItem20_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
         Dim ret As Integer
         Dim environmentpath As String
-        ' The parent of the system folder is the Windows folder, e.g. C:\Windows\System32 gives
-        ' C:\Windows\, where hh.exe is looked up.
-        environmentpath = System.IO.Path.GetDirectoryName(System.Environment.GetFolderPath(Environment.SpecialFolder.System)) & "\"
+        ' The Windows folder, e.g. C:\Windows\, where hh.exe is looked up.
+        environmentpath = System.Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\"
         ' False means help opens without blocking the main window.
         ret = Shell(environmentpath & "hh.exe " & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm", 1, False)
     End Sub

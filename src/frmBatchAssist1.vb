@@ -47,8 +47,8 @@ Public Class frmBatchAssist1
   End Sub
 
   Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-    ' The parent of the System folder is the Windows directory, where HH.EXE is looked for.
-    Dim localPath As String = System.IO.Path.GetDirectoryName(System.Environment.GetFolderPath(Environment.SpecialFolder.System)) + "\"
+    ' The Windows directory, where HH.EXE is looked for.
+    Dim localPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Windows) + "\"
     Shell(localPath & "HH.EXE -mapid 12041 " & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm", AppWinStyle.NormalFocus)
   End Sub
 End Class

@@ -69,8 +69,10 @@ Public Class frmDefineClimateDataset
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        If txtDatasetName.Text.Trim = "" Or cmbDataType.SelectedIndex < 0 Or txtDataFolder.Text = "" Or cmbDataDateFormat.Text = "" Then
-            MsgBox("Please give the dataset a name, a data type, a data folder and a date format.", MsgBoxStyle.Exclamation, "Define Climate Dataset")
+        ' The definitions file keeps a line for each of these, and a line without a value cannot be
+        ' read back.
+        If txtDatasetName.Text.Trim = "" Or cmbDataType.SelectedIndex < 0 Or txtDataFolder.Text = "" Or txtDataPrefix.Text = "" Or cmbDataDateFormat.Text = "" Or txtDataSuffix.Text = "" Then
+            MsgBox("Please give the dataset a name, a data type, and the folder, prefix, date format and suffix of its grids.", MsgBoxStyle.Exclamation, "Define Climate Dataset")
             Exit Sub
         End If
         Dim ds As ClimateDataset

@@ -86,10 +86,8 @@ Partial Public Class frmSpatialDataViewer
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
         Dim r As Integer
-        Dim Winsys As String = System.Environment.GetFolderPath(Environment.SpecialFolder.System)
-        Dim WinsysFolder As String = Path.GetDirectoryName(Winsys) & "\"
-        ' The parent of the system folder is the Windows folder, where HH.EXE is found; for
-        ' example C:\Windows\System32 gives C:\Windows\. The -mapid switch opens the help file at
+        Dim WinsysFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\"
+        ' The Windows folder, where HH.EXE is found, for example C:\Windows\. The -mapid switch opens the help file at
         ' the topic with that map ID.
         Dim s As String = WinsysFolder & "HH.EXE -mapid 12051 " & AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm"
         ' With Wait set to False, Shell returns at once with the process ID and does not wait for

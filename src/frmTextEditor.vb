@@ -1149,8 +1149,8 @@ Public Class frmTextEditor
 
     Private Sub HelpToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles HelpToolStripMenuItem1.Click
         Dim programid As Integer
-        ' The parent of the System folder is the Windows folder, and HH.EXE is looked for there.
-        Dim sispath As String = System.IO.Path.GetDirectoryName(Environment.GetFolderPath(Environment.SpecialFolder.System)) & "\"
+        ' HH.EXE is looked for in the Windows folder.
+        Dim sispath As String = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\"
         ' Shell starts the help viewer without waiting and returns its process id.
         programid = Shell(sispath & "HH.EXE -mapid 12042 " & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm", AppWinStyle.NormalFocus)
     End Sub

@@ -94,9 +94,8 @@ Public Class frmValidateRFE
         Dim dirs As String
         Dim retval As Integer
 
-        ' The parent of the System folder is the Windows folder, e.g. C:\Windows\System32 gives
-        ' C:\Windows\.
-        dirs = Path.GetDirectoryName(Environment.GetFolderPath(Environment.SpecialFolder.System)) & "\"
+        ' The Windows folder, e.g. C:\Windows\.
+        dirs = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\"
         retval = Shell(dirs & "HH.EXE -mapid 12046 " & System.AppDomain.CurrentDomain.BaseDirectory + "help\geoclim.chm", AppWinStyle.NormalFocus)
     End Sub
 End Class

@@ -94,17 +94,17 @@ Public Class VectorTests
 
     <Fact>
     Public Sub DegreesSplitIntoMinutesAndSecondsKeepingTheSign()
-        Dim a As DMS = ProgrammingUtilities.DDD2DMS(-10.5125)
+        Dim a As DMS = gisfunctions.ProgrammingUtilities.DDD2DMS(-10.5125)
         Assert.Equal({-10, 30}, {a.Degree, a.Minute})
         Assert.Equal(45.0, a.Second, 6)
-        Assert.Equal(-30, ProgrammingUtilities.DDD2DMS(-0.5).Minute)
+        Assert.Equal(-30, gisfunctions.ProgrammingUtilities.DDD2DMS(-0.5).Minute)
     End Sub
 
     <Fact>
     Public Sub MissingValueGuessIsTheCommonestNegativeWholeNumber()
         Dim f As String = WriteText("multi.csv", "stn,lat,dek1,dek2" & vbLf & "a,-1.5,-999,3" & vbLf & "a,-1.5,-999,-2" & vbLf & "b,-2.5,-999,4" & vbLf)
-        Assert.Equal(-999, ProgrammingUtilities.EstimateMissingValueFromCSV(f, True, 2, ",", True))
-        Assert.Equal(0, ProgrammingUtilities.EstimateMissingValueFromCSV(f, True, 4, ",", True))
+        Assert.Equal(-999, gisfunctions.ProgrammingUtilities.EstimateMissingValueFromCSV(f, True, 2, ",", True))
+        Assert.Equal(0, gisfunctions.ProgrammingUtilities.EstimateMissingValueFromCSV(f, True, 4, ",", True))
     End Sub
 
     Private Shared Sub AssertSameMap(a As VectorMapSet, b As VectorMapSet)

@@ -152,6 +152,8 @@ Public Class ConsoleTests
 
         console.Show()
         console.Close()
+        ' The caller's message loop would take the closing; later dialogs of this thread need it gone.
+        Application.DoEvents()
 
         Assert.Equal(New Single() {15, 20}, ReadGrid(console.wrapper.rainsumm_outputdir_ & "rsum.bil"))
         Assert.Equal(New Single() {10, 10}, ReadGrid(console.wrapper.rainsumm_outputdir_ & "ravg.bil"))

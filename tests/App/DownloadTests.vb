@@ -10,7 +10,6 @@ Imports gisfunctions.gisTypes
 ''' http.server), points a copy of ftpdataregion.txt at it and downloads through
 ''' InternetFunctions.DownloadDatasets, as Download Data By Date does.
 ''' </summary>
-<Collection("WRSI state")>
 Public Class DownloadTests
     Implements IDisposable
 

@@ -18,10 +18,16 @@ Public Class FormsTests
         Directory.CreateDirectory(Dir)
         WRSI.ProgramSettingsFilesDirectory = Dir
         WRSI.ProgramApplicationDataDirectory = Dir
+        WRSI.KEYWORDS = New DictionaryEntry(0) {}
     End Sub
 
+    ''' <summary>Runs a private event handler of the form (or of the form it inherits).</summary>
     Private Shared Sub Run(ByVal frm As Object, ByVal handler As String)
-        frm.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
+        Dim t As Type = frm.GetType()
+        Do While t.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing
+            t = t.BaseType
+        Loop
+        t.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
     End Sub
 
     Private Function WriteGrid(ByVal name As String, ByVal cells() As Single, Optional ByVal hdr As BilHeader = Nothing) As String
@@ -76,6 +82,7 @@ Public Class FormsTests
 
     <Fact>
     Public Sub DownloadClimateData_OK_GivesTheDekadsAndParameters()
+        WRSI.WriteDefaultClimateDatasetsFile()
         WRSI.WriteDefaultFTPDataRegionsFile()
         Dim frm As New frmDownloadClimateData
         frm.cmbYearFrom.Items.AddRange({"2021", "2020"})
@@ -92,8 +99,8 @@ Public Class FormsTests
 
     Private Sub WriteTwoRainfallDatasets()
         Dim datasets(2) As ClimateDataset
-        datasets(1) = New ClimateDataset With {.DatasetName = "first", .DataType = ClimateDataType.ppt, .DataFolder = Dir, .DataDateFormat = "YYYYEK", .IsDefault = True}
-        datasets(2) = New ClimateDataset With {.DatasetName = "second", .DataType = ClimateDataType.ppt, .DataFolder = Dir, .DataDateFormat = "YYYYEK"}
+        datasets(1) = New ClimateDataset With {.DatasetName = "first", .DataType = ClimateDataType.ppt, .DataFolder = Dir, .DataPrefix = "a", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil", .IsDefault = True}
+        datasets(2) = New ClimateDataset With {.DatasetName = "second", .DataType = ClimateDataType.ppt, .DataFolder = Dir, .DataPrefix = "b", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
         WRSI.WriteClimateDatasetOptionsFile(datasets)
     End Sub
 
@@ -104,7 +111,9 @@ Public Class FormsTests
         frm.txtDatasetName.Text = "mine"
         frm.cmbDataType.SelectedIndex = 0
         frm.txtDataFolder.Text = Dir
+        frm.txtDataPrefix.Text = "rain"
         frm.cmbDataDateFormat.Text = "YYYYMM"
+        frm.txtDataSuffix.Text = ".bil"
         frm.chkIsDefault.Checked = True
         Run(frm, "btnOK_Click")
         Dim datasets() As ClimateDataset = WRSI.ReadClimateDatasetOptionsFile()

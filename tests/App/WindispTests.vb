@@ -6,7 +6,6 @@ Imports gisfunctions.gisTypes
 ''' A WinDisp image made by the program's own export comes back through the import that the
 ''' download job uses for WinDisp data; the Windisp2Bil stand-in does the conversion.
 ''' </summary>
-<Collection("WRSI state")>
 Public Class WindispTests
 
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "windisptests_" & Guid.NewGuid().ToString("N"))
