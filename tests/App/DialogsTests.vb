@@ -37,11 +37,11 @@ Public Class DialogsTests
     End Sub
 
     ''' <summary>
-    ''' Runs run(); each form that opens meanwhile is passed once to answer, and message boxes are
+    ''' Runs run(); each form that opens meanwhile (not one already open) is passed once to answer, and message boxes are
     ''' closed. When answer fails, or after 20 seconds, the open forms are closed and the test fails.
     ''' </summary>
     Private Shared Sub Answering(ByVal answer As Action(Of Form), ByVal run As Action)
-        Dim seen As New HashSet(Of Form)
+        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim failure As Exception = Nothing
         Dim clock As Stopwatch = Stopwatch.StartNew()
         Dim tmr As New Timer With {.Interval = 50}
