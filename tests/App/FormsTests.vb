@@ -263,6 +263,25 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub Reprojection_OK_PutsTheAlbersImageOnTheRegionGrid()
+        Directory.CreateDirectory(Dir & "regions")
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "centre.region", {"minLat, 0", "maxLat, 0", "minLon, 20", "maxLon, 20", "PixelLat, 1", "PixelLon, 1"})
+        Dim image As New WindispHeader With {.Projection = 8, .Width = 3, .Height = 3, .LatCenter = 0, .LongCenter = 20, .XCenter = 1, .yCenter = 1,
+                                             .DX = 8, .DY = 8, .Parallel1 = -19, .Parallel2 = 21, .Missing = 255}
+        Dim cells() As Byte = {7, 7, 7, 7, 7, 7, 7, 7, 7}
+        MapIO.writeArrayToBilFile(Dir & "albers.bil", cells, New BilHeader With {.ncols = 3, .nrows = 3, .xdim = 1, .ydim = 1})
+        ConvertImgDataTypes.Bil2Windisp(Dir & "albers.bil", image)
+        Dim frm As New frmReprojection
+        Run(frm, "frmReprojection_Load")
+        frm.lstFiles.Items.Add(Dir & "albers.img")
+        frm.cmbRegion.SelectedItem = "centre"
+        frm.txtOutputFolder.Text = Dir & "geo"
+        Directory.CreateDirectory(Dir & "geo")
+        Run(frm, "btnOK_Click")
+        Assert.Equal(New Single() {7}, ReadGrid(Dir & "geo\albers.bil"))
+    End Sub
+
+    <Fact>
     Public Sub Rename_OK_RenamesToTheNewDateFormat()
         File.WriteAllText(Dir & "rfe2010011.bil", "")
         Dim frm As New frmRename
