@@ -17,10 +17,13 @@ Partial Public Class frmViewBasicRainfallSummaries
         cmbRegion.SelectedItem = UserModelSettings.AnalysisRegion
         ' The interval handler refills the period lists and selects the period holding
         ' FromDayGlobal and ToDayGlobal, so these are first set inside the dekads already chosen,
-        ' as cmbDekadFrom_SelectedIndexChanged sets them for dekads.
+        ' as cmbDekadFrom_SelectedIndexChanged sets them for dekads. That handler reads the To
+        ' list, still empty while From is refilled, so it is held off meanwhile.
         FromDayGlobal = Val(cmbDekadFrom.Text) * 10 - 3
         ToDayGlobal = Val(cmbDekadTo.Text) * 10 - 3
+        RemoveHandler cmbDekadFrom.SelectedIndexChanged, AddressOf cmbDekadFrom_SelectedIndexChanged
         cmbTimeInterval.SelectedItem = atimeinterval.ToString
+        AddHandler cmbDekadFrom.SelectedIndexChanged, AddressOf cmbDekadFrom_SelectedIndexChanged
         If Not File.Exists(inifile) Then
             inifile = ProgramApplicationDataDirectory & "rainfallsummaries.ini"
             If Not File.Exists(inifile) Then writedefaultViewRainColourSettings()

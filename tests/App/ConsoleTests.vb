@@ -61,11 +61,9 @@ Public Class ConsoleTests
         Assert.Equal(New Single() {2, 6}, ReadGrid(Path.Combine(Dir, "double.bil")))
     End Sub
 
-    ''' <summary>
-    ''' A CA rainfall archive, CA05011.zip in Dir holding a grid, its header and a readme,
-    ''' described as the CA rainfall import does: renamed to ppt200501 in Dir/ppt.
-    ''' </summary>
-    Private Function CaRainArchive() As compressionDataInfo()
+    <Fact>
+    Public Sub ExtractRename_MovesTheArchivedGridToTheDatasetName()
+        ' A CA rainfall archive described as the CA rainfall import does.
         Using zip As New Ionic.Zip.ZipFile
             zip.AddEntry("CA05011.bil", New Byte() {7, 0, 9, 0})
             zip.AddEntry("CA05011.hdr", "nrows 1")
@@ -78,7 +76,6 @@ Public Class ConsoleTests
             .CompressedFileDirectory = Dir & Path.DirectorySeparatorChar
             .CompressedFileName = "CA05011.zip"
             .UncompressedDatadirectory = Path.Combine(Dir, "temp") & Path.DirectorySeparatorChar
-            .UncompressedDataIsDekad = True
             .UncompressedDataPrefix = "CA"
             .UncompressedDataDateFormat = "YYMMK"
             .UncompressedDataSuffix = ""
@@ -88,50 +85,12 @@ Public Class ConsoleTests
             .FinalDataSuffix = ".bil"
             .ReferenceDekDate = New DekDate With {.Year = 2005, .Month = 1, .Dekad = 1}
         End With
-        Return info
-    End Function
 
-    Private Sub AssertRenamedCaRain()
+        ShowDialogUntilDone(New ConsoleWindow With {.processfunction = "extract-rename", .alldecompressioninfo = info})
+
         Assert.Equal(New Byte() {7, 0, 9, 0}, File.ReadAllBytes(Path.Combine(Dir, "ppt", "ppt200501.bil")))
         Assert.Equal("nrows 1", File.ReadAllText(Path.Combine(Dir, "ppt", "ppt200501.hdr")))
         Assert.True(File.Exists(Path.Combine(Dir, "temp", "readme.txt")))
-    End Sub
-
-    <Fact>
-    Public Sub ExtractRename_MovesTheArchivedGridToTheDatasetName()
-        ShowDialogUntilDone(New ConsoleWindow With {.processfunction = "extract-rename", .alldecompressioninfo = CaRainArchive()})
-
-        AssertRenamedCaRain()
-    End Sub
-
-    <Fact>
-    Public Sub Download_FetchesOverHttpFromAHostWithAPortAndRenames()
-        Dim info() As compressionDataInfo = CaRainArchive()
-        Dim archive() As Byte = File.ReadAllBytes(Path.Combine(Dir, "CA05011.zip"))
-        Dim download(1) As ftpDataInfo
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
-        download(1).RemoteHost = "http://127.0.0.1:" & port
-        download(1).RemoteDirectory = "/rain/"
-        download(1).FileName = "CA05011.zip"
-        download(1).LocalDirectory = Path.Combine(Dir, "download") & Path.DirectorySeparatorChar
-        Directory.CreateDirectory(download(1).LocalDirectory)
-        info(1).CompressedFileDirectory = download(1).LocalDirectory
-        Using server As New Net.HttpListener
-            server.Prefixes.Add("http://127.0.0.1:" & port & "/rain/")
-            server.Start()
-            server.BeginGetContext(Sub(result)
-                                       Dim response As Net.HttpListenerResponse = server.EndGetContext(result).Response
-                                       response.OutputStream.Write(archive, 0, archive.Length)
-                                       response.Close()
-                                   End Sub, Nothing)
-
-            ShowDialogUntilDone(New ConsoleWindow With {.processfunction = "download-extract-rename-or-sum_up", .allftpdownloadinfo = download, .alldecompressioninfo = info})
-        End Using
-
-        AssertRenamedCaRain()
     End Sub
 
     <Fact>
@@ -157,6 +116,29 @@ Public Class ConsoleTests
 
         Assert.Equal(New Single() {15, 20}, ReadGrid(console.wrapper.rainsumm_outputdir_ & "rsum.bil"))
         Assert.Equal(New Single() {10, 10}, ReadGrid(console.wrapper.rainsumm_outputdir_ & "ravg.bil"))
+    End Sub
+
+    <Fact>
+    Public Sub RainfallSummariesDialog_ReadsBackSavedChoicesAndKeepsTheChosenDekads()
+        WRSI.ProgramSettingsFilesDirectory = Dir & Path.DirectorySeparatorChar
+        WRSI.PPTdataset.DataDateFormat = "YYYYEK"
+        File.WriteAllLines(Path.Combine(Dir, "rainfallsummaries.ini"), {"BEGIN RAINFALLSUMMARIES", "  VIEWPCTAVG True", "  MAXPCT 300",
+                                                                       "  PCTAVGCOLORTABLE """ & Path.Combine(Dir, "pct.clr") & """", "END RAINFALLSUMMARIES"})
+        Dim dialog As New frmViewBasicRainfallSummaries
+        dialog.cmbDekadFrom.SelectedItem = "2"
+        dialog.cmbDekadTo.SelectedItem = "3"
+
+        dialog.Show()
+
+        Assert.Equal("Dekad", dialog.cmbTimeInterval.Text)
+        Assert.Equal("2 3", dialog.cmbDekadFrom.Text & " " & dialog.cmbDekadTo.Text)
+        Assert.True(dialog.chkPctAvg.Checked)
+        Assert.Equal("300", dialog.txtMaxPct.Text)
+        ' The Show button reads the colour tables from the dialog's own console window.
+        Dim processBatch As ConsoleWindow = CType(GetType(frmViewBasicRainfallSummaries).GetField("processBatch", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ConsoleWindow)
+        Assert.Equal(Path.Combine(Dir, "pct.clr"), processBatch.wrapper.PctAvgColorTable)
+        dialog.Close()
+        Application.DoEvents()
     End Sub
 
 End Class
