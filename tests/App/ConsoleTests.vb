@@ -27,14 +27,22 @@ Public Class ConsoleTests
         Return cells
     End Function
 
-    ''' <summary>Shows the window modally, as the callers do; a job still running after 60 s fails the test.</summary>
+    ''' <summary>
+    ''' Shows the window modally, as the callers do, and waits for its job; a job still running
+    ''' after 60 s fails the test. Mono can end a modal loop at once when earlier forms of the
+    ''' thread left messages behind, hence the wait after ShowDialog.
+    ''' </summary>
     Private Shared Sub ShowDialogUntilDone(ByVal console As ConsoleWindow)
+        Dim clock As Stopwatch = Stopwatch.StartNew()
         console.CloseWhenDone = True
         Using limit As New Timer With {.Interval = 60000}
             AddHandler limit.Tick, Sub() console.Close()
             limit.Start()
             console.ShowDialog()
         End Using
+        Do Until console.wrapper.ThreadComplete OrElse clock.Elapsed.TotalSeconds > 60
+            Threading.Thread.Sleep(50)
+        Loop
     End Sub
 
     <Fact>
@@ -130,15 +138,18 @@ Public Class ConsoleTests
 
         dialog.Show()
 
-        Assert.Equal("Dekad", dialog.cmbTimeInterval.Text)
-        Assert.Equal("2 3", dialog.cmbDekadFrom.Text & " " & dialog.cmbDekadTo.Text)
-        Assert.True(dialog.chkPctAvg.Checked)
-        Assert.Equal("300", dialog.txtMaxPct.Text)
-        ' The Show button reads the colour tables from the dialog's own console window.
-        Dim processBatch As ConsoleWindow = CType(GetType(frmViewBasicRainfallSummaries).GetField("processBatch", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ConsoleWindow)
-        Assert.Equal(Path.Combine(Dir, "pct.clr"), processBatch.wrapper.PctAvgColorTable)
-        dialog.Close()
-        Application.DoEvents()
+        Try
+            Assert.Equal("Dekad", dialog.cmbTimeInterval.Text)
+            Assert.Equal("2 3", dialog.cmbDekadFrom.Text & " " & dialog.cmbDekadTo.Text)
+            Assert.True(dialog.chkPctAvg.Checked)
+            Assert.Equal("300", dialog.txtMaxPct.Text)
+            ' The Show button reads the colour tables from the dialog's own console window.
+            Dim processBatch As ConsoleWindow = CType(GetType(frmViewBasicRainfallSummaries).GetField("processBatch", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ConsoleWindow)
+            Assert.Equal(Path.Combine(Dir, "pct.clr"), processBatch.wrapper.PctAvgColorTable)
+        Finally
+            dialog.Close()
+            Application.DoEvents()
+        End Try
     End Sub
 
 End Class
