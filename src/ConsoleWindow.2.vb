@@ -289,18 +289,18 @@ Partial Public Class ConsoleWindow
                             If WRSI.anIREstr.IRE_DAY Then
                                 'make the defaults precipitation format
                                 WRSI.anIREstr.OUTPUTDATEFORMAT = "YYYYMMDD"
-                                WRSI.anIREstr.OUTPUTFOLDER = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\daily\ppt\" 'map the outputgridformat to ppt
+                                WRSI.anIREstr.OUTPUTFOLDER = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\Daily\PPT\" 'map the outputgridformat to ppt
                             ElseIf WRSI.anIREstr.IRE_MONTH Then
                                 'make the defaults precipitation format
                                 WRSI.anIREstr.OUTPUTDATEFORMAT = "YYYYMM"
                                 ' The last 16 characters of ProgramApplicationDataDirectory are
                                 ' cut off to find the parent of the Output folder. A path shorter
                                 ' than 16 characters makes Substring throw.
-                                WRSI.anIREstr.OUTPUTFOLDER = WRSI.ProgramApplicationDataDirectory.Substring(0, WRSI.ProgramApplicationDataDirectory.Length - 16) & "Output\" 'map the outputgridformat to ppt
+                                WRSI.anIREstr.OUTPUTFOLDER = WRSI.ProgramApplicationDataDirectory.Substring(0, WRSI.ProgramApplicationDataDirectory.Length - 16) & "output\" 'map the outputgridformat to ppt
                             ElseIf WRSI.anIREstr.IRE_DEKAD Or WRSI.anIREstr.IRE_MONTHTODEKAD Then
                                 'make the defaults precipitation format
                                 WRSI.anIREstr.OUTPUTDATEFORMAT = "YYYYEK"
-                                WRSI.anIREstr.OUTPUTFOLDER = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\ppt\" 'map the outputgridformat to ppt
+                                WRSI.anIREstr.OUTPUTFOLDER = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\PPT\" 'map the outputgridformat to ppt
 
                             End If
                             If WRSI.anIREstr.OUTPUTSTATSFILE <> "" Then
@@ -1251,7 +1251,7 @@ Partial Public Class ConsoleWindow
                         If WRSI.ErrorMessage = "" Then
                             ' For "iregeoclim" the output path is forced to the dekadal ppt grid
                             ' for DATE_ in the program's data folder.
-                            If messageread.ToLower.Trim.StartsWith("iregeoclim") Then WRSI.anIREstr.OUTPUT = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\ppt\" & MakeDekadDateFileName("YYYYEK", WRSI.anIREstr.DATE_, "ppt", ".bil")
+                            If messageread.ToLower.Trim.StartsWith("iregeoclim") Then WRSI.anIREstr.OUTPUT = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\PPT\" & MakeDekadDateFileName("YYYYEK", WRSI.anIREstr.DATE_, "ppt", ".bil")
                             ' If any input is missing or the output cannot be created, the count
                             ' stays 0 and the call below gets no rows. No message is written for
                             ' this case.

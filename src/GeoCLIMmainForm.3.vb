@@ -107,6 +107,7 @@ Partial Public Class GeoCLIMmainForm
             ' The temp folder is created when missing so later writes into it do not fail.
             Directory.CreateDirectory(WRSITempDir)
         End If
+        Directory.CreateDirectory(outputDirectory)
 
         Try
             readUserSettings(Me)

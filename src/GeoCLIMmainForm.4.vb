@@ -268,7 +268,7 @@ Partial Public Class GeoCLIMmainForm
         Dim regionstring As String
         Dim thisRegionSet As RegionSet
         Dim InterpolationDates As DekDate()
-        Dim SOSpathname As String = UserModelSettings.UserRegionSet.WRSIDataFolder & "\sos\"
+        Dim SOSpathname As String = UserModelSettings.UserRegionSet.WRSIDataFolder & "\SOS\"
         OpenFileDialog1.CheckFileExists = True
         OpenFileDialog1.Title = "Please select Climatological SOS File"
         OpenFileDialog1.Filter = "BIL image files (*.bil)|*.bil|All files (*.*)|*.*"
@@ -782,7 +782,7 @@ Partial Public Class GeoCLIMmainForm
         ColWidths(4) = 80
         ColWidths(5) = 90
 
-        pptdirectory = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\ppt\"
+        pptdirectory = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\PPT\"
 
         'list the precipitation files in the folder
         filesinfolder = Directory.GetFiles(pptdirectory, "ppt??????.bil")

@@ -34,7 +34,7 @@ Partial Public Class GeoCLIMmainForm
         Dim bildatastring() As String
 
         SearchFilter = "pet??????.bil"
-        searchdir = UserModelSettings.UserRegionSet.WRSIDataFolder + "\pet\"
+        searchdir = UserModelSettings.UserRegionSet.WRSIDataFolder + "\PET\"
         ' Directory.GetFiles throws if the pet folder does not exist, so this listing needs the
         ' region's data folder to be present.
         AllFilesFound = System.IO.Directory.GetFiles(searchdir, SearchFilter)
@@ -508,7 +508,7 @@ Partial Public Class GeoCLIMmainForm
         Dim bildatastring() As String
 
         SearchFilter = "ppt??????.bil"
-        searchdir = UserModelSettings.UserRegionSet.WRSIDataFolder + "\ppt\"
+        searchdir = UserModelSettings.UserRegionSet.WRSIDataFolder + "\PPT\"
         AllFilesFound = System.IO.Directory.GetFiles(searchdir, SearchFilter)
         Dim filecount As Integer
         NumberOfFilesfound = 0
@@ -623,7 +623,7 @@ Partial Public Class GeoCLIMmainForm
         ' for PET
 
         SearchFilter = "pet??????.bil"
-        searchdir = UserModelSettings.UserRegionSet.WRSIDataFolder + "\pet\"
+        searchdir = UserModelSettings.UserRegionSet.WRSIDataFolder + "\PET\"
         AllFilesFound = System.IO.Directory.GetFiles(searchdir, SearchFilter)
         NumberOfFilesfound = 0
         For filecount = 0 To AllFilesFound.GetUpperBound(0)

@@ -185,7 +185,7 @@ Partial Public Class GeoCLIMmainForm
             newregset = ReadARegion(aregion)
             acount = 0
 
-            Dim fileName = WRSI.ProgramApplicationDataDirectory & "Regions\" & aregion & ".Region"
+            Dim fileName = WRSI.ProgramApplicationDataDirectory & "regions\" & aregion & ".region"
             If File.Exists(fileName) Then
                 File.Delete(fileName)
             End If
@@ -310,7 +310,7 @@ Partial Public Class GeoCLIMmainForm
     ''' </summary>
     Private Sub ClearTempFiles()
         If MsgBox("This will delete all files in the GeoCLIM temp folder. Are you sure you want to continue?", MsgBoxStyle.YesNo, "GeoCLIM - Confirm Delete") = MsgBoxResult.Yes Then
-            Dim botDir As String = WRSI.ProgramApplicationDataDirectory & "temp"
+            Dim botDir As String = WRSI.ProgramApplicationDataDirectory & "Temp"
             System.IO.Directory.Delete(botDir, True)
             System.IO.Directory.CreateDirectory(botDir)
         End If

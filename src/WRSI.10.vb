@@ -751,8 +751,8 @@ Partial Module WRSI
         mapGraphicLGP = New frmSpatialDataViewer
         mapGraphicHUMIDNONHUMID = New frmSpatialDataViewer
         default_sosClrString = aregionset.defaultSOSclr
-        lgp_clr_string = ProgramApplicationDataDirectory & "colors\lgp.clr"
-        humid_count_low_clr_string = ProgramApplicationDataDirectory & "colors\count_low.clr"
+        lgp_clr_string = ProgramApplicationDataDirectory & "colors\LGP.CLR"
+        humid_count_low_clr_string = ProgramApplicationDataDirectory & "colors\COUNT_LOW.CLR"
         ' This colour table is built from EOS before masking and before the 255-to-60 change.
         sos_aclr_string = GetAppropriateDatesColorTable(climeos_grid)
 

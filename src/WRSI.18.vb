@@ -210,7 +210,7 @@ Partial Module WRSI
 
     Sub saveRegionFile(ByVal aRegionSet As RegionSet)
         'Writes a region file named aRegion.region to the regions folder 
-        Dim usrFName As String = ProgramApplicationDataDirectory & "Regions\" & aRegionSet.RegionName & ".region"
+        Dim usrFName As String = ProgramApplicationDataDirectory & "regions\" & aRegionSet.RegionName & ".region"
         Dim ncid As Integer = FreeFile()
         FileOpen(ncid, usrFName, OpenMode.Output)
 

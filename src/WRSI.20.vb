@@ -35,7 +35,7 @@ Partial Module WRSI
         ' before the next FileOpen.
         f = FreeFile()
         FileOpen(f, FnIn, OpenMode.Output)
-        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "Data"
+        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "data"
 
         ' Print adds no line ending, so each line carries its own vbCrLf. Using PrintLine with
         ' these strings would put a blank line after every entry.
@@ -60,7 +60,7 @@ Partial Module WRSI
         FileClose(f)
 
         FileOpen(f, burundiFn, OpenMode.Output)
-        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "Data"
+        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "data"
 
         Print(f, "Description, Burundi Main Summer Season" + vbCrLf)
         Print(f, "minLat, -4.6" + vbCrLf)
@@ -84,7 +84,7 @@ Partial Module WRSI
         FileClose(f)
 
         FileOpen(f, KenyaFn, OpenMode.Output)
-        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "Data"
+        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "data"
 
         Print(f, "Description, Kenya Main Summer Season" + vbCrLf)
         Print(f, "minLat, -5.2" + vbCrLf)
@@ -104,7 +104,7 @@ Partial Module WRSI
         FileClose(f)
 
         FileOpen(f, TanzaniaFn, OpenMode.Output)
-        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "Data"
+        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "data"
 
         Print(f, "Description, Tanzania Main Summer Season" + vbCrLf)
         Print(f, "minLat, -12.3" + vbCrLf)
@@ -124,7 +124,7 @@ Partial Module WRSI
         FileClose(f)
 
         FileOpen(f, RwandaFn, OpenMode.Output)
-        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "Data"
+        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "data"
 
         Print(f, "Description, Rwanda Main Summer Season" + vbCrLf)
         Print(f, "minLat, -3" + vbCrLf)
@@ -144,7 +144,7 @@ Partial Module WRSI
         FileClose(f)
 
         FileOpen(f, UgandaFn, OpenMode.Output)
-        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "Data"
+        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "data"
 
         Print(f, "Description, Uganda Main Summer Season" + vbCrLf)
         Print(f, "minLat, -1.8" + vbCrLf)
@@ -164,7 +164,7 @@ Partial Module WRSI
         FileClose(f)
 
         FileOpen(f, EACFn, OpenMode.Output)
-        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "Data"
+        rs.WRSIDataFolder = ProgramApplicationDataDirectory + "data"
 
         Print(f, "Description, EAC Main Summer Season" + vbCrLf)
         Print(f, "minLat, -12.6" + vbCrLf)

@@ -31,7 +31,7 @@ Partial Module WRSI
         ' Output mode creates the file or truncates an existing one, so any edits made to it are
         ' lost.
         FileOpen(FileNumber:=filenum, FileName:=fileWRSIRegionAfrica, Mode:=OpenMode.Output)
-        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         ' Print adds no line break of its own; the explicit vbNewLine keeps one "key, value" pair
         ' per line.
         Print(filenum, "Description, Africa Extent" & vbNewLine)
@@ -58,7 +58,7 @@ Partial Module WRSI
         FileClose(filenum)
 
         FileOpen(FileNumber:=filenum, FileName:=fileWRSIRegionDjibouti, Mode:=OpenMode.Output)
-        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(filenum, "Description, Djibouti Main Summer Season" & vbNewLine)
         Print(filenum, "minLat, 10.8" & vbNewLine)
         Print(filenum, "maxLat, 12.8" & vbNewLine)
@@ -81,7 +81,7 @@ Partial Module WRSI
         FileClose(filenum)
 
         FileOpen(FileNumber:=filenum, FileName:=fileWRSIRegionSomalia, Mode:=OpenMode.Output)
-        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(filenum, "Description, Somalia Main Summer Season" & vbNewLine)
         Print(filenum, "minLat, -2.4" & vbNewLine)
         Print(filenum, "maxLat, 12.7" & vbNewLine)
@@ -100,7 +100,7 @@ Partial Module WRSI
         FileClose(filenum)
 
         FileOpen(FileNumber:=filenum, FileName:=fileWRSIRegionEthiopia, Mode:=OpenMode.Output)
-        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(filenum, "Description, Ethiopia Main Summer Season" & vbNewLine)
         Print(filenum, "minLat, 2.8" & vbNewLine)
         Print(filenum, "maxLat, 15.5" & vbNewLine)
@@ -119,7 +119,7 @@ Partial Module WRSI
         FileClose(filenum)
 
         FileOpen(FileNumber:=filenum, FileName:=fileWRSIRegionEritrea, Mode:=OpenMode.Output)
-        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(filenum, "Description, Eritrea Main Summer Season" & vbNewLine)
         Print(filenum, "minLat, 12" & vbNewLine)
         Print(filenum, "maxLat, 18.3" & vbNewLine)
@@ -140,7 +140,7 @@ Partial Module WRSI
         FileClose(filenum)
 
         FileOpen(FileNumber:=filenum, FileName:=fileWRSIRegionGHA, Mode:=OpenMode.Output)
-        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        tempWRSIRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(filenum, "Description, GHA Main Summer Season" & vbNewLine)
         Print(filenum, "minLat, -2.7" & vbNewLine)
         Print(filenum, "maxLat, 19" & vbNewLine)

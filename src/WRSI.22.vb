@@ -27,7 +27,7 @@ Partial Module WRSI
 
         Dim regionFileNumber As Integer
         ' No separator is added here, so ProgramApplicationDataDirectory must end with a
-        ' backslash. The "Data" and "data\maps" paths below rely on the same rule. FileOpen fails
+        ' backslash. The "data" and "data\maps" paths below rely on the same rule. FileOpen fails
         ' if the regions folder does not exist.
         regionFolder = ProgramApplicationDataDirectory & "regions"
 
@@ -53,7 +53,7 @@ Partial Module WRSI
 
 
         FileOpen(regionFileNumber, regionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         ' Print adds no line end of its own, so every line carries vbCrLf.
         Print(regionFileNumber, "Description, Africa Extent" & vbCrLf)
         ' These bounds sit 0.025, half a 0.05 pixel, inside -40..40 and -20..55. Taken as pixel
@@ -72,8 +72,6 @@ Partial Module WRSI
         Print(regionFileNumber, "finalDekad, 18" & vbCrLf)
         ' WRSIDataFolder has no trailing backslash, so the static subfolder path starts with one.
         Print(regionFileNumber, "MaskName, " & thisRegion.WRSIDataFolder & "\static\Africa_chirps_mask.bil" & vbCrLf)
-        ' "data" here and "Data" in WRSIDataFolder name the same folder, since Windows file names
-        ' ignore case.
         Print(regionFileNumber, "defaultMapFile, " & ProgramApplicationDataDirectory & "data\maps\af_adm1.shp, 2, 0, 0, 0" & vbCrLf)
         Print(regionFileNumber, "WRSIDataDir, " & thisRegion.WRSIDataFolder & vbCrLf)
         FileClose(regionFileNumber)
@@ -81,7 +79,7 @@ Partial Module WRSI
         '================
         FileOpen(regionFileNumber, burundiRegionFileName, OpenMode.Output)
         ' Set again in each block, so no block's paths depend on an earlier block having run.
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Djibouti Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, 10.8" & vbCrLf)
         Print(regionFileNumber, "maxLat, 12.8" & vbCrLf)
@@ -103,7 +101,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, somaliaRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Somalia Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, -2.4" & vbCrLf)
         Print(regionFileNumber, "maxLat, 12.7" & vbCrLf)
@@ -121,7 +119,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, ethiopiaRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Ethiopia Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, 2.8" & vbCrLf)
         Print(regionFileNumber, "maxLat, 15.5" & vbCrLf)
@@ -139,7 +137,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, eritreaRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Eritrea Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, 12" & vbCrLf)
         Print(regionFileNumber, "maxLat, 18.3" & vbCrLf)
@@ -159,7 +157,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, djiboutiRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Burundi Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, -4.6" & vbCrLf)
         Print(regionFileNumber, "maxLat, -2.2" & vbCrLf)
@@ -181,7 +179,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, kenyaRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Kenya Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, -5.2" & vbCrLf)
         Print(regionFileNumber, "maxLat, 5.1" & vbCrLf)
@@ -199,7 +197,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, TanzaniaRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Tanzania Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, -12.3" & vbCrLf)
         Print(regionFileNumber, "maxLat, -0.4" & vbCrLf)
@@ -217,7 +215,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, rwandaRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Rwanda Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, -3" & vbCrLf)
         Print(regionFileNumber, "maxLat, -0.9" & vbCrLf)
@@ -237,7 +235,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, UgandaRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Uganda Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, -1.8" & vbCrLf)
         Print(regionFileNumber, "maxLat, 4.5" & vbCrLf)
@@ -255,7 +253,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, SouthSudanRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, South Sudan Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, 3.0" & vbCrLf)
         Print(regionFileNumber, "maxLat, 12.7" & vbCrLf)
@@ -272,7 +270,7 @@ Partial Module WRSI
 
         '================
         FileOpen(regionFileNumber, sudanRegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, Sudan Main Summer Season" & vbCrLf)
         Print(regionFileNumber, "minLat, 7.9" & vbCrLf)
         Print(regionFileNumber, "maxLat, 23.7" & vbCrLf)
@@ -288,7 +286,7 @@ Partial Module WRSI
         FileClose(regionFileNumber)
 
         FileOpen(regionFileNumber, igad_RegionFileName, OpenMode.Output)
-        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        thisRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(regionFileNumber, "Description, IGAD Main Summer Season" & vbCrLf)
         ' The IGAD box encloses every country box written above. Its south edge lies below
         ' Tanzania's -12.3, its north edge above Sudan's 23.7, its west edge below Sudan's 21.0

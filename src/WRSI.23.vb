@@ -41,7 +41,7 @@ Partial Module WRSI
         ' Only WRSIDataFolder is set and read on this variable; it serves to build the mask path
         ' and the WRSIDataDir value.
         Dim WRSIbj As RegionSet
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         ' Print adds no line break of its own, so every line carries an explicit vbCrLf. Each
         ' value follows the key after ", ", so a comma inside a description or path would add a
@@ -62,8 +62,7 @@ Partial Module WRSI
         ' dekads from 19 to 36 plus 18 from 1 to 18 gives 36.
         Print(User_File1, "initialDekad, 19" & vbCrLf)
         Print(User_File1, "finalDekad, 18" & vbCrLf)
-        ' The mask path is built from the data folder set just above. "Data" here and "data" in
-        ' the map path name the same folder only because Windows paths ignore case.
+        ' The mask path is built from the data folder set just above.
         Print(User_File1, "MaskName, " & WRSIbj.WRSIDataFolder & "\static\Africa_chirps_mask.bil" & vbCrLf)
         ' This line carries the shapefile path followed by four more comma-separated fields, "2,
         ' 0, 0, 0". The same four values are written for every region.
@@ -78,7 +77,7 @@ Partial Module WRSI
         FileOpen(User_File1, regionFileName2, OpenMode.Output)
         ' Every block sets the same data folder again. A region meant to use another folder needs
         ' its own value here, and the mask and WRSIDataDir lines follow it.
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, West Africa Main Summer Season" & vbCrLf)
         ' The West Africa extent spans 28.3 degrees of latitude (0.3 to 28.6) and 45.6 of
@@ -101,7 +100,7 @@ Partial Module WRSI
 
         '######################### Benin #########################
         FileOpen(User_File1, regionFileName3, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Benin Extent" & vbCrLf)
         ' Benin spans 6.8 degrees of latitude and 3.35 of longitude, which is 136 by 67 pixel
@@ -124,7 +123,7 @@ Partial Module WRSI
 
         '######################### Burkina Faso #########################
         FileOpen(User_File1, regionFileName4, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Burkina Faso Extent" & vbCrLf)
         Print(User_File1, "minLat, 9.1" & vbCrLf)
@@ -143,7 +142,7 @@ Partial Module WRSI
 
         '######################### Cameroon #########################
         FileOpen(User_File1, regionFileName5, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Cameroon Extent" & vbCrLf)
         Print(User_File1, "minLat, 1" & vbCrLf)
@@ -162,7 +161,7 @@ Partial Module WRSI
 
         '######################### Chad #########################
         FileOpen(User_File1, regionFileName6, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Chad Extent" & vbCrLf)
         Print(User_File1, "minLat, 6.6" & vbCrLf)
@@ -181,7 +180,7 @@ Partial Module WRSI
 
         '######################### Gambie #########################
         FileOpen(User_File1, regionFileName7, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Gambie Extent" & vbCrLf)
         ' These four bounds repeat those written for Cameroon above. A change to either block does
@@ -202,7 +201,7 @@ Partial Module WRSI
 
         '######################### Ghana #########################
         FileOpen(User_File1, regionFileName8, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Ghana Extent" & vbCrLf)
         Print(User_File1, "minLat, 4.4" & vbCrLf)
@@ -221,7 +220,7 @@ Partial Module WRSI
 
         '######################### Guine Conakry #########################
         FileOpen(User_File1, regionFileName9, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Guine Conakry Extent" & vbCrLf)
         Print(User_File1, "minLat, 6.9" & vbCrLf)
@@ -240,7 +239,7 @@ Partial Module WRSI
 
         '######################### Guinee Bissau #########################
         FileOpen(User_File1, regionFileName10, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Guinee Bissau Extent" & vbCrLf)
         ' Guinee Bissau spans 2.05 degrees of latitude and 3.45 of longitude, which is 41 by 69
@@ -261,7 +260,7 @@ Partial Module WRSI
 
         '######################### Liberia #########################
         FileOpen(User_File1, regionFileName11, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Liberia Extent" & vbCrLf)
         Print(User_File1, "minLat, 4.1" & vbCrLf)
@@ -280,7 +279,7 @@ Partial Module WRSI
 
         '######################### Mali #########################
         FileOpen(User_File1, regionFileName12, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Mali Extent" & vbCrLf)
         Print(User_File1, "minLat, 9.4" & vbCrLf)
@@ -299,7 +298,7 @@ Partial Module WRSI
 
         '######################### Mauritanie #########################
         FileOpen(User_File1, regionFileName13, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Mauritanie Extent" & vbCrLf)
         Print(User_File1, "minLat, 14.1" & vbCrLf)
@@ -318,7 +317,7 @@ Partial Module WRSI
 
         '######################### Niger #########################
         FileOpen(User_File1, regionFileName14, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Niger Extent" & vbCrLf)
         Print(User_File1, "minLat, 11.1" & vbCrLf)
@@ -337,7 +336,7 @@ Partial Module WRSI
 
         '######################### Nigeria #########################
         FileOpen(User_File1, regionFileName15, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Nigeria Extent" & vbCrLf)
         Print(User_File1, "minLat, 4" & vbCrLf)
@@ -356,7 +355,7 @@ Partial Module WRSI
 
         '######################### Senegal #########################
         FileOpen(User_File1, regionFileName16, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Senegal Extent" & vbCrLf)
         Print(User_File1, "minLat, 12.05" & vbCrLf)
@@ -375,7 +374,7 @@ Partial Module WRSI
 
         '######################### Sierra Leonne #########################
         FileOpen(User_File1, regionFileName17, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Sierra Leonne Extent" & vbCrLf)
         ' Sierra Leonne spans 3.4 degrees in each direction, which is 68 by 68 pixel steps at 0.05
@@ -396,7 +395,7 @@ Partial Module WRSI
 
         '######################### Togo #########################
         FileOpen(User_File1, regionFileName18, OpenMode.Output)
-        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Togo Extent" & vbCrLf)
         ' Togo spans 5.55 degrees of latitude and 2.15 of longitude, which is 111 by 43 pixel

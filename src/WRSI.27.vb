@@ -205,7 +205,7 @@ Partial Module WRSI
         Dim inputRegionSet As RegionSet
         inputRegionSet = ReadARegion(UserModelSettings.UserRegionSet.RegionName)
 
-        ossw.WriteLine("  DATAFOLDER " & Chr(34) & ProgramApplicationDataDirectory & "\Data\CHIRPS\Monthly\" & Chr(34))
+        ossw.WriteLine("  DATAFOLDER " & Chr(34) & ProgramApplicationDataDirectory & "\data\CHIRPS\Monthly\" & Chr(34))
         ossw.WriteLine("  DATAPREFIX v2p0chirps")
         ossw.WriteLine("  DATADATEFORMAT YYYYMM")
         ossw.WriteLine("  DATASUFFIX .bil")
@@ -215,7 +215,7 @@ Partial Module WRSI
 
         ' The averages use the same folder and prefix as the monthly data but a month-only MM date
         ' format, giving one file per calendar month.
-        ossw.WriteLine("  AVGDATAFOLDER " & Chr(34) & ProgramApplicationDataDirectory & "\Data\CHIRPS\Monthly\" & Chr(34))
+        ossw.WriteLine("  AVGDATAFOLDER " & Chr(34) & ProgramApplicationDataDirectory & "\data\CHIRPS\Monthly\" & Chr(34))
         ossw.WriteLine("  AVGDATAPREFIX v2p0chirps")
         ossw.WriteLine("  AVGDATADATEFORMAT MM")
         ossw.WriteLine("  AVGDATASUFFIX .bil")

@@ -85,7 +85,7 @@ Partial Module WRSI
         ElseIf impt.IsSOS Then
             impt.ImportToFolder = rset.WRSIDataFolder & "\SOS\"
         ElseIf impt.IsWRSIstatic Then
-            impt.ImportToFolder = rset.WRSIDataFolder & "\Static\"
+            impt.ImportToFolder = rset.WRSIDataFolder & "\static\"
         ElseIf impt.IsNDVI Then
             impt.ImportToFolder = rset.WRSIDataFolder & "\NDVI\"
         End If

@@ -372,7 +372,7 @@ Partial Module WRSI
             MapIO.writeArrayToBilFile(outanomfilename, wrsianoms, wrsicurrentyear_bilheader)
             Dim mapwindow As New frmSpatialDataViewer
             Dim aregionset As RegionSet = ReadARegion(UserModelSettings.AnalysisRegion)
-            Dim ColourmapFilename As String = ProgramApplicationDataDirectory & "colors\wrsi_ano.clr"
+            Dim ColourmapFilename As String = ProgramApplicationDataDirectory & "colors\WRSI_ANO.CLR"
             mapwindow.MapTitle = "WRSI anomaly for season beginning " & currentyear & " as percentage of previous year"
             DisplayFreeMapGraphic(mapwindow, outanomfilename, ColourmapFilename, aregionset, True, False, "", True, "", -9, 0.0F, 0.0F, 0.0F, 0.0F, -9, -9, -9, False, True)
             Return "WRSI percent anomaly for previous year successfully calculated"

@@ -48,7 +48,7 @@ Partial Module WRSI
     ''' </summary>
     ''' <remarks></remarks>
     Public ProgramSettingsFilesDirectory As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\GeoCLIM\ProgramSettings\"
-    Public WRSITempDir As String = ProgramApplicationDataDirectory & "temp"
+    Public WRSITempDir As String = ProgramApplicationDataDirectory & "Temp"
     Public GeoCLIM_LogFile As String = ProgramSettingsFilesDirectory & "GeoCLIM_LogFile.log"
     ''' <summary>
     ''' This is evaluated once, at the module's first access, and not each time a log entry is

@@ -317,7 +317,7 @@ Partial Module WRSI
         ' The Africa file takes its folder from a local RegionSet and does not touch
         ' UserModelSettings. The six files after it set
         ' UserModelSettings.UserRegionSet.WRSIDataFolder.
-        AfricaRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        AfricaRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         ' Print adds no line terminator, so every line carries its own vbNewLine.
         Print(fnum, "Description, Africa Extent" & vbNewLine)
@@ -337,8 +337,7 @@ Partial Module WRSI
         ' WRSIDataFolder has no trailing separator, hence the leading backslash in "\static\",
         ' unlike the paths built on ProgramApplicationDataDirectory.
         Print(fnum, "MaskName, " & AfricaRegionSet.WRSIDataFolder & "\static\Africa_chirps_mask.bil" & vbNewLine)
-        ' "data" and "Data" name the same folder on a case-insensitive Windows file system. The
-        ' map path and the four numbers after it share one comma-separated line, so a comma in
+        ' The map path and the four numbers after it share one comma-separated line, so a comma in
         ' ProgramApplicationDataDirectory would add fields.
         Print(fnum, "defaultMapFile, " & ProgramApplicationDataDirectory & "data\maps\af_adm1.shp, 2, 0, 0, 0" & vbNewLine)
         Print(fnum, "WRSIDataDir, " & AfricaRegionSet.WRSIDataFolder & vbNewLine)
@@ -347,7 +346,7 @@ Partial Module WRSI
         ' The same fnum is reused; the previous file was closed just above.
         FileOpen(fnum, FileName2, OpenMode.Output)
         ' This assignment changes the shared user settings, not just this file's content.
-        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(fnum, "Description, East Africa May - November Season" & vbNewLine)
         Print(fnum, "minLat, -11.7" & vbNewLine)
@@ -364,7 +363,7 @@ Partial Module WRSI
         FileClose(fnum)
 
         FileOpen(fnum, Filename3, OpenMode.Output)
-        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(fnum, "Description, East Africa March - September Season" & vbNewLine)
         Print(fnum, "minLat, -11.7" & vbNewLine)
@@ -381,7 +380,7 @@ Partial Module WRSI
         FileClose(fnum)
 
         FileOpen(fnum, Filename4, OpenMode.Output)
-        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(fnum, "Description, East Africa October - February Season" & vbNewLine)
         Print(fnum, "minLat, -11.7" & vbNewLine)
@@ -400,7 +399,7 @@ Partial Module WRSI
         FileClose(fnum)
 
         FileOpen(fnum, Filename5, OpenMode.Output)
-        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(fnum, "Description, Southern Africa main summer maize season" & vbNewLine)
         Print(fnum, "minLat, -37.9" & vbNewLine)
@@ -418,7 +417,7 @@ Partial Module WRSI
         FileClose(fnum)
 
         FileOpen(fnum, Filename6, OpenMode.Output)
-        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(fnum, "Description, West Africa March - November Season" & vbNewLine)
         Print(fnum, "minLat, 5.3" & vbNewLine)
@@ -437,7 +436,7 @@ Partial Module WRSI
         ' This file is written last although it is held in Filename1. Each file is independent and
         ' the folder value is the same every time, so the order of the blocks has no effect.
         FileOpen(fnum, Filename1, OpenMode.Output)
-        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        UserModelSettings.UserRegionSet.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(fnum, "Description, Central America April - September Season" & vbNewLine)
         Print(fnum, "minLat, 7.3" & vbNewLine)

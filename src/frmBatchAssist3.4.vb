@@ -472,15 +472,15 @@ Partial Public Class frmBatchAssist3
                         strWholeBatchProcess += "  OUTPUTFOLDER " & ControlChars.Quote & UserModelSettings.UserRegionSet.WRSIDataFolder & "\Daily\PPT\" & ControlChars.Quote & vbCrLf
                         strWholeBatchProcess += "  OUTPUTDATEFORMAT YYYYMMDD" & vbCrLf
                     ElseIf BatchAssistStep2b.cmbTimeInterval.SelectedIndex = 3 Then   'monthly
-                        ' The data directory is cut by 16 characters before "Output\" is appended,
+                        ' The data directory is cut by 16 characters before "output\" is appended,
                         ' so it must be at least 16 characters long or Substring throws.
-                        strWholeBatchProcess += "  OUTPUTFOLDER " & ControlChars.Quote & ProgramApplicationDataDirectory.Substring(0, ProgramApplicationDataDirectory.Length - 16) & "Output\" & ControlChars.Quote & vbCrLf
+                        strWholeBatchProcess += "  OUTPUTFOLDER " & ControlChars.Quote & ProgramApplicationDataDirectory.Substring(0, ProgramApplicationDataDirectory.Length - 16) & "output\" & ControlChars.Quote & vbCrLf
                         strWholeBatchProcess += "  OUTPUTDATEFORMAT YYYYEK" & vbCrLf
                     ElseIf BatchAssistStep2b.cmbTimeInterval.SelectedIndex = 2 Then 'dekadal
                         strWholeBatchProcess += "  OUTPUTFOLDER " & ControlChars.Quote & UserModelSettings.UserRegionSet.WRSIDataFolder & "\PPT\" & ControlChars.Quote & vbCrLf
                         strWholeBatchProcess += "  OUTPUTDATEFORMAT YYYYEK" & vbCrLf
                     ElseIf BatchAssistStep2b.cmbTimeInterval.SelectedIndex = 1 Then 'Pentadal
-                        strWholeBatchProcess += "  OUTPUTFOLDER " & ControlChars.Quote & UserModelSettings.UserRegionSet.WRSIDataFolder & "\pentadal\PPT\" & ControlChars.Quote & vbCrLf
+                        strWholeBatchProcess += "  OUTPUTFOLDER " & ControlChars.Quote & UserModelSettings.UserRegionSet.WRSIDataFolder & "\Pentadal\PPT\" & ControlChars.Quote & vbCrLf
                         strWholeBatchProcess += "  OUTPUTDATEFORMAT YYYYPT" & vbCrLf
                     End If
 

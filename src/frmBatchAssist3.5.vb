@@ -81,9 +81,9 @@ Partial Public Class frmBatchAssist3
 
 	Private Sub cmdBrowseOutputFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBrowseOutputFolder.Click
 		FolderBrowserDialog1.ShowNewFolderButton = True
-		' Starts in the "Output\" folder under the same 16-character-trimmed base that the station
+		' Starts in the "output\" folder under the same 16-character-trimmed base that the station
 		' file dialog uses.
-		FolderBrowserDialog1.SelectedPath = WRSI.ProgramApplicationDataDirectory.Substring(0, WRSI.ProgramApplicationDataDirectory.Length - 16) & "Output\"
+		FolderBrowserDialog1.SelectedPath = WRSI.ProgramApplicationDataDirectory.Substring(0, WRSI.ProgramApplicationDataDirectory.Length - 16) & "output\"
 		If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
 			txtOutputFolder.Text = FolderBrowserDialog1.SelectedPath
 			' The stats file path follows whatever output folder is picked, so choosing a folder

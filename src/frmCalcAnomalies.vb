@@ -1223,7 +1223,7 @@ Public Class frmCalcAnomalies
                             colorPal = ProgramApplicationDataDirectory & "colors\pct_correlcoeff.CLR"
                             PaletteDescription = "Pct Anomaly"
                         ElseIf ispctavg Then
-                            colorPal = ProgramApplicationDataDirectory & "colors\PCTAVG_green.CLR"
+                            colorPal = ProgramApplicationDataDirectory & "colors\pctavg_green.clr"
                             PaletteDescription = "Pct of Avg"
                         End If
 

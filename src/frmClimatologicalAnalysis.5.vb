@@ -52,7 +52,7 @@ Partial Public Class frmClimatologicalAnalysis
             End If
 
             ' A dekad interval reads from PPT or PET, and a pentad interval reads from
-            ' pentadal\PPT or pentadal\PET. Any other interval text leaves the region's root data
+            ' Pentadal\PPT or Pentadal\PET. Any other interval text leaves the region's root data
             ' folder.
             Dim dataFolder As String = currentUserRegionSet.WRSIDataFolder
 
@@ -66,9 +66,9 @@ Partial Public Class frmClimatologicalAnalysis
             ElseIf cmbTimeIntervalText.ToLower() = "pentad" Then
                 'Rainfall
                 If cmbAnalysisParameterText = "Rainfall" Then
-                    dataFolder = dataFolder & "\pentadal\PPT\"
+                    dataFolder = dataFolder & "\Pentadal\PPT\"
                 ElseIf cmbAnalysisParameterText = "Evapotranspiration" Then
-                    dataFolder = dataFolder & "\pentadal\PET\"
+                    dataFolder = dataFolder & "\Pentadal\PET\"
                 End If
             End If
 

@@ -71,9 +71,9 @@ Partial Public Class frmClimatologicalAnalysis
                 End If
             ElseIf Me.cmbTimeIntervalText.ToLower = "pentad" Then
                 If Me.cmbAnalysisParameterText = "Rainfall" Then
-                    DataFolder = DataFolder & "\pentadal\PPT\"
+                    DataFolder = DataFolder & "\Pentadal\PPT\"
                 ElseIf Me.cmbAnalysisParameterText = "Evapotranspiration" Then
-                    DataFolder = DataFolder & "\pentadal\PET\"
+                    DataFolder = DataFolder & "\Pentadal\PET\"
                 End If
             End If
 

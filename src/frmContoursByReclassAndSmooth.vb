@@ -29,7 +29,7 @@ Public Class frmContoursByReclassAndSmooth
         SaveFileDialog1.FileName = ""
         ' No separator is added here, so ProgramApplicationDataDirectory must already end with
         ' one.
-        SaveFileDialog1.InitialDirectory = ProgramApplicationDataDirectory & "Data\Climate"
+        SaveFileDialog1.InitialDirectory = ProgramApplicationDataDirectory & "data\Climate"
         SaveFileDialog1.FileName = ""
 
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then

@@ -7,9 +7,9 @@ Public Class frmEditRegion
         ' Read the region as it is on disk before anything is saved. Its map list is needed later
         ' to remove the old maps from the display after the file has been overwritten.
         Dim creg As RegionSet = ReadARegion(txtRegionName.Text)
-        ' A region's file name is its name plus ".Region", so two regions with the same name share
+        ' A region's file name is its name plus ".region", so two regions with the same name share
         ' one file.
-        Dim regFiles As String = WRSI.ProgramApplicationDataDirectory & "Regions\" & txtRegionName.Text & ".Region"
+        Dim regFiles As String = WRSI.ProgramApplicationDataDirectory & "regions\" & txtRegionName.Text & ".region"
         ' Only a new region asks before replacing a file. An edit overwrites its own file without
         ' asking.
         If regionchange = "new" Then
@@ -198,7 +198,7 @@ Public Class frmEditRegion
             SaveFileDialog1.CheckFileExists = False
             SaveFileDialog1.Title = "Save Region File as..."
             SaveFileDialog1.Filter = "Region files (*.region)|*.region|All files (*.*)|*.*"
-            SaveFileDialog1.InitialDirectory = WRSI.ProgramApplicationDataDirectory & "Regions\"
+            SaveFileDialog1.InitialDirectory = WRSI.ProgramApplicationDataDirectory & "regions\"
             SaveFileDialog1.OverwritePrompt = True
             SaveFileDialog1.FileName = ""
             SaveFileDialog1.AddExtension = True

@@ -117,7 +117,7 @@ Public Class frmExtractADDSdailyData
                         UnCompressionInfo(i).CompressedFileDirectory = Path.GetDirectoryName(FilesToImport(i - 1)) & "\"
                         ' Each data type has its own target folder, with names built from a "pet"
                         ' or "ppt" prefix and a YYYYMMDD date.
-                        UnCompressionInfo(i).FinalDataDirectory = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\daily\PET\"
+                        UnCompressionInfo(i).FinalDataDirectory = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\Daily\PET\"
                         ' Same shared extraction folder as the rainfall branch below.
                         UnCompressionInfo(i).UncompressedDatadirectory = WRSI.WRSITempDir & "xw7301_19_" & "\"
                         ' The extension match is case-sensitive; ".ZIP", or any file picked under
@@ -137,7 +137,7 @@ Public Class frmExtractADDSdailyData
                     ElseIf chkPPT.Checked = True Then
                         UnCompressionInfo(i).CompressedFileName = Path.GetFileName(FilesToImport(i - 1))
                         UnCompressionInfo(i).CompressedFileDirectory = Path.GetDirectoryName(FilesToImport(i - 1)) & "\"
-                        UnCompressionInfo(i).FinalDataDirectory = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\daily\PPT\"
+                        UnCompressionInfo(i).FinalDataDirectory = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\Daily\PPT\"
                         ' Every entry gets the same extraction folder, so each pass empties and
                         ' recreates it; the console always starts with one empty folder.
                         UnCompressionInfo(i).UncompressedDatadirectory = WRSI.WRSITempDir & "xw7301_19_" & "\"

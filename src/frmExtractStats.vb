@@ -48,7 +48,7 @@ Public Class frmExtractStats
         OpenFileDialog1.CheckFileExists = True
         OpenFileDialog1.Title = "Please Select a Vector Map File (Shapefile or BNA)"
         OpenFileDialog1.Filter = "Shapefiles (*.shp)|*.shp|BNA map files (*.bna)|*.bna|All files (*.*)|*.*"
-        OpenFileDialog1.InitialDirectory = ProgramApplicationDataDirectory & "Data\Maps\"
+        OpenFileDialog1.InitialDirectory = ProgramApplicationDataDirectory & "data\maps\"
         OpenFileDialog1.Multiselect = False
         OpenFileDialog1.FileName = ""
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then

@@ -156,6 +156,6 @@ Public Class frmImportArchives
     End Sub
 
     Private Sub frmImportArchives_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        txtOutputFolder.Text = ProgramApplicationDataDirectory & "Data\Climate\"
+        txtOutputFolder.Text = ProgramApplicationDataDirectory & "data\Climate\"
     End Sub
 End Class

@@ -109,7 +109,7 @@ Public Class frmPercentOfOther
             Next
 
             SpatialViewer.MapTitle = ""
-            Dim ClrFile As String = ProgramApplicationDataDirectory & "colors\PCTAVG_green.CLR"
+            Dim ClrFile As String = ProgramApplicationDataDirectory & "colors\pctavg_green.clr"
 
             DisplayFreeMapGraphic(SpatialViewer, OutputFile, ClrFile, True, False, _
                               "", False, "Percentage", -9, 0.0, 0.0, 0.0, 0.0, -9, -9, -9, False, True, False)

@@ -371,7 +371,7 @@ Public Class frmViewDrySpells
             End If
             ' Rainfall grids are read from the ppt subfolder of the region's WRSI data folder. A
             ' backslash is added only when the folder lacks one.
-            strDataPath = strDataPath & "ppt" & "\"
+            strDataPath = strDataPath & "PPT" & "\"
         End If
 
         Dim dekf_temp As Integer

@@ -61,7 +61,7 @@ Partial Module WRSI
         Dim CurRegion As RegionSet
         ' Windows paths ignore case, so "Data" here and "data\maps" in the map lines name the same
         ' folder.
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         ' Print adds no line ending of its own, so each vbNewLine ends one "key, value" line.
         ' Leaving it out joins two keys on one line.
         Print(CurRegFile, "Description, Africa Extent" & vbNewLine)
@@ -95,7 +95,7 @@ Partial Module WRSI
         FileOpen(CurRegFile, AngolaFile, OpenMode.Output)
         ' The data folder is set again for each region even though the value never changes. A
         ' block moved or copied therefore still carries its own setting.
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Angola Main Summer Season" & vbNewLine)
         ' minLat is always the more negative value, south of maxLat, even where the list above
         ' names the northern bound first. New regions must keep min below max for both latitude
@@ -119,7 +119,7 @@ Partial Module WRSI
 
         'Botswana
         FileOpen(CurRegFile, BotswanaFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Botswana Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -27.4" & vbNewLine)
         Print(CurRegFile, "maxLat, -17.3" & vbNewLine)
@@ -136,7 +136,7 @@ Partial Module WRSI
 
         'DRCngo
         FileOpen(CurRegFile, DRCngoFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         ' The description may differ from the file name: this one reads "D.R. Congo" while the
         ' file is "D R Congo.region".
         Print(CurRegFile, "Description, D.R. Congo Main Summer Season" & vbNewLine)
@@ -156,7 +156,7 @@ Partial Module WRSI
 
         'Lesotho
         FileOpen(CurRegFile, LesothoFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Lesotho Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -30.8" & vbNewLine)
         Print(CurRegFile, "maxLat, -28.5" & vbNewLine)
@@ -176,7 +176,7 @@ Partial Module WRSI
 
         'Madagascar
         FileOpen(CurRegFile, MadagascarFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Madagascar Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -26.3" & vbNewLine)
         Print(CurRegFile, "maxLat, -11.3" & vbNewLine)
@@ -194,7 +194,7 @@ Partial Module WRSI
 
         'Malawi
         FileOpen(CurRegFile, MalawiFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Malawi Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -17.5" & vbNewLine)
         Print(CurRegFile, "maxLat, -9.0" & vbNewLine)
@@ -215,7 +215,7 @@ Partial Module WRSI
 
         'Mozambique
         FileOpen(CurRegFile, MozambiqueFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Mozambique Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -27.7" & vbNewLine)
         Print(CurRegFile, "maxLat, -9.7" & vbNewLine)
@@ -233,7 +233,7 @@ Partial Module WRSI
 
         'Namibia
         FileOpen(CurRegFile, NamibiaFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Namibia Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -29.6" & vbNewLine)
         Print(CurRegFile, "maxLat, -16.4" & vbNewLine)
@@ -251,7 +251,7 @@ Partial Module WRSI
 
         'Swaziland
         FileOpen(CurRegFile, SwazilandFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Swaziland Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -27.4" & vbNewLine)
         Print(CurRegFile, "maxLat, -25.6" & vbNewLine)
@@ -271,7 +271,7 @@ Partial Module WRSI
 
         'Tanzania
         FileOpen(CurRegFile, TanzaniaFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Tanzania Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -12.3" & vbNewLine)
         Print(CurRegFile, "maxLat, -0.5" & vbNewLine)
@@ -288,7 +288,7 @@ Partial Module WRSI
 
         'South Africa
         FileOpen(CurRegFile, SAfricaFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, South Africa Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -35.5" & vbNewLine)
         Print(CurRegFile, "maxLat, -21.5" & vbNewLine)
@@ -306,7 +306,7 @@ Partial Module WRSI
 
         'Zambia
         FileOpen(CurRegFile, ZambiaFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Zambia Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -18.6" & vbNewLine)
         Print(CurRegFile, "maxLat, -7.7" & vbNewLine)
@@ -324,7 +324,7 @@ Partial Module WRSI
 
         'Zimbabwe
         FileOpen(CurRegFile, ZimbabweFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, Zimbabwe Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -22.8" & vbNewLine)
         Print(CurRegFile, "maxLat, -15.3" & vbNewLine)
@@ -342,7 +342,7 @@ Partial Module WRSI
 
         'SADC
         FileOpen(CurRegFile, SADCFile, OpenMode.Output)
-        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "Data"
+        CurRegion.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
         Print(CurRegFile, "Description, SADC Main Summer Season" & vbNewLine)
         Print(CurRegFile, "minLat, -36.9" & vbNewLine)
         Print(CurRegFile, "maxLat, 7.4" & vbNewLine)
