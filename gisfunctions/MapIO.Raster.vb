@@ -27,7 +27,7 @@ Partial Public Class MapIO
     Public Shared Function ReadBilOrFloat_Headerfile(ByVal GridFile As String) As BilHeader
         Dim hdr As BilHeader
         Dim HeaderFile As String = Path.ChangeExtension(GridFile, ".hdr")
-        If Not File.Exists(HeaderFile) Then Return hdr
+        If Not (File.Exists(HeaderFile) OrElse File.Exists(Path.GetFullPath(HeaderFile))) Then Return hdr
         Dim keys As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         For Each line As String In File.ReadAllLines(HeaderFile)
             Dim parts() As String = line.Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
@@ -84,7 +84,7 @@ Partial Public Class MapIO
         Header = ReadBilOrFloat_Headerfile(GridFile)
         Dim n As Integer = Header.ncols * Header.nrows
         Dim typeIndex As Integer = Array.IndexOf(CellBits, Header.nbits)
-        If n = 0 OrElse Not File.Exists(GridFile) OrElse (typeIndex < 0 And Not OneBitPerPixel) Then Return Nothing
+        If n = 0 OrElse Not (File.Exists(GridFile) OrElse File.Exists(Path.GetFullPath(GridFile))) OrElse (typeIndex < 0 And Not OneBitPerPixel) Then Return Nothing
         Dim raw() As Byte = File.ReadAllBytes(GridFile)
         If OneBitPerPixel Then
             Dim rowBytes As Integer = (Header.ncols + 7) \ 8

@@ -485,7 +485,7 @@ Module DateFunctions
                 For d As Integer = 0 To dayFiles.GetUpperBound(0)
                     dayFiles(d) = IO.Path.Combine(inFolder, MakeDateFileName(inDateFormat, JdaytoDMY(startDay + d, IsLeapYear(year), year), inPrefix, inSuffix))
                 Next
-                If dayFiles.All(AddressOf IO.File.Exists) Then
+                If dayFiles.All(Function(f) IO.File.Exists(f) OrElse IO.File.Exists(IO.Path.GetFullPath(f))) Then
                     Dim octadSum() As Single = Nothing
                     gisfunctions.ImageAlgebraFunctions.ImageListFunctionsNew(dayFiles, "sum", octadSum, IO.Path.Combine(outFolder, DateFileName(outDateFormat, year, 0, 0, startDay, outPrefix, outSuffix)),
                                                                             gisfunctions.MapIO.ReadBilOrFloat_Headerfile(dayFiles(0)), missingFrom, missingTo, missingFrom, 50, True, False)

@@ -510,7 +510,7 @@ Public Class GeoLocatePhoto
     ''' file that is not an image throws from FromFile.
     ''' </summary>
     Public Shared Function GetDateTimeOriginal(filename) As DateTime
-        _Image = System.Drawing.Bitmap.FromFile(filename)
+        _Image = System.Drawing.Bitmap.FromFile(filename.Replace("\", Path.DirectorySeparatorChar))
         Dim newdate As DateTime
         Try
             newdate = DateTime.ParseExact(Get_PropertyString(TagNames.ExifDTOrig, ""), "yyyy\:MM\:dd HH\:mm\:ss", Nothing)

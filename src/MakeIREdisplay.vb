@@ -218,7 +218,7 @@ Module MakeIREdisplay
         screenshot = New Bitmap(sdvDroughtResponse.PictureBox1.Width, sdvDroughtResponse.PictureBox1.Height)
         grphDDM = Graphics.FromImage(screenshot)
         PaintPicBoxByteGeneric0(grphDDM, sdvDroughtResponse)
-        screenshot.Save(screenshotfilename, Imaging.ImageFormat.Png)
+        screenshot.Save(screenshotfilename.Replace("\", IO.Path.DirectorySeparatorChar), Imaging.ImageFormat.Png)
 
         If displaygraphic = True Then
             ' Show returns at once and leaves the form open. Otherwise the form is disposed here,
@@ -434,7 +434,7 @@ Module MakeIREdisplay
         screenshot = New Bitmap(sdvDroughtResponse.PictureBox1.Width, sdvDroughtResponse.PictureBox1.Height)
         grphDDM = Graphics.FromImage(screenshot)
         PaintPicBoxByteGeneric0(grphDDM, sdvDroughtResponse)
-        screenshot.Save(screenshotfilename, Imaging.ImageFormat.Png)
+        screenshot.Save(screenshotfilename.Replace("\", IO.Path.DirectorySeparatorChar), Imaging.ImageFormat.Png)
 
         If displaygraphic = True Then
             ' ShowDialog blocks the caller until the viewer is closed, unlike Show in the other

@@ -179,7 +179,7 @@ Class SPIcalculator
 
     Private Sub PercentileToSPIvalue(ByVal spigridfile As String)
 
-        Dim zsfilename As String = ProgramApplicationDataDirectory & "Data\Static\PercentileToZScoreTable.csv"
+        Dim zsfilename As String = ProgramApplicationDataDirectory & "data\static\PercentileToZScoreTable.csv"
         Dim zsreader As New StreamReader(zsfilename)
         Dim pctReader As String
         ' Skips the header row.

@@ -48,14 +48,14 @@ Public Class frmGraphDisplay
         Dim gx_canvas As Graphics = Graphics.FromImage(p_canvas)
         GraphicFuncsFree.paint_graph(gx_canvas, Me)
         ' An existing file at outimg is replaced.
-        p_canvas.Save(outimg, Imaging.ImageFormat.Png)
+        p_canvas.Save(outimg.Replace("\", IO.Path.DirectorySeparatorChar), Imaging.ImageFormat.Png)
     End Sub
     Public Sub SaveCurrentLineGraph(ByVal outimg As String)
         'Saves graph in outimg in png format
         Dim p_canvas As New Bitmap(Me.PictureBox1.Width, Me.PictureBox1.Height)
         Dim gx_canvas As Graphics = Graphics.FromImage(p_canvas)
         GraphicFuncsFree.paint_line_graph(gx_canvas, Me)
-        p_canvas.Save(outimg, Imaging.ImageFormat.Png)
+        p_canvas.Save(outimg.Replace("\", IO.Path.DirectorySeparatorChar), Imaging.ImageFormat.Png)
     End Sub
 
     ''' <summary>
