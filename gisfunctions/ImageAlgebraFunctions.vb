@@ -232,7 +232,7 @@ Public Class ImageAlgebraFunctions
     ''' <summary>
     ''' Reclassifies a grid: a cell from Classes(1, c) up to but not including Classes(2, c) gets
     ''' Classes(3, c), the first class that fits winning (classes c from 1); other cells keep their
-    ''' value. The result is written as 32-bit floats.
+    ''' value. The result holds class numbers, so it is written rounded as an integer grid.
     ''' </summary>
     Public Shared Sub ImageReclass(ByVal InputFile As String, ByVal Classes(,) As Double, ByVal OutputFile As String)
         Dim cells() As Single = Nothing
@@ -245,7 +245,7 @@ Public Class ImageAlgebraFunctions
                 End If
             Next
         Next
-        MapIO.writeArrayToBilFile(OutputFile, cells, MapIO.ReadBil_HeaderFile(InputFile))
+        MapIO.WriteArrayToOptimumIntBilFile(OutputFile, cells, MapIO.ReadBil_HeaderFile(InputFile))
     End Sub
 
     ''' <summary>A / B cell by cell; MissingValue where either is MissingValue or B is 0.</summary>

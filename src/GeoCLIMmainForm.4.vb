@@ -429,6 +429,14 @@ Partial Public Class GeoCLIMmainForm
         Dim outpathname As String
         Dim thispathname As String
         Dim j As Integer
+        ' j is the row of the image the user picks from the colour settings.
+        Dim names(colorTableFiles.GetUpperBound(0)) As String
+        For j = 1 To names.GetUpperBound(0)
+            names(j) = colorTableFiles(j, 1)
+        Next
+        ShowSelectListBox("Select the image whose colour file to define", names)
+        If frmInput2.DialogResult <> Windows.Forms.DialogResult.OK Then Exit Sub
+        j = Array.IndexOf(names, InputTexT)
         thispathname = colorTableFiles(j, 2)
         OpenFileDialog1.CheckFileExists = True
         OpenFileDialog1.Filter = "Colour Table files (*.clr)|*.clr|All files (*.*)|*.*"
@@ -444,7 +452,7 @@ Partial Public Class GeoCLIMmainForm
 
     ''' <summary>
     ''' Rewrites GeoCLIM_ClrSettings.txt from scratch, since OpenMode.Output truncates it. It writes
-    ''' one "name, path" line per entry 1 to 13, so colorTableFiles must hold at least 13 rows.
+    ''' one "name, path" line per entry of colorTableFiles from 1.
     ''' </summary>
     Sub saveColorSettings()
 
@@ -469,7 +477,7 @@ Partial Public Class GeoCLIMmainForm
 
         'save each colour table entry as a line in the file.
 
-        For ff As Integer = 1 To 13
+        For ff As Integer = 1 To colorTableFiles.GetUpperBound(0)
             ' Print adds no line end, so vbCrLf is appended here.
             Print(filehandle, colorTableFiles(ff, 1) & ", " & colorTableFiles(ff, 2) & vbCrLf)
         Next

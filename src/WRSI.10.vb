@@ -551,7 +551,7 @@ Partial Module WRSI
                 .AvgDataMissingTo = -9999
                 .AvgDataPrefix = pptpref
                 .AvgDataSuffix = pptsuff
-                .DataType = "PPT"
+                .DataType = ClimateDataType.ppt
                 .DataDateFormat = pptdate
                 .DataFolder = pptdatadir
                 .DataMissingTo = -9999
@@ -566,7 +566,7 @@ Partial Module WRSI
                 .AvgDataMissingTo = -9999
                 .AvgDataPrefix = petpref
                 .AvgDataSuffix = petsuff
-                .DataType = "PET"
+                .DataType = ClimateDataType.pet
                 .DataDateFormat = petdate
                 .DataFolder = petdatadir
                 .DataMissingTo = -9999
@@ -614,7 +614,8 @@ Partial Module WRSI
             '---------------------------------------------------------------------------------------------
             For j = 0 To 35  ' Cycle through each record for each pixel
                 ' The series is rotated to start at the driest dekad so the wet season is not
-                ' split by the year end. With a driest dekad of 30, j = 10 reads dekad 4.
+                ' split by the year end. With the driest dekad at cube index 30, j = 10 reads
+                ' index 4 (dekad 5).
                 pppt = bx_irecords0 + j
                 If pppt > 35 Then pppt = pppt - 36 ' wraps around the year
 
@@ -723,15 +724,16 @@ Partial Module WRSI
                         climlgp_grid(k) = 255
                     Else
                         ' LGP is taken in rotated indices before SOS and EOS are shifted back to
-                        ' calendar dekads. An index of 10 with driest dekad 30 gives 40, then 4.
-                        ' An index of 6 gives 36, which is kept.
+                        ' calendar dekads. Rotated index r is cube index ibx2 + r, which is dekad
+                        ' ibx2 + r + 1. An index of 10 with the driest dekad at cube index 30
+                        ' gives 41, then 5. An index of 5 gives 36, which is kept.
                         climlgp_grid(k) = climeos_grid(k) - climsos_grid(k)
                         'shift back by the offset of the driest dekad
-                        climsos_grid(k) = climsos_grid(k) + ibx2(k)
+                        climsos_grid(k) = climsos_grid(k) + ibx2(k) + 1
                         If climsos_grid(k) > 36 Then
                             climsos_grid(k) = climsos_grid(k) - 36
                         End If
-                        climeos_grid(k) = climeos_grid(k) + ibx2(k)
+                        climeos_grid(k) = climeos_grid(k) + ibx2(k) + 1
                         If climeos_grid(k) > 36 Then
                             climeos_grid(k) = climeos_grid(k) - 36
                         End If
@@ -750,7 +752,8 @@ Partial Module WRSI
         mapGraphicEOS = New frmSpatialDataViewer
         mapGraphicLGP = New frmSpatialDataViewer
         mapGraphicHUMIDNONHUMID = New frmSpatialDataViewer
-        default_sosClrString = aregionset.defaultSOSclr
+        ' A region file without a defaultSOSclr line gets the dates table that fits the SOS grid.
+        default_sosClrString = If(aregionset.defaultSOSclr = "", GetAppropriateDatesColorTable(climsos_grid), aregionset.defaultSOSclr)
         lgp_clr_string = ProgramApplicationDataDirectory & "colors\lgp.clr"
         humid_count_low_clr_string = ProgramApplicationDataDirectory & "colors\count_low.clr"
         ' This colour table is built from EOS before masking and before the 255-to-60 change.

@@ -256,6 +256,8 @@ Partial Module WRSI
 
                 Case "maskname"
                     readToARegionSet.defaultMaskName = LTrim(thelinesplit(1))
+                Case "defaultsosclr"
+                    readToARegionSet.defaultSOSclr = LTrim(thelinesplit(1))
                 Case "defaultmapfile"     'This can be more than one 
                     f += 1
                     ' Map entries start at index 1 and element 0 stays unused. f counts the

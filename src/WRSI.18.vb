@@ -194,6 +194,11 @@ Partial Module WRSI
             outf.WriteLine("AutoDownloadHour " & UserModelSettings.AutoDownloadHour)
             outf.WriteLine("AnalysisRegion " & Chr(34) & UserModelSettings.AnalysisRegion & Chr(34))
             outf.WriteLine("UseUserDefinedPPTPETdatasets " & UserModelSettings.UseUserPPTPETData)
+            outf.Write("InitialYear ")
+            For i As Integer = 1 To UserModelSettings.InitialYears.GetUpperBound(0)
+                outf.Write(UserModelSettings.InitialYears(i) & " ")
+            Next
+            outf.WriteLine()
 
             outf.Close()
 

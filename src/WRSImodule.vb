@@ -269,6 +269,9 @@ Partial Module WRSI
                 ' ErrorMessage is cleared before the loop, so a non-empty value found inside the
                 ' loop was set while this file was being read.
                 ErrorMessage = ""
+                ' The first year of the WRSI run is this year until an InitialYear line names the
+                ' run's years.
+                UserModelSettings.InitialYears = New Integer() {0, Now.Year}
                 Dim ReadOK As Boolean = True
                 foundErrorMessage = False
                 userSettingsLine = ""
@@ -327,6 +330,13 @@ Partial Module WRSI
                             UserModelSettings.UnbiasWhenDownloading = linearguments(1)
                         Case "useuserdefinedpptpetdatasets"
                             UserModelSettings.UseUserPPTPETData = linearguments(1)
+                        Case "initialyear"
+                            ' The years of the WRSI run, from index 1, as the settings and
+                            ' description writers list them.
+                            ReDim UserModelSettings.InitialYears(linearguments.GetUpperBound(0))
+                            For i = 1 To linearguments.GetUpperBound(0)
+                                UserModelSettings.InitialYears(i) = linearguments(i)
+                            Next
 
                         Case "timeinterval"
                             Dim tmintvl As String = linearguments(1).ToLower()

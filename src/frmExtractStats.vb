@@ -591,6 +591,8 @@ Public Class frmExtractStats
 
                 cw.wrapper.extract_mapfilename_ = txtVectorFile.Text
                 cw.wrapper.extract_missingvalue_from_ = CInt(txtMissingFrom.Text)
+                ' The form shows one missing value, so it is also the top of the missing range.
+                cw.wrapper.extract_missingvalue_to_ = CInt(txtMissingFrom.Text)
 
                 cw.wrapper.extract_outputfilename_ = txtOutput.Text
 

@@ -1,0 +1,190 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports GeoCLIMv1
+Imports gisfunctions
+Imports gisfunctions.gisTypes
+
+''' <summary>
+''' Analysis and grid tools run the way their menu items start them, on small grids whose results
+''' are worked out by hand in each test.
+''' </summary>
+Public Class AnalysisToolTests
+
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "analysistests_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+
+    Public Sub New()
+        Directory.CreateDirectory(Dir & "regions")
+        WRSI.ProgramSettingsFilesDirectory = Dir
+        WRSI.ProgramApplicationDataDirectory = Dir
+        WRSI.KEYWORDS = New DictionaryEntry(0) {}
+    End Sub
+
+    Private Shared Sub Run(ByVal obj As Object, ByVal handler As String)
+        obj.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(obj, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Function WriteGrid(ByVal name As String, ByVal cells As Array, ByVal ncols As Integer) As String
+        MapIO.writeArrayToBilFile(Dir & name, cells, New BilHeader With {.ncols = ncols, .nrows = cells.Length \ ncols, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 0.5})
+        Return Dir & name
+    End Function
+
+    Private Shared Function ReadGrid(ByVal file As String) As Single()
+        Dim cells() As Single = Nothing
+        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
+        Return cells
+    End Function
+
+    ''' <summary>
+    ''' Runs run(); each form that opens meanwhile is passed once to answer, and message boxes are
+    ''' closed. After 30 seconds the open forms are closed and the test fails.
+    ''' </summary>
+    Private Shared Sub Answering(ByVal answer As Action(Of Form), ByVal run As Action)
+        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                         If clock.Elapsed.TotalSeconds > 30 Then
+                                             f.Close()
+                                         ElseIf f.Visible AndAlso seen.Add(f) Then
+                                             If f.GetType().Name.Contains("MessageBox") Then
+                                                 f.Close()
+                                             Else
+                                                 f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
+                                             End If
+                                         End If
+                                     Next
+                                 End Sub
+            tmr.Start()
+            run()
+        End Using
+        Assert.True(clock.Elapsed.TotalSeconds <= 30, "a dialog was left unanswered")
+    End Sub
+
+    ''' <summary>Presses OK on the main window's prompt.</summary>
+    Private Shared Sub PressPromptOK()
+        WRSI.frmInput2.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub MakeContours_OK_WritesTheBandsAsAnIntegerGridAndShowsThem()
+        ' 3 x 3 window means: 20 25 30 / 35 35 38 / 50 50 missing; interval 10 from 20.
+        WRSI.WRSITempDir = Dir
+        Dim frm As New frmContoursByReclassAndSmooth
+        frm.txtInputFile.Text = WriteGrid("relief.bil", New Short() {0, 10, 20, 30, 40, 50, 60, 70, -9999}, 3)
+        frm.txtOutputFile.Text = Dir & "contours.bil"
+        frm.txtContourInterval.Text = "10"
+        frm.txtWindowSizeX.Text = "3"
+        frm.txtMissingValue.Text = "-9999"
+        Run(frm, "cmdOK_Click")
+        ' The run ends by showing the map on its own thread.
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Dim viewer As frmSpatialDataViewer = Nothing
+        Do While viewer Is Nothing AndAlso clock.Elapsed.TotalSeconds < 30
+            Threading.Thread.Sleep(100)
+            viewer = Application.OpenForms.OfType(Of frmSpatialDataViewer)().FirstOrDefault(Function(f) f.Visible)
+        Loop
+        Assert.NotNull(viewer)
+        viewer.Invoke(New MethodInvoker(AddressOf viewer.Close))
+        Assert.Equal(New Single() {20, 20, 30, 30, 30, 30, 50, 50, -9999}, ReadGrid(Dir & "contours.bil"))
+        Assert.Equal("signedint", File.ReadAllLines(Dir & "contours.hdr").First(Function(l) l.StartsWith("pixeltype")).Split(" "c)(1))
+    End Sub
+
+    <Fact>
+    Public Sub ReclassifyGrids_OK_WritesTheClassesAsAnIntegerGrid()
+        File.WriteAllLines(Dir & "list.lst", {"in," & WriteGrid("in.bil", New Single() {0.5, 7.2, -9999, 12.9}, 2)})
+        Dim frm As New frmExtractStats With {.PerformReclassify = True}
+        frm.LoadListFile(Dir & "list.lst")
+        frm.ListView2.Items.Add(New ListViewItem({"0", "5", "1"}))
+        frm.ListView2.Items.Add(New ListViewItem({"5", "10", "2"}))
+        frm.ListView2.Items.Add(New ListViewItem({"10", "20", "3"}))
+        frm.txtOutput.Text = Dir
+        frm.txtPrefix.Text = "r_"
+        Run(frm, "btnOK_Click")
+        Assert.Equal(New Single() {1, 2, -9999, 3}, ReadGrid(Dir & "r_in.bil"))
+        Assert.Equal(16, MapIO.ReadBil_HeaderFile(Dir & "r_in.bil").nbits)
+    End Sub
+
+    <Fact>
+    Public Sub ClimatologicalSOS_WithOwnAverages_WritesTheFourGrids()
+        ' Cell 1 is wet in dekads 10 to 20, cell 2 in dekads 30 to 3 across the year end; PET is
+        ' 40 throughout, so rain of 50 is above half PET and above PET.
+        Directory.CreateDirectory(Dir & "avg")
+        For d As Integer = 1 To 36
+            WriteGrid("avg/ppt" & d.ToString("00") & ".bil", New Short() {If(d >= 10 And d <= 20, 50S, 0S), If(d >= 30 Or d <= 3, 50S, 0S)}, 2)
+            WriteGrid("avg/pet" & d.ToString("00") & ".bil", New Short() {40, 40}, 2)
+        Next
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region",
+                           {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1",
+                            "MaskName, " & WriteGrid("mask.bil", New Byte() {1, 1}, 2), "WRSIDataDir, " & Dir})
+        WRSI.UserModelSettings.UseDefaultMask = True
+        Dim frm As New frmClimSOSEOSLGP
+        Run(frm, "frmClimSOSEOSLGP_Load")
+        frm.cmbRegion.Text = "tiny"
+        frm.chkUserDefinedData.Checked = True
+        frm.txtPPTFolder.Text = Dir & "avg"
+        frm.txtPETFolder.Text = Dir & "avg"
+        frm.txtOutputFolder.Text = Dir
+        Answering(Sub(f) f.Close(), Sub() Run(frm, "btnOK_Click"))
+        Assert.Equal(New Single() {10, 30}, ReadGrid(Dir & "tinyClimSOS.bil"))
+        Assert.Equal(New Single() {21, 4}, ReadGrid(Dir & "tinyClimEOS.bil"))
+        Assert.Equal(New Single() {11, 10}, ReadGrid(Dir & "tinyClimLGP.bil"))
+        Assert.Equal(New Single() {1, 1}, ReadGrid(Dir & "tinyClimHumidPeriod.bil"))
+    End Sub
+
+    <Fact>
+    Public Sub WRSIPreviousYearAnomaly_OffersTheRunYearAndWritesThePercentages()
+        File.WriteAllLines(Dir & "GeoCLIM_userSettings.txt", {"InitialYear 2011 "})
+        WRSI.readUserSettings()
+        WRSI.Settings4Outputs.OutputFolder = Dir
+        WRSI.Settings4Outputs.OutputPrefix = ""
+        WRSI.UserModelSettings.AnalysisRegion = "none"
+        WriteGrid("w2011do_e.bil", New Byte() {60, 90, 254}, 3)
+        WriteGrid("w2010do_e.bil", New Byte() {80, 40, 30}, 3)
+        Dim offered As String = Nothing
+        Answering(Sub(f)
+                      offered = WRSI.txtInput.Text
+                      PressPromptOK()
+                  End Sub, Sub() Run(WRSI.mainform, "MenuItemCalcPreviousYearAnoms_Click"))
+        Assert.Equal("2011", offered)
+        Assert.Equal(New Single() {75, 200, 254}, ReadGrid(Dir & "w2011pr_e.bil"))
+    End Sub
+
+    <Fact>
+    Public Sub DefineImageColourFile_SavesTheFileForThePickedImageAndKeepsEveryLine()
+        Dim names() As String = {"WRSIClr", "WRSIanomClr", "pptClr", "petClr", "whcClr", "lgpClr", "sosClr", "swiClr", "phenClr",
+                                 "aetClr", "wDefClr", "wrClr", "wDefMaxClr", "wSurClr", "wSurMaxClr", "sosAnomClr"}
+        File.WriteAllLines(Dir & "GeoCLIM_ClrSettings.txt", names.Select(Function(n) n & ", " & Dir & n & ".clr"))
+        GISfuncs.readParamColorTables()
+        File.WriteAllText(Dir & "mine.clr", "")
+        Answering(Sub(f)
+                      If f Is WRSI.frmInput2 Then
+                          f.Controls.OfType(Of ListBox)().Single().SelectedItem = "wSurClr"
+                          PressPromptOK()
+                      Else
+                          Dim dialog As FileDialog = WRSI.mainform.OpenFileDialog1
+                          Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                          CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = Dir & "mine.clr"
+                          CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+                      End If
+                  End Sub, Sub() Run(WRSI.mainform, "MenuItemDefineImageColorFile_Click"))
+        Dim lines() As String = File.ReadAllLines(Dir & "GeoCLIM_ClrSettings.txt")
+        Assert.Equal(16, lines.Length)
+        Assert.Equal("wSurClr, " & Dir & "mine.clr", lines(13))
+        Assert.Equal("sosAnomClr, " & Dir & "sosAnomClr.clr", lines(15))
+    End Sub
+
+    <Fact>
+    Public Sub GridListOperations_Average_KeepsZeroAndNegativeValues()
+        ' Cell 1 averages 20, 0, -5 and 45; cell 2 has one value of four, below the half needed.
+        Dim first() As Short = {20, 0, -5, 45}
+        File.WriteAllLines(Dir & "list.lst", Enumerable.Range(0, 4).Select(Function(i) "g" & i & "," &
+                           WriteGrid("g" & i & ".bil", New Short() {first(i), If(i = 3, 8S, -9999S)}, 2)))
+        Dim frm As New frmExtractStats With {.PerformGridOperations = True}
+        frm.LoadListFile(Dir & "list.lst")
+        frm.cmbStatistic.SelectedIndex = 0
+        frm.txtOutput.Text = Dir & "average.bil"
+        Run(frm, "btnOK_Click")
+        Assert.Equal(New Single() {15, -9999}, ReadGrid(Dir & "average.bil"))
+    End Sub
+End Class
