@@ -334,10 +334,11 @@ Partial Module GraphicFuncsFree
                 .ScreenPixelSizeGeoX = (.ZoomParameters.WindowZoomLRxGeo - .ZoomParameters.WindowZoomULxGeo) / .ZoomParameters.AvailableWidth
 
 
-                ' Clip the zoom window to the raster's own extent. The raster spans ulxmap to
-                ' ulxmap + ncols*xdim, and from ulymap down to ulymap - nrows*ydim. Geographic Y
-                ' decreases downward. Example: ulymap 1000, nrows 100, ydim 10 gives a bottom edge
-                ' of 0.
+                ' Clip the zoom window to the raster's cell centres. ulxmap and ulymap are the
+                ' centre of the upper-left cell, so the centres run from ulxmap to ulxmap +
+                ' (ncols-1)*xdim, and from ulymap down to ulymap - (nrows-1)*ydim. Geographic Y
+                ' decreases downward. Example: ulymap 995, nrows 100, ydim 10 gives a bottom
+                ' centre of 5. The cells are drawn half a cell beyond these centres.
                 If .ZoomParameters.ZoomYulGeo <= .RasterMaps(i).ImageHdr.ulymap Then
                     .RasterMaps(i).ZoomParams.ImageZoomULyGeo = .ZoomParameters.ZoomYulGeo
                 Else
@@ -350,16 +351,16 @@ Partial Module GraphicFuncsFree
                     .RasterMaps(i).ZoomParams.ImageZoomULxGeo = .ZoomParameters.ZoomXulGeo
                 End If
 
-                If .ZoomParameters.ZoomYlrGeo >= (.RasterMaps(i).ImageHdr.ulymap - (.RasterMaps(i).ImageHdr.nrows * .RasterMaps(i).ImageHdr.ydim)) Then
+                If .ZoomParameters.ZoomYlrGeo >= (.RasterMaps(i).ImageHdr.ulymap - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim)) Then
                     .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = .ZoomParameters.ZoomYlrGeo
                 Else
-                    .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = .RasterMaps(i).ImageHdr.ulymap - (.RasterMaps(i).ImageHdr.nrows * .RasterMaps(i).ImageHdr.ydim)
+                    .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = .RasterMaps(i).ImageHdr.ulymap - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim)
                 End If
 
-                If .ZoomParameters.ZoomXlrGeo <= (.RasterMaps(i).ImageHdr.ulxmap + (.RasterMaps(i).ImageHdr.ncols * .RasterMaps(i).ImageHdr.xdim)) Then
+                If .ZoomParameters.ZoomXlrGeo <= (.RasterMaps(i).ImageHdr.ulxmap + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim)) Then
                     .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = .ZoomParameters.ZoomXlrGeo
                 Else
-                    .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = .RasterMaps(i).ImageHdr.ulxmap + (.RasterMaps(i).ImageHdr.ncols * .RasterMaps(i).ImageHdr.xdim)
+                    .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = .RasterMaps(i).ImageHdr.ulxmap + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim)
                 End If
 
                 'then here are scaled for the screen
@@ -371,13 +372,14 @@ Partial Module GraphicFuncsFree
                 'zoomfactor = Ld/Lw  (Ld is the dimension in the image map coords (eg meters) and Lw is the dimension in screen pixels )
                 .RasterMaps(i).ZoomParams.ImageZoomFactor = (.RasterMaps(i).ImageHdr.xdim / .ScreenPixelSizeGeoX)
 
-                ' CInt rounds to the nearest integer, with halves going to the even number, rather
+                ' The row and column of the cell centred nearest to each clipped corner. CInt
+                ' rounds to the nearest integer, with halves going to the even number, rather
                 ' than truncating.
-                .RasterMaps(i).ZoomParams.ImageULzoomRow = CInt((.RasterMaps(i).ImageHdr.ulymap - .RasterMaps(i).ImageHdr.ydim - .RasterMaps(i).ZoomParams.ImageZoomULyGeo) / .RasterMaps(i).ImageHdr.ydim)
-                .RasterMaps(i).ZoomParams.ImageLRzoomRow = CInt((.RasterMaps(i).ImageHdr.ulymap - .RasterMaps(i).ImageHdr.ydim - .RasterMaps(i).ZoomParams.ImageZoomLRyGeo) / .RasterMaps(i).ImageHdr.ydim)
+                .RasterMaps(i).ZoomParams.ImageULzoomRow = CInt((.RasterMaps(i).ImageHdr.ulymap - .RasterMaps(i).ZoomParams.ImageZoomULyGeo) / .RasterMaps(i).ImageHdr.ydim)
+                .RasterMaps(i).ZoomParams.ImageLRzoomRow = CInt((.RasterMaps(i).ImageHdr.ulymap - .RasterMaps(i).ZoomParams.ImageZoomLRyGeo) / .RasterMaps(i).ImageHdr.ydim)
 
-                .RasterMaps(i).ZoomParams.ImageULzoomCol = CInt((.RasterMaps(i).ZoomParams.ImageZoomULxGeo - .RasterMaps(i).ImageHdr.ulxmap - .RasterMaps(i).ImageHdr.xdim) / .RasterMaps(i).ImageHdr.xdim)
-                .RasterMaps(i).ZoomParams.ImageLRzoomCol = CInt((.RasterMaps(i).ZoomParams.ImageZoomLRxGeo - .RasterMaps(i).ImageHdr.ulxmap - .RasterMaps(i).ImageHdr.xdim) / .RasterMaps(i).ImageHdr.xdim)
+                .RasterMaps(i).ZoomParams.ImageULzoomCol = CInt((.RasterMaps(i).ZoomParams.ImageZoomULxGeo - .RasterMaps(i).ImageHdr.ulxmap) / .RasterMaps(i).ImageHdr.xdim)
+                .RasterMaps(i).ZoomParams.ImageLRzoomCol = CInt((.RasterMaps(i).ZoomParams.ImageZoomLRxGeo - .RasterMaps(i).ImageHdr.ulxmap) / .RasterMaps(i).ImageHdr.xdim)
 
                 ' And does not short-circuit, so File.Exists is called even when UseMask is False.
                 ' A header with ncols 0 is skipped.
@@ -394,16 +396,16 @@ Partial Module GraphicFuncsFree
                         .MaskMapset.ZoomParams.ImageZoomULxGeo = .ZoomParameters.ZoomXulGeo
                     End If
 
-                    If .ZoomParameters.ZoomYlrGeo >= (.MaskMapset.ImageHdr.ulymap - (.MaskMapset.ImageHdr.nrows * .MaskMapset.ImageHdr.ydim)) Then
+                    If .ZoomParameters.ZoomYlrGeo >= (.MaskMapset.ImageHdr.ulymap - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim)) Then
                         .MaskMapset.ZoomParams.ImageZoomLRyGeo = .ZoomParameters.ZoomYlrGeo
                     Else
-                        .MaskMapset.ZoomParams.ImageZoomLRyGeo = .MaskMapset.ImageHdr.ulymap - (.MaskMapset.ImageHdr.nrows * .MaskMapset.ImageHdr.ydim)
+                        .MaskMapset.ZoomParams.ImageZoomLRyGeo = .MaskMapset.ImageHdr.ulymap - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim)
                     End If
 
-                    If .ZoomParameters.ZoomXlrGeo <= (.MaskMapset.ImageHdr.ulxmap + (.MaskMapset.ImageHdr.ncols * .MaskMapset.ImageHdr.xdim)) Then
+                    If .ZoomParameters.ZoomXlrGeo <= (.MaskMapset.ImageHdr.ulxmap + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim)) Then
                         .MaskMapset.ZoomParams.ImageZoomLRxGeo = .ZoomParameters.ZoomXlrGeo
                     Else
-                        .MaskMapset.ZoomParams.ImageZoomLRxGeo = .MaskMapset.ImageHdr.ulxmap + (.MaskMapset.ImageHdr.ncols * .MaskMapset.ImageHdr.xdim)
+                        .MaskMapset.ZoomParams.ImageZoomLRxGeo = .MaskMapset.ImageHdr.ulxmap + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim)
                     End If
 
                     'then here are scaled for the screen
@@ -415,11 +417,11 @@ Partial Module GraphicFuncsFree
                     'zoomfactor = Ld/Lw  (Ld is the dimension in the image map coords (eg meters) and Lw is the dimension in screen pixels )
                     .MaskMapset.ZoomParams.ImageZoomFactor = (.MaskMapset.ImageHdr.xdim / .ScreenPixelSizeGeoX)
 
-                    .MaskMapset.ZoomParams.ImageULzoomRow = CInt((.MaskMapset.ImageHdr.ulymap - .MaskMapset.ImageHdr.ydim - .MaskMapset.ZoomParams.ImageZoomULyGeo) / .MaskMapset.ImageHdr.ydim)
-                    .MaskMapset.ZoomParams.ImageLRzoomRow = CInt((.MaskMapset.ImageHdr.ulymap - .MaskMapset.ImageHdr.ydim - .MaskMapset.ZoomParams.ImageZoomLRyGeo) / .MaskMapset.ImageHdr.ydim)
+                    .MaskMapset.ZoomParams.ImageULzoomRow = CInt((.MaskMapset.ImageHdr.ulymap - .MaskMapset.ZoomParams.ImageZoomULyGeo) / .MaskMapset.ImageHdr.ydim)
+                    .MaskMapset.ZoomParams.ImageLRzoomRow = CInt((.MaskMapset.ImageHdr.ulymap - .MaskMapset.ZoomParams.ImageZoomLRyGeo) / .MaskMapset.ImageHdr.ydim)
 
-                    .MaskMapset.ZoomParams.ImageULzoomCol = CInt((.MaskMapset.ZoomParams.ImageZoomULxGeo - .MaskMapset.ImageHdr.ulxmap - .MaskMapset.ImageHdr.xdim) / .MaskMapset.ImageHdr.xdim)
-                    .MaskMapset.ZoomParams.ImageLRzoomCol = CInt((.MaskMapset.ZoomParams.ImageZoomLRxGeo - .MaskMapset.ImageHdr.ulxmap - .MaskMapset.ImageHdr.xdim) / .MaskMapset.ImageHdr.xdim)
+                    .MaskMapset.ZoomParams.ImageULzoomCol = CInt((.MaskMapset.ZoomParams.ImageZoomULxGeo - .MaskMapset.ImageHdr.ulxmap) / .MaskMapset.ImageHdr.xdim)
+                    .MaskMapset.ZoomParams.ImageLRzoomCol = CInt((.MaskMapset.ZoomParams.ImageZoomLRxGeo - .MaskMapset.ImageHdr.ulxmap) / .MaskMapset.ImageHdr.xdim)
                 End If
 
             Next

@@ -70,15 +70,15 @@ Partial Module GraphicFuncsFree
                     .RasterMaps(i).ZoomParams.ImageZoomULxGeo = CDbl(.ZoomParameters.ZoomXulGeo)
                 End If
 
-                If CDbl(.ZoomParameters.ZoomYlrGeo) >= CDbl(.RasterMaps(i).ImageHdr.ulymap) - (.RasterMaps(i).ImageHdr.nrows * .RasterMaps(i).ImageHdr.ydim) Then
+                If CDbl(.ZoomParameters.ZoomYlrGeo) >= CDbl(.RasterMaps(i).ImageHdr.ulymap) - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim) Then
                     .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = CDbl(.ZoomParameters.ZoomYlrGeo)
                 Else
-                    .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = CDbl(.RasterMaps(i).ImageHdr.ulymap) - (.RasterMaps(i).ImageHdr.nrows * .RasterMaps(i).ImageHdr.ydim)
+                    .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = CDbl(.RasterMaps(i).ImageHdr.ulymap) - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim)
                 End If
-                If CDbl(.ZoomParameters.ZoomXlrGeo) <= CDbl(.RasterMaps(i).ImageHdr.ulxmap) + (.RasterMaps(i).ImageHdr.ncols * .RasterMaps(i).ImageHdr.xdim) Then
+                If CDbl(.ZoomParameters.ZoomXlrGeo) <= CDbl(.RasterMaps(i).ImageHdr.ulxmap) + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim) Then
                     .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = CDbl(.ZoomParameters.ZoomXlrGeo)
                 Else
-                    .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = CDbl(.RasterMaps(i).ImageHdr.ulxmap) + (.RasterMaps(i).ImageHdr.ncols * .RasterMaps(i).ImageHdr.xdim)
+                    .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = CDbl(.RasterMaps(i).ImageHdr.ulxmap) + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim)
                 End If
 
                 ' These convert the clipped extent to canvas pixels measured from the window's top
@@ -95,12 +95,12 @@ Partial Module GraphicFuncsFree
                 .RasterMaps(i).ZoomParams.ImageZoomFactor = (.RasterMaps(i).ImageHdr.xdim) / (.ScreenPixelSizeGeoX)
 
                 ' CInt rounds to the nearest whole number, with halves going to the even
-                ' neighbour. Example: ulymap 20, ydim 0.5, top edge 15 gives (20 - 0.5 - 15) / 0.5
-                ' = 9. The result is an index into the cell grid.
-                .RasterMaps(i).ZoomParams.ImageULzoomRow = CInt((.RasterMaps(i).ImageHdr.ulymap - .RasterMaps(i).ImageHdr.ydim - .RasterMaps(i).ZoomParams.ImageZoomULyGeo) / .RasterMaps(i).ImageHdr.ydim)
-                .RasterMaps(i).ZoomParams.ImageLRzoomRow = CInt((.RasterMaps(i).ImageHdr.ulymap - .RasterMaps(i).ImageHdr.ydim - .RasterMaps(i).ZoomParams.ImageZoomLRyGeo) / .RasterMaps(i).ImageHdr.ydim)
-                .RasterMaps(i).ZoomParams.ImageULzoomCol = CInt((.RasterMaps(i).ZoomParams.ImageZoomULxGeo - .RasterMaps(i).ImageHdr.ulxmap - .RasterMaps(i).ImageHdr.xdim) / .RasterMaps(i).ImageHdr.xdim)
-                .RasterMaps(i).ZoomParams.ImageLRzoomCol = CInt((.RasterMaps(i).ZoomParams.ImageZoomLRxGeo - .RasterMaps(i).ImageHdr.ulxmap - .RasterMaps(i).ImageHdr.xdim) / .RasterMaps(i).ImageHdr.xdim)
+                ' neighbour. Example: ulymap 20, ydim 0.5, top edge 15 gives (20 - 15) / 0.5 = 10,
+                ' the row whose cell centre is nearest. The result is an index into the cell grid.
+                .RasterMaps(i).ZoomParams.ImageULzoomRow = CInt((.RasterMaps(i).ImageHdr.ulymap - .RasterMaps(i).ZoomParams.ImageZoomULyGeo) / .RasterMaps(i).ImageHdr.ydim)
+                .RasterMaps(i).ZoomParams.ImageLRzoomRow = CInt((.RasterMaps(i).ImageHdr.ulymap - .RasterMaps(i).ZoomParams.ImageZoomLRyGeo) / .RasterMaps(i).ImageHdr.ydim)
+                .RasterMaps(i).ZoomParams.ImageULzoomCol = CInt((.RasterMaps(i).ZoomParams.ImageZoomULxGeo - .RasterMaps(i).ImageHdr.ulxmap) / .RasterMaps(i).ImageHdr.xdim)
+                .RasterMaps(i).ZoomParams.ImageLRzoomCol = CInt((.RasterMaps(i).ZoomParams.ImageZoomLRxGeo - .RasterMaps(i).ImageHdr.ulxmap) / .RasterMaps(i).ImageHdr.xdim)
 
                 ' The mask is clipped only when masking is on, the mask file exists and its header
                 ' has a column count. It sits inside the raster loop, so it is recomputed once per
@@ -118,15 +118,15 @@ Partial Module GraphicFuncsFree
                         .MaskMapset.ZoomParams.ImageZoomULxGeo = CDbl(.ZoomParameters.ZoomXulGeo)
                     End If
 
-                    If CDbl(.ZoomParameters.ZoomYlrGeo) >= CDbl(.MaskMapset.ImageHdr.ulymap) - (.MaskMapset.ImageHdr.nrows * .MaskMapset.ImageHdr.ydim) Then
+                    If CDbl(.ZoomParameters.ZoomYlrGeo) >= CDbl(.MaskMapset.ImageHdr.ulymap) - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim) Then
                         .MaskMapset.ZoomParams.ImageZoomLRyGeo = CDbl(.ZoomParameters.ZoomYlrGeo)
                     Else
-                        .MaskMapset.ZoomParams.ImageZoomLRyGeo = CDbl(.MaskMapset.ImageHdr.ulymap) - (.MaskMapset.ImageHdr.nrows * .MaskMapset.ImageHdr.ydim)
+                        .MaskMapset.ZoomParams.ImageZoomLRyGeo = CDbl(.MaskMapset.ImageHdr.ulymap) - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim)
                     End If
-                    If CDbl(.ZoomParameters.ZoomXlrGeo) <= CDbl(.MaskMapset.ImageHdr.ulxmap) + (.MaskMapset.ImageHdr.ncols * .MaskMapset.ImageHdr.xdim) Then
+                    If CDbl(.ZoomParameters.ZoomXlrGeo) <= CDbl(.MaskMapset.ImageHdr.ulxmap) + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim) Then
                         .MaskMapset.ZoomParams.ImageZoomLRxGeo = CDbl(.ZoomParameters.ZoomXlrGeo)
                     Else
-                        .MaskMapset.ZoomParams.ImageZoomLRxGeo = CDbl(.MaskMapset.ImageHdr.ulxmap) + (.MaskMapset.ImageHdr.ncols * .MaskMapset.ImageHdr.xdim)
+                        .MaskMapset.ZoomParams.ImageZoomLRxGeo = CDbl(.MaskMapset.ImageHdr.ulxmap) + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim)
                     End If
 
                     .MaskMapset.ZoomParams.ImageZoomULy = (.ZoomParameters.WindowZoomULyGeo - CDbl(.MaskMapset.ZoomParams.ImageZoomULyGeo)) * CDbl(.ZoomParameters.ZoomFactor)
@@ -136,10 +136,10 @@ Partial Module GraphicFuncsFree
 
                     .MaskMapset.ZoomParams.ImageZoomFactor = (.MaskMapset.ImageHdr.xdim) / (.ScreenPixelSizeGeoX)
 
-                    .MaskMapset.ZoomParams.ImageULzoomRow = CInt((.MaskMapset.ImageHdr.ulymap - .MaskMapset.ImageHdr.ydim - .MaskMapset.ZoomParams.ImageZoomULyGeo) / .MaskMapset.ImageHdr.ydim)
-                    .MaskMapset.ZoomParams.ImageLRzoomRow = CInt((.MaskMapset.ImageHdr.ulymap - .MaskMapset.ImageHdr.ydim - .MaskMapset.ZoomParams.ImageZoomLRyGeo) / .MaskMapset.ImageHdr.ydim)
-                    .MaskMapset.ZoomParams.ImageULzoomCol = CInt((.MaskMapset.ZoomParams.ImageZoomULxGeo - .MaskMapset.ImageHdr.ulxmap - .MaskMapset.ImageHdr.xdim) / .MaskMapset.ImageHdr.xdim)
-                    .MaskMapset.ZoomParams.ImageLRzoomCol = CInt((.MaskMapset.ZoomParams.ImageZoomLRxGeo - .MaskMapset.ImageHdr.ulxmap - .MaskMapset.ImageHdr.xdim) / .MaskMapset.ImageHdr.xdim)
+                    .MaskMapset.ZoomParams.ImageULzoomRow = CInt((.MaskMapset.ImageHdr.ulymap - .MaskMapset.ZoomParams.ImageZoomULyGeo) / .MaskMapset.ImageHdr.ydim)
+                    .MaskMapset.ZoomParams.ImageLRzoomRow = CInt((.MaskMapset.ImageHdr.ulymap - .MaskMapset.ZoomParams.ImageZoomLRyGeo) / .MaskMapset.ImageHdr.ydim)
+                    .MaskMapset.ZoomParams.ImageULzoomCol = CInt((.MaskMapset.ZoomParams.ImageZoomULxGeo - .MaskMapset.ImageHdr.ulxmap) / .MaskMapset.ImageHdr.xdim)
+                    .MaskMapset.ZoomParams.ImageLRzoomCol = CInt((.MaskMapset.ZoomParams.ImageZoomLRxGeo - .MaskMapset.ImageHdr.ulxmap) / .MaskMapset.ImageHdr.xdim)
                 End If
             Next
         End With
@@ -276,7 +276,8 @@ Partial Module GraphicFuncsFree
                     RS_Y1 = (.ZoomParameters.ZoomYulGeo - (fromForm.MaskMapset.ZoomParams.ImageZoomULyGeo)) * ucZoomRatio
                 End If
 
-                rect_target = New Rectangle(RS_X1, RS_Y1, (RT_X - RS_X1), (RT_Y - RS_Y1))
+                ' Out by half a cell on every side, from the outer cell centres to the cell edges.
+                rect_target = New Rectangle(RS_X1 - fromForm.MaskMapset.ImageHdr.xdim / 2 * ucZoomRatio, RS_Y1 - fromForm.MaskMapset.ImageHdr.ydim / 2 * ucZoomRatio, (RT_X - RS_X1 + fromForm.MaskMapset.ImageHdr.xdim * ucZoomRatio), (RT_Y - RS_Y1 + fromForm.MaskMapset.ImageHdr.ydim * ucZoomRatio))
 
                 ucTargetLEFT = fromForm.MaskMapset.ZoomParams.ImageULzoomCol
                 ucTargetTOP = fromForm.MaskMapset.ZoomParams.ImageULzoomRow
@@ -535,9 +536,10 @@ Partial Module GraphicFuncsFree
                 RS_Y1 = (.ZoomParameters.ZoomYulGeo - (aMapSet.ZoomParams.ImageZoomULyGeo)) * ucZoomRatio
             End If
 
-            ' The target rectangle runs from the zoom's pixel corners, pulled inside to the raster
-            ' edges where the zoom is larger than the raster.
-            rect_target = New Rectangle(CInt(RS_X1), CInt(RS_Y1), CInt(RT_X - RS_X1), CInt(RT_Y - RS_Y1))
+            ' The target rectangle runs from the zoom's pixel corners, pulled inside to the outer
+            ' cell centres where the zoom is larger than the raster, and then out by half a cell
+            ' on every side to the edges of the cells drawn.
+            rect_target = New Rectangle(CInt(RS_X1 - aMapSet.ImageHdr.xdim / 2 * ucZoomRatio), CInt(RS_Y1 - aMapSet.ImageHdr.ydim / 2 * ucZoomRatio), CInt(RT_X - RS_X1 + aMapSet.ImageHdr.xdim * ucZoomRatio), CInt(RT_Y - RS_Y1 + aMapSet.ImageHdr.ydim * ucZoomRatio))
 
             ucTargetLEFT = aMapSet.ZoomParams.ImageULzoomCol
             ucTargetTOP = aMapSet.ZoomParams.ImageULzoomRow

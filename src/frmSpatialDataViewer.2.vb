@@ -99,14 +99,13 @@ Partial Public Class frmSpatialDataViewer
             ZoomParameters.ZoomFactor = 1
         End If
 
-        ' An empty or Nothing title turns the title off, and this menu item's check follows the
-        ' title, not ShowLegend.
+        ' An empty or Nothing title turns the title off, and the Show Map Title check follows it.
         If MapTitle = "" Then
             ShowMapTitle = False
-            ShowLegendToolStripMenuItem.Checked = False
+            ShowMapTitleToolStripMenuItem.Checked = False
         Else
             ShowMapTitle = True
-            ShowLegendToolStripMenuItem.Checked = True
+            ShowMapTitleToolStripMenuItem.Checked = True
         End If
 
         ImageMapWindowName = "ImageMapWindow"

@@ -689,6 +689,18 @@ Partial Public Class frmSpatialDataViewer
 
                     VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(1, tv) = lastCordX
                     VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, tv) = lastCordY
+                    ' The map extent takes in the closed feature, so Zoom Full Extent frames it. A
+                    ' map without an earlier feature starts from this feature's first vertex.
+                    If VectorMaps(VectorMapIndexBeingEdited).NumFeatures = 1 Then
+                        VectorMaps(VectorMapIndexBeingEdited).MapUL = New MapPoint With {.X = lastCordX, .Y = lastCordY}
+                        VectorMaps(VectorMapIndexBeingEdited).MapLR = VectorMaps(VectorMapIndexBeingEdited).MapUL
+                    End If
+                    For v As Integer = AStart To tv
+                        VectorMaps(VectorMapIndexBeingEdited).MapUL.X = Min(VectorMaps(VectorMapIndexBeingEdited).MapUL.X, VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(1, v))
+                        VectorMaps(VectorMapIndexBeingEdited).MapUL.Y = Max(VectorMaps(VectorMapIndexBeingEdited).MapUL.Y, VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, v))
+                        VectorMaps(VectorMapIndexBeingEdited).MapLR.X = Max(VectorMaps(VectorMapIndexBeingEdited).MapLR.X, VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(1, v))
+                        VectorMaps(VectorMapIndexBeingEdited).MapLR.Y = Min(VectorMaps(VectorMapIndexBeingEdited).MapLR.Y, VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, v))
+                    Next
 
                     'Ending the current Image number.Drw the Image segment
                     Dim Xpt1 As Single = ScreenXfree(VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(1, tv - 1), Me)

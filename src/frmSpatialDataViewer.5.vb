@@ -77,17 +77,17 @@ Partial Class frmSpatialDataViewer
                     Dim iy As Integer
                     ' Maps the cursor pixel to a cell: ix = Source_Rect.X + Source_Rect.Width
                     ' * (e.X - Target_Rect.X) / Target_Rect.Width. VB's "/" divides in
-                    ' floating point, and CInt then rounds to nearest with halves to even
-                    ' rather than truncating. Example: Source X 10, width 100, Target X 20,
-                    ' width 400, e.X 220 gives 10 + 100 * 200 / 400 = 60. e.X 222 gives 60.5,
-                    ' which CInt turns into 60, while 61.5 would become 62.
-                    ix = CInt(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.X + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Width * (e.X - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.X)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Width)
-                    iy = CInt(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Y + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Height * (e.Y - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Height)
+                    ' floating point, and Int then drops the fraction, since the target
+                    ' rectangle runs from the edge of the first cell. Example: Source X 10,
+                    ' width 100, Target X 20, width 400, e.X 220 gives 10 + 100 * 200 / 400 =
+                    ' 60. e.X 222 gives 60.5 and e.X 223 gives 60.75, both still cell 60.
+                    ix = Int(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.X + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Width * (e.X - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.X)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Width)
+                    iy = Int(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Y + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Height * (e.Y - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Height)
                     Dim ncolzoom As Integer
                     Dim nrowzoom As Integer
                     ncolzoom = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageLRzoomCol - RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomCol + 1     '// number of columns in zoom image
                     nrowzoom = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageLRzoomRow - RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomRow + 1   '// number of rows in zoom image
-                    ' Because of that rounding, a cursor on the right or bottom edge of
+                    ' A cursor on the right or bottom edge of
                     ' Target_Rect can yield ncols or nrows, one past the last cell, so the
                     ' index tests against the header dimensions are needed as well as the
                     ' pixel tests. Both sets of tests include the upper edge.

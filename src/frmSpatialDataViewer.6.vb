@@ -162,6 +162,8 @@ Partial Public Class frmSpatialDataViewer
         If frmMapTitle.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             MapTitle = frmMapTitle.txtInput.Text
             MapTitleFont = frmMapTitle.textFont
+            ShowMapTitle = True
+            ShowMapTitleToolStripMenuItem.Checked = True
             PictureBox1.Refresh()
         End If
     End Sub
@@ -259,12 +261,6 @@ Partial Public Class frmSpatialDataViewer
         Dim VectorInitMapset As VectorMapSet
         Dim DialogResult As Integer = frmNewVector.ShowDialog
 
-        ' The new map is appended, and ShowLabel grows with VectorMaps so both keep the same
-        ' indices.
-        NumberOfVectorMaps += 1
-        ReDim Preserve ShowLabel(NumberOfVectorMaps)
-        ReDim Preserve VectorMaps(NumberOfVectorMaps)
-
         VectorInitMapset.MapFileName = frmNewVector.txtOutputFileName.Text
         VectorInitMapset.FileNameRef = Path.GetFileNameWithoutExtension(frmNewVector.txtOutputFileName.Text)
         GiveMapSetUniColor(VectorInitMapset, 0, 255, 255, 255, 255, 0, 0, 0, 2, 5, 1)
@@ -273,21 +269,17 @@ Partial Public Class frmSpatialDataViewer
         VectorInitMapset.MapGraphics(1).ToValue = 1
         VectorInitMapset.MapGraphics(1).PointSymbol_Type = 1
 
-        VectorMaps(NumberOfVectorMaps) = VectorInitMapset
-        ' MapGraphics of the stored map is sized to hold index 1 before category 1 is copied in.
-        ReDim Preserve VectorMaps(NumberOfVectorMaps).MapGraphics(1)
-        VectorMaps(NumberOfVectorMaps).MapGraphics(1) = VectorInitMapset.MapGraphics(1)
-
         EditingVectorMap = True
         ToolStripButtonStartEditing.Checked = True
         ToolStripButtonEditNew.Checked = True
-        VectorMapIndexBeingEdited = NumberOfVectorMaps
         AutoIncrementEditValue1 = True
         AutoIncrementEditValue2 = True
         ' New features are numbered from 1, with both edit values counting up automatically.
         EditValue_1 = 1
 
+        ' The loader appends the one new layer, and the edits go into it.
         LoadUniClassVectorMap(Me, VectorInitMapset.MapFileName, VectorInitMapset.MapGraphics(1))
+        VectorMapIndexBeingEdited = NumberOfVectorMaps
         PictureBox1.Refresh()
     End Sub
 

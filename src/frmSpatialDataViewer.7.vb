@@ -399,7 +399,7 @@ Partial Public Class frmSpatialDataViewer
 
         If Me.MapDisplayDataType(ClickedMap) = 2 Then ' vector layer
             If ShowLabel(MapDisplayIndex(ClickedMap)) Then 'stop showing
-                ShowLabel(ClickedMap) = False
+                ShowLabel(MapDisplayIndex(ClickedMap)) = False
                 VectorMaps(MapDisplayIndex(ClickedMap)).LabelGraphicsInfo.ShowLabel = False
                 ToolStripMenuItemShowLabels.Text = "Show Labels"
             Else ' define labels
@@ -456,7 +456,7 @@ Partial Public Class frmSpatialDataViewer
                     ' Cancelling leaves labels off and skips the repaint.
                     Exit Sub
                 End If
-                ShowLabel(ClickedMap) = True
+                ShowLabel(MapDisplayIndex(ClickedMap)) = True
                 VectorMaps(MapDisplayIndex(ClickedMap)).LabelGraphicsInfo.ShowLabel = True
                 ToolStripMenuItemShowLabels.Text = "Hide Labels"
 

@@ -1,0 +1,164 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports GeoCLIMv1
+Imports gisfunctions
+Imports gisfunctions.gisTypes
+
+''' <summary>
+''' The map viewer (Tools > View Spatial Data) run through its own handlers without being shown. The
+''' grid has 20 x 20 cells; the cell in row r, column c holds 10 * r + c, and the cell centres run
+''' from (0.5, 19.5) to (19.5, 0.5), so the cell edges fall on whole degrees from 0 to 20.
+''' </summary>
+Public Class MapViewerTests
+    Implements IDisposable
+
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "mapviewertests_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+
+    Public Sub New()
+        Directory.CreateDirectory(Dir)
+        WRSI.ProgramSettingsFilesDirectory = Dir
+        WRSI.ProgramApplicationDataDirectory = Dir
+        WRSI.WRSITempDir = Dir
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Dir, True)
+    End Sub
+
+    ''' <summary>Runs a private handler of the viewer with the given event arguments.</summary>
+    Private Shared Sub Run(ByVal frm As Object, ByVal handler As String, Optional ByVal e As EventArgs = Nothing)
+        frm.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, If(e, EventArgs.Empty)})
+    End Sub
+
+    ''' <summary>
+    ''' Runs run(); each dialog it opens is passed once to answer, from a timer inside the dialog's
+    ''' modal loop. After 20 seconds the open dialogs are closed and the test fails.
+    ''' </summary>
+    Private Shared Sub Answering(ByVal answer As Action(Of Form), ByVal run As Action)
+        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                     If clock.Elapsed.TotalSeconds > 20 Then
+                                         f.Close()
+                                     ElseIf f.Visible AndAlso seen.Add(f) Then
+                                         f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        Try
+            run()
+        Finally
+            tmr.Stop()
+            tmr.Dispose()
+        End Try
+        Assert.True(clock.Elapsed.TotalSeconds <= 20, "a dialog was left unanswered")
+    End Sub
+
+    ''' <summary>A viewer as Tools > View Spatial Data opens it.</summary>
+    Private Shared Function NewViewer() As frmSpatialDataViewer
+        Dim frm As New frmSpatialDataViewer
+        Run(frm, "frmFreeImageMapDisplay_Load")
+        Return frm
+    End Function
+
+    ''' <summary>Loads the grid with a two-class colour table, as File > Open > Raster Image does.</summary>
+    Private Sub LoadGrid(ByVal frm As frmSpatialDataViewer)
+        Dim cells(399) As Short
+        For k As Integer = 0 To 399
+            cells(k) = CShort(10 * (k \ 20) + k Mod 20)
+        Next
+        MapIO.writeArrayToBilFile(Dir & "grid.bil", cells, New BilHeader With {.ncols = 20, .nrows = 20, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 19.5})
+        File.WriteAllLines(Dir & "grid.clr", {"From" & vbTab & "To" & vbTab & "Red" & vbTab & "Green" & vbTab & "Blue" & vbTab & "Label",
+                                             "0" & vbTab & "99" & vbTab & "200" & vbTab & "200" & vbTab & "200" & vbTab & "low",
+                                             "100" & vbTab & "209" & vbTab & "0" & vbTab & "0" & vbTab & "255" & vbTab & "high"})
+        GraphicFuncsFree.LoadImage2(frm, Dir & "grid.bil", 1, Dir & "grid.clr")
+    End Sub
+
+    <Fact>
+    Public Sub ShowLabels_LabelsAVectorLyingUnderARaster()
+        File.WriteAllLines(Dir & "squares.bna", {"""1"",""inside"",5", "5,5", "5,10", "10,10", "10,5", "5,5",
+                                                 """2"",""outside"",5", "22,5", "22,10", "27,10", "27,5", "22,5"})
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        GraphicFuncsFree.LoadUniClassVectorMap(frm, Dir & "squares.bna")
+        LoadGrid(frm)
+        frm.ClickedMap = 1
+        Run(frm, "ToolStripMenuItemMoveDown_Click")
+        frm.ClickedMap = 2
+        Answering(Sub(f)
+                      Dim labels As frmDefineLabels = CType(f, frmDefineLabels)
+                      labels.cmbField.SelectedItem = "SEC_ID"
+                      labels.btnOK.PerformClick()
+                  End Sub, Sub() Run(frm, "ToolStripMenuItemShowLabels_Click"))
+        Assert.Equal(2, frm.MapDisplayDataType(2))
+        Assert.True(frm.ShowLabel(1))
+        Assert.True(frm.VectorMaps(1).LabelGraphicsInfo.ShowLabel)
+        Assert.Equal({"inside", "outside"}, frm.VectorMaps(1).Labels.Skip(1).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub NewVectorFile_DigitisedPolygonStaysInTheOneLayerAndFramesFullExtent()
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        Answering(Sub(f)
+                      Dim newFile As frmNewVectorFile = CType(f, frmNewVectorFile)
+                      newFile.txtOutputFileName.Text = Dir & "digitised.shp"
+                      newFile.btnOK.PerformClick()
+                  End Sub, Sub() Run(frm, "ToolStripButtonNewVectorFile_Click"))
+        For Each click As Point In {New Point(100, 100), New Point(300, 120), New Point(200, 300)}
+            Run(frm, "PictureBox1_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, click.X, click.Y, 0))
+        Next
+        Run(frm, "PictureBox1_MouseDown", New MouseEventArgs(MouseButtons.Right, 1, 200, 300, 0))
+        Run(frm, "ToolStripButtonZoomExtent_Click")
+
+        Assert.Equal(1, frm.NumberOfVectorMaps)
+        Assert.Equal(1, frm.VectorMapIndexBeingEdited)
+        Assert.Equal(1, frm.MapDisplayIndex(1))
+        Assert.Equal(1, frm.VectorMaps(1).NumFeatures)
+        Assert.Equal(Dir & "digitised.shp", frm.VectorMaps(1).MapFileName)
+        Dim xs As Double() = {1, 2, 3}.Select(Function(v) frm.VectorMaps(1).FeatureVertices(1, v)).ToArray()
+        Dim ys As Double() = {1, 2, 3}.Select(Function(v) frm.VectorMaps(1).FeatureVertices(2, v)).ToArray()
+        Assert.Equal(CSng(xs.Min), frm.ZoomParameters.ZoomXulGeo)
+        Assert.Equal(CSng(xs.Max), frm.ZoomParameters.ZoomXlrGeo)
+        Assert.Equal(CSng(ys.Max), frm.ZoomParameters.ZoomYulGeo)
+        Assert.Equal(CSng(ys.Min), frm.ZoomParameters.ZoomYlrGeo)
+    End Sub
+
+    <Fact>
+    Public Sub EditMapTitle_ShowsTheTitleAndTheMenuChecksFollowTheViewer()
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        Assert.True(frm.ShowLegendToolStripMenuItem.Checked)
+        Assert.False(frm.ShowMapTitleToolStripMenuItem.Checked)
+        Answering(Sub(f)
+                      Dim input As frmTextBoxInput = CType(f, frmTextBoxInput)
+                      input.txtInput.Text = "Rainfall"
+                      input.btnOK.PerformClick()
+                  End Sub, Sub() Run(frm, "EditMapTitleToolStripMenuItem_Click"))
+        Assert.Equal("Rainfall", frm.MapTitle)
+        Assert.True(frm.ShowMapTitle)
+        Assert.True(frm.ShowMapTitleToolStripMenuItem.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub Raster_CellsAreDrawnOnTheHeaderCellEdgesAndTheStatusBarReadsThem()
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        LoadGrid(frm)
+        frm.SelectedMap = 1
+        Using bmp As New Bitmap(frm.PictureBox1.Width, frm.PictureBox1.Height), g As Graphics = Graphics.FromImage(bmp)
+            Run(frm, "PictureBox1_Paint", New PaintEventArgs(g, New Rectangle(0, 0, bmp.Width, bmp.Height)))
+        End Using
+        Dim drawn As Rectangle = frm.RasterMaps(1).Target_Rect
+        Assert.Equal(New Rectangle(0, 0, 20, 20), frm.RasterMaps(1).Source_Rect)
+        Assert.InRange(drawn.Left, GraphicFuncsFree.ScreenXfree(0, frm) - 1, GraphicFuncsFree.ScreenXfree(0, frm) + 1)
+        Assert.InRange(drawn.Right, GraphicFuncsFree.ScreenXfree(20, frm) - 1, GraphicFuncsFree.ScreenXfree(20, frm) + 1)
+        Assert.InRange(drawn.Top, GraphicFuncsFree.ScreenYfree(20, frm) - 1, GraphicFuncsFree.ScreenYfree(20, frm) + 1)
+        Assert.InRange(drawn.Bottom, GraphicFuncsFree.ScreenYfree(0, frm) - 1, GraphicFuncsFree.ScreenYfree(0, frm) + 1)
+
+        ' Row 12, column 9 spans x 9 to 10 and y 7 to 8; the cursor is near its lower right corner.
+        Run(frm, "PictureBox1_MouseMove", New MouseEventArgs(MouseButtons.None, 0, CInt(GraphicFuncsFree.ScreenXfree(9.85, frm)), CInt(GraphicFuncsFree.ScreenYfree(7.15, frm)), 0))
+        Assert.Equal("Value: 129", frm.StatusLabel_Value.Text)
+    End Sub
+
+End Class
