@@ -956,12 +956,12 @@ Partial Public Class frmSpatialDataViewer
                     Dim EditColIndex As Integer
                     ' EditRowIndex follows the horizontal position and is bounded by ncols, while
                     ' EditColIndex follows the vertical position and is bounded by nrows, so the
-                    ' raster arrays are indexed (x, y). The "/" gives a Double that is rounded to
-                    ' even when stored as Integer. With Source_Rect.X 100, Width 200,
-                    ' Target_Rect.X 0, Width 400 and e.X 150, the cell is 100 + 200*150/400 = 175.
-                    ' With e.X 151 the result is 175.5, which becomes 176.
-                    EditRowIndex = RasterMaps(MapDisplayIndex(SelectedMap)).Source_Rect.X + RasterMaps(MapDisplayIndex(SelectedMap)).Source_Rect.Width * (e.X - RasterMaps(MapDisplayIndex(SelectedMap)).Target_Rect.X) / RasterMaps(MapDisplayIndex(SelectedMap)).Target_Rect.Width
-                    EditColIndex = RasterMaps(MapDisplayIndex(SelectedMap)).Source_Rect.Y + RasterMaps(MapDisplayIndex(SelectedMap)).Source_Rect.Height * (e.Y - RasterMaps(MapDisplayIndex(SelectedMap)).Target_Rect.Y) / RasterMaps(MapDisplayIndex(SelectedMap)).Target_Rect.Height
+                    ' raster arrays are indexed (x, y). Int drops the fraction, since the target
+                    ' rectangle runs from the edge of the first cell. With Source_Rect.X 100, Width
+                    ' 200, Target_Rect.X 0, Width 400 and e.X 150, the cell is 100 + 200*150/400 =
+                    ' 175. With e.X 151 the result is 175.5, still cell 175.
+                    EditRowIndex = Int(RasterMaps(MapDisplayIndex(SelectedMap)).Source_Rect.X + RasterMaps(MapDisplayIndex(SelectedMap)).Source_Rect.Width * (e.X - RasterMaps(MapDisplayIndex(SelectedMap)).Target_Rect.X) / RasterMaps(MapDisplayIndex(SelectedMap)).Target_Rect.Width)
+                    EditColIndex = Int(RasterMaps(MapDisplayIndex(SelectedMap)).Source_Rect.Y + RasterMaps(MapDisplayIndex(SelectedMap)).Source_Rect.Height * (e.Y - RasterMaps(MapDisplayIndex(SelectedMap)).Target_Rect.Y) / RasterMaps(MapDisplayIndex(SelectedMap)).Target_Rect.Height)
 
                     Dim numrowChanged, numColsChanged As Integer
                     numColsChanged = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageLRzoomCol - RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomCol + 1

@@ -206,8 +206,8 @@ Partial Class frmSpatialDataViewer
 
                         Dim ix As Integer
                         Dim iy As Integer
-                        ix = CInt(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.X + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Width * (e.X - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.X)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Width)
-                        iy = CInt(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Y + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Height * (e.Y - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Height)
+                        ix = Int(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.X + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Width * (e.X - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.X)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Width)
+                        iy = Int(Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Y + (Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Source_Rect.Height * (e.Y - Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Y)) / Me.RasterMaps(Me.MapDisplayIndex(SelectedMap)).Target_Rect.Height)
                         Dim ncolzoom As Integer
                         Dim nrowzoom As Integer
                         ncolzoom = RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageLRzoomCol - RasterMaps(MapDisplayIndex(SelectedMap)).ZoomParams.ImageULzoomCol + 1     '// number of columns in zoom image
