@@ -11,7 +11,6 @@ Imports gisfunctions.gisTypes
 ''' from (0.5, 19.5) to (19.5, 0.5), so the cell edges fall on whole degrees from 0 to 20.
 ''' </summary>
 Public Class MapViewerTests
-    Implements IDisposable
 
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "mapviewertests_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
 
@@ -20,10 +19,6 @@ Public Class MapViewerTests
         WRSI.ProgramSettingsFilesDirectory = Dir
         WRSI.ProgramApplicationDataDirectory = Dir
         WRSI.WRSITempDir = Dir
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Dir, True)
     End Sub
 
     ''' <summary>Runs a private handler of the viewer with the given event arguments.</summary>
