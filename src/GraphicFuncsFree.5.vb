@@ -267,7 +267,7 @@ Partial Module GraphicFuncsFree
         img = New Bitmap(adisplay.PictureBox1.Width, adisplay.PictureBox1.Height)
         Dim newdisplay As Graphics = Graphics.FromImage(img)
         PaintPicBoxByteGeneric0(newdisplay, adisplay)
-        img.Save(filetosave, ImageFormat.Png)
+        img.Save(filetosave.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Png)
 
         
 
@@ -540,7 +540,7 @@ Partial Module GraphicFuncsFree
         PaintPicBoxByteGeneric0(newdisplay, adisplay)
         ' The bitmap is still rendered when SaveGraphic is false, but no file is written.
         If SaveGraphic Then
-            img.Save(filetosave, ImageFormat.Png)
+            img.Save(filetosave.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Png)
         End If
 
         adisplay.PictureBox1.Refresh()
@@ -752,7 +752,7 @@ Partial Module GraphicFuncsFree
         PaintPicBoxByteGeneric0(newdisplay, adisplay)
         ' The bitmap is still rendered when SaveGraphic is false, but no file is written.
         If SaveGraphic Then
-            img.Save(filetosave, ImageFormat.Png)
+            img.Save(filetosave.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Png)
         End If
 
         adisplay.PictureBox1.Refresh()

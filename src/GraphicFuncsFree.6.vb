@@ -179,7 +179,7 @@ Partial Module GraphicFuncsFree
         msMapImage = New Bitmap(adisplay.PictureBox1.Width, adisplay.PictureBox1.Height)
         gg = Graphics.FromImage(msMapImage)
         PaintPicBoxByteGeneric0(gg, adisplay)
-        msMapImage.Save(filenameforImage, Imaging.ImageFormat.Png)
+        msMapImage.Save(filenameforImage.Replace("\", IO.Path.DirectorySeparatorChar), Imaging.ImageFormat.Png)
         adisplay.PictureBox1.Refresh()
 
         If displaygraphic = True Then
@@ -388,7 +388,7 @@ Partial Module GraphicFuncsFree
         gg = Graphics.FromImage(msMapImage)
         PaintPicBoxByteGeneric0(gg, adisplay)
         If SaveGraphic Then
-            msMapImage.Save(filenameforImage, Imaging.ImageFormat.Png)
+            msMapImage.Save(filenameforImage.Replace("\", IO.Path.DirectorySeparatorChar), Imaging.ImageFormat.Png)
         End If
         adisplay.PictureBox1.Refresh()
         adisplay.Refresh()

@@ -167,6 +167,10 @@ Public Class PathCaseTests
 
         ' The map window opens only when the map's colour table is found.
         Assert.True(mapShown)
+        ' Its picture is saved in the output folder, not in a file named with backslashes.
+        Dim pictures() As String = Directory.GetFiles(Dir, "*.png").Select(Function(f) f.Substring(Dir.Length)).ToArray()
+        Assert.NotEmpty(pictures)
+        Assert.DoesNotContain(pictures, Function(p) p.Contains("\"))
     End Sub
 
     <Fact>
