@@ -184,20 +184,32 @@ Public Class GISFunctionsAccess
     ''' 0 is ordinary and 1 simple kriging; variomodel indexes the variogram list (see
     ''' Interpolate.Semivariance); searchradius and range are km; blocksize (degrees, 0 for point
     ''' kriging) is sampled by numXSamples by numYSamples points.
+    ''' kmethod 2 is indicator kriging at one threshold, the median of the stations (there is no
+    ''' threshold to choose): each station becomes 1 where its value is at or below the median and
+    ''' 0 above it, these indicators are ordinary-kriged with the variogram given, and each cell
+    ''' gets the probability, in percent (0 to 100), that its value is at or below the median.
     ''' </summary>
     Public Sub KrigeAndWrite(ByVal stnfile As String, ByVal outbilfile As String, ByVal sampfile As String, ByVal minstations As Integer, ByVal maxstations As Integer, ByVal searchradius As Double,
                              ByVal kmethod As Integer, ByVal blocksize As Double, ByVal variomodel As Integer, ByVal nuggetvalue As Double, ByVal sillvalue As Double, ByVal rangevalue As Double,
                              ByVal missingval_from_val As Integer, ByVal missingval_to_val As Integer, ByVal numXSamples As Integer, ByVal numYSamples As Integer, ByVal minallowablevalue As Double, ByVal maxallowablevalue As Double)
         CurrentProcess = "Kriging " & Path.GetFileName(stnfile)
-        If kmethod <> 0 AndAlso kmethod <> 1 Then
-            ErrorMessage &= "Only ordinary and simple kriging can be run." & vbCrLf
+        If kmethod < 0 OrElse kmethod > 2 Then
+            ErrorMessage &= "Only ordinary, simple and indicator kriging can be run." & vbCrLf
             Return
         End If
         Dim st As Interpolate.StationSet = ReadStations(stnfile, ",", missingval_from_val, missingval_to_val)
         Dim hdr As BilHeader = GridHeader(sampfile, 0, 0, 0, 0, 0)
         If st Is Nothing OrElse hdr.ncols = 0 Then Return
+        Dim indicator As Boolean = (kmethod = 2)
+        If indicator Then
+            Dim sorted() As Double = st.Z.Skip(1).Take(st.N).OrderBy(Function(z) z).ToArray
+            Dim median As Double = (sorted((st.N - 1) \ 2) + sorted(st.N \ 2)) / 2
+            st.Z = st.Z.Select(Function(z) If(z <= median, 1.0, 0.0)).ToArray
+            kmethod = 0
+        End If
         Dim mean As Double = st.Z.Skip(1).Take(st.N).Average
         Dim v() As Double = Interpolate.EstimateGrid(hdr, Function(x, y) Interpolate.Krige(st, x, y, minstations, maxstations, searchradius, kmethod, blocksize, numXSamples, numYSamples, variomodel, nuggetvalue, sillvalue, rangevalue, mean))
+        If indicator Then v = v.Select(Function(p) 100 * Math.Min(Math.Max(p, 0), 1)).ToArray
         WriteGrid(outbilfile, v, hdr, missingval_from_val, If(minallowablevalue = -9999999, Short.MinValue, minallowablevalue), If(maxallowablevalue = -9999999, Short.MaxValue, maxallowablevalue))
     End Sub
 

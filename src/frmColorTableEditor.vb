@@ -554,7 +554,7 @@ Public Class frmColorTableEditor
     ''' <summary>
     ''' The swatch in subitem 6 is rebuilt from subitems 2 to 4, which must hold 0 to 255.
     ''' </summary>
-    Public Sub UpdateItemColor(ByRef objItem As ListViewItem)
+    Public Sub UpdateItemColor(ByVal objItem As ListViewItem)
         Dim R As Integer = CInt(objItem.SubItems(2).Text)
         Dim G As Integer = CInt(objItem.SubItems(3).Text)
         Dim B As Integer = CInt(objItem.SubItems(4).Text)

@@ -134,9 +134,16 @@ Public Class frmImportVectortoRaster
         Return True
     End Function
 
+    ''' <summary>
+    ''' Reads the vector file into amap; False when it cannot be read.
+    ''' </summary>
+    Protected Overridable Function ReadVectorInput(ByRef amap As VectorMapSet) As Boolean
+        Return MapIO.ReadVectorFile(amap, txtVectorFile.Text)
+    End Function
+
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim amap As VectorMapSet
-        If txtOutput.Text = "" OrElse Not MapIO.ReadVectorFile(amap, txtVectorFile.Text) Then
+        If txtOutput.Text = "" OrElse Not ReadVectorInput(amap) Then
             MsgBox("Please select a readable vector file and an output file.", MsgBoxStyle.Exclamation, "Vector to Raster")
             Exit Sub
         End If

@@ -179,4 +179,8 @@ Public Class frmKrigingInterpolation
                               minallowablevalue, maxallowablevalue)
         End If
     End Sub
+
+    Private Sub BtnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancel.Click
+        Me.Close()
+    End Sub
 End Class

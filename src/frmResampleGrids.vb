@@ -91,8 +91,8 @@ Public Class frmResampleGrids
                 ' 103.
                 Dim idatavals() As Short = New Short(sampleheader.ncols * sampleheader.nrows - 1) {}
 
-                For ic As Integer = 0 To arr2.GetUpperBound(0) - 1
-                    For ir As Integer = 0 To arr2.GetUpperBound(1) - 1
+                For ic As Integer = 0 To arr2.GetUpperBound(0)
+                    For ir As Integer = 0 To arr2.GetUpperBound(1)
                         idatavals(ir * sampleheader.ncols + ic) = arr2(ic, ir)
                     Next
                 Next
