@@ -192,6 +192,7 @@ Partial Public Class ConsoleWindow
                                 End If
                                 fileHeader.byteorder = "I"
 
+                                Directory.CreateDirectory(.FinalDataDirectory)
                                 gisfunctions.MapIO.WriteArrayToOptimumIntBilFile(tfwname, dekadArray, fileHeader)
                                 ConsoleMessage = "Created file: " & Path.GetFileName(tfwname) & vbNewLine
                                 ConsoleMessageLog &= ConsoleMessage
@@ -237,6 +238,7 @@ Partial Public Class ConsoleWindow
                                 ' filled penFileHeader.
                                 penFileHeader.byteorder = "I"
 
+                                Directory.CreateDirectory(.FinalDataDirectory)
                                 gisfunctions.MapIO.WriteArrayToOptimumIntBilFile(tfwname, pentadArray, penFileHeader)
                                 ConsoleMessage = "Created file: " & Path.GetFileName(tfwname) & vbNewLine
                                 ConsoleMessageLog &= ConsoleMessage
@@ -354,6 +356,7 @@ Partial Public Class ConsoleWindow
                                 ' filled the header.
                                 fileHeader.byteorder = "I"
 
+                                Directory.CreateDirectory(.FinalDataDirectory)
                                 gisfunctions.MapIO.WriteArrayToOptimumIntBilFile(tfwname, dekadArray, fileHeader)
                                 ConsoleMessage = "Created file: " & Path.GetFileName(tfwname) & vbNewLine
                                 ConsoleMessageLog &= ConsoleMessage
@@ -394,6 +397,7 @@ Partial Public Class ConsoleWindow
                                 End If
                                 penFileHeader.byteorder = "I"
 
+                                Directory.CreateDirectory(.FinalDataDirectory)
                                 gisfunctions.MapIO.WriteArrayToOptimumIntBilFile(tfwname, pentadArray, penFileHeader)
                                 ConsoleMessage = "Created file: " & Path.GetFileName(tfwname) & vbNewLine
                                 ConsoleMessageLog &= ConsoleMessage

@@ -17,6 +17,7 @@ Partial Public Class ConsoleWindow
     ''' </summary>
     Private Sub ConsoleWindow_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim job As ThreadStart
+        UsePublicMessage = False
         wrapper.allftpdownloadinfo = allftpdownloadinfo
         wrapper.alldecompressioninfo = alldecompressioninfo
         wrapper.DataReader_MyDataFolder = DataReader_MyDataFolder

@@ -5,7 +5,8 @@ Partial Public Class ConsoleWindow
     'Sets up the location where the mainform is created from
     Public Shared FromForm As GeoCLIMmainForm
     ''' <summary>
-    ''' This is Shared, so it applies to every console window at once.
+    ''' This is Shared, so it applies to every console window at once; each window's Load clears
+    ''' it, and a batch IMPORT sets it for the rest of that run.
     ''' </summary>
     Public Shared UsePublicMessage As Boolean = False
     Private thisprocess As Integer

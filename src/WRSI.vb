@@ -485,8 +485,8 @@ Partial Module WRSI
     End Function
 
     ''' <summary>
-    ''' Entries are appended to BatchAutoSettings and never cleared, so a second call adds the same
-    ''' jobs again. Slot 0 is never filled.
+    ''' BatchAutoSettings is read afresh from the schedule file on each call. Slot 0 is never
+    ''' filled.
     ''' </summary>
     Public Function ReadBatchAutoSettings()
         Dim readAutoSettingsfile As String = ProgramSettingsFilesDirectory & "GeoCLIM_AutoBatchSettings.txt"
@@ -506,6 +506,7 @@ Partial Module WRSI
 
         Set_Now_KeyWords()
 
+        BatchAutoSettings = Nothing
         inputline = ""
 
         groupcount = 0

@@ -8,6 +8,12 @@ Public Class frmBatchAssist1
   Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
     WRSI.BatchAssistStep2b.StartPosition = FormStartPosition.CenterScreen
     WRSI.BatchAssistStep3.StartPosition = FormStartPosition.CenterScreen
+    ' Step 3's GeoCLIM dataset combo lists the rainfall datasets, whose settings fill its grid
+    ' fields.
+    WRSI.BatchAssistStep3.cmbClimateDatasets.Items.Clear()
+    For i As Integer = 1 To WRSI.ClimateParamDatasetOptions.GetUpperBound(0)
+      If WRSI.ClimateParamDatasetOptions(i).DataType = ClimateDataType.ppt Then WRSI.BatchAssistStep3.cmbClimateDatasets.Items.Add(WRSI.ClimateParamDatasetOptions(i).DatasetName)
+    Next
     ' With no option checked, Next does nothing and this step stays open.
     If optCalcIRE.Checked Then
       WRSI.BatchAssistStep2b.Label2.Text = "Select the time period you want to blend Grids+Stations for:"

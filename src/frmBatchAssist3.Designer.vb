@@ -144,7 +144,7 @@ Partial Class frmBatchAssist3
         '
         'cmdNext
         '
-        Me.cmdNext.Location = New System.Drawing.Point(328, 565)
+        Me.cmdNext.Location = New System.Drawing.Point(328, 637)
         Me.cmdNext.Name = "cmdNext"
         Me.cmdNext.Size = New System.Drawing.Size(80, 24)
         Me.cmdNext.TabIndex = 33
@@ -693,7 +693,7 @@ Partial Class frmBatchAssist3
         Me.GroupBoxOutputs.Controls.Add(Me.Label12)
         Me.GroupBoxOutputs.Controls.Add(Me.txtOutputPrefix)
         Me.GroupBoxOutputs.Controls.Add(Me.Label13)
-        Me.GroupBoxOutputs.Location = New System.Drawing.Point(7, 283)
+        Me.GroupBoxOutputs.Location = New System.Drawing.Point(7, 355)
         Me.GroupBoxOutputs.Name = "GroupBoxOutputs"
         Me.GroupBoxOutputs.Size = New System.Drawing.Size(455, 275)
         Me.GroupBoxOutputs.TabIndex = 11
@@ -889,7 +889,7 @@ Partial Class frmBatchAssist3
         '
         'cmdPrevious
         '
-        Me.cmdPrevious.Location = New System.Drawing.Point(12, 565)
+        Me.cmdPrevious.Location = New System.Drawing.Point(12, 637)
         Me.cmdPrevious.Name = "cmdPrevious"
         Me.cmdPrevious.Size = New System.Drawing.Size(80, 24)
         Me.cmdPrevious.TabIndex = 31
@@ -902,7 +902,7 @@ Partial Class frmBatchAssist3
         '
         'btnCancel
         '
-        Me.btnCancel.Location = New System.Drawing.Point(170, 564)
+        Me.btnCancel.Location = New System.Drawing.Point(170, 636)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(80, 24)
         Me.btnCancel.TabIndex = 32
@@ -1263,7 +1263,7 @@ Partial Class frmBatchAssist3
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(471, 602)
+        Me.ClientSize = New System.Drawing.Size(471, 674)
         Me.Controls.Add(Me.lblCointerpType)
         Me.Controls.Add(Me.cmbCointerpType)
         Me.Controls.Add(Me.txtDefinePixelSize)

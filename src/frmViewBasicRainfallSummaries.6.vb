@@ -40,15 +40,6 @@ Partial Public Class frmViewBasicRainfallSummaries
             SelectedDate.Month = CType(cmbMonthFrom.Text, Integer)
             SelectedDate.Year = CType(cmbYearFrom.Text, Integer)
 
-            ' selectedRegion must already be set, because both paths are built from it before
-            ' cmbRegion is read again below.
-            CurrentFile = selectedRegion.WRSIDataFolder & "\NDVI\" & "" & _
-                        MakeDekadDateFileName("YYYYEK", SelectedDate, "emodis", ".bil")
-            ' The average uses a name pattern without the YYYY part, so its path does not depend
-            ' on the selected year.
-            AvgFile = selectedRegion.WRSIDataFolder & "\NDVI\" & "" & _
-                     MakeDekadDateFileName("EK", SelectedDate, "emodis", ".bil")
-
             If Me.cmbRegion.SelectedIndex <> -1 Then
                 Dim myerrors As String()
                 selectedRegion = ReadARegion(Me.cmbRegion.Text, myerrors)
@@ -58,6 +49,13 @@ Partial Public Class frmViewBasicRainfallSummaries
                     selectedRegion = Nothing
                     Exit Function
                 End If
+                ' Both paths are built from the region just read.
+                CurrentFile = selectedRegion.WRSIDataFolder & "\NDVI\" & "" & _
+                            MakeDekadDateFileName("YYYYEK", SelectedDate, "emodis", ".bil")
+                ' The average uses a name pattern without the YYYY part, so its path does not
+                ' depend on the selected year.
+                AvgFile = selectedRegion.WRSIDataFolder & "\NDVI\" & "" & _
+                         MakeDekadDateFileName("EK", SelectedDate, "emodis", ".bil")
                 ' Full image uses the current file's own grid, and the region coverage check below
                 ' is then skipped.
                 If Me.chkViewFullImage.Checked Then

@@ -22,7 +22,8 @@ Partial Public Class frmViewBasicRainfallSummaries
         FromDayGlobal = Val(cmbDekadFrom.Text) * 10 - 3
         ToDayGlobal = Val(cmbDekadTo.Text) * 10 - 3
         RemoveHandler cmbDekadFrom.SelectedIndexChanged, AddressOf cmbDekadFrom_SelectedIndexChanged
-        cmbTimeInterval.SelectedItem = atimeinterval.ToString
+        ' The NDVI grids are dekadal, whatever the rainfall dataset's interval.
+        cmbTimeInterval.SelectedItem = If(ViewingNDVI, "Dekad", atimeinterval.ToString)
         AddHandler cmbDekadFrom.SelectedIndexChanged, AddressOf cmbDekadFrom_SelectedIndexChanged
         If Not File.Exists(inifile) Then
             inifile = ProgramApplicationDataDirectory & "rainfallsummaries.ini"
@@ -62,6 +63,18 @@ Partial Public Class frmViewBasicRainfallSummaries
                 End Select
             End With
         Next
+        ' The NDVI view shows one dekad at a time: Show runs Show1Dekad_NDVI on the From dekad
+        ' and the step buttons move it, in place of OK, which sums the rainfall dataset. Its two
+        ' colour tables are set nowhere else, so they are colour ramps of 10 classes.
+        If ViewingNDVI Then
+            processBatch.wrapper.NDVI17ColorTable = "brown to yellow to green:10"
+            processBatch.wrapper.NDVI17diffColorTable = "brown to yellow to green:10"
+            chk1dekadOnly.Checked = True
+            cmdOK.Visible = False
+            btnShow1dekad.Visible = True
+            btnPreviousDekad.Visible = True
+            btnNextDekad.Visible = True
+        End If
     End Sub
 
 End Class

@@ -604,7 +604,7 @@ Partial Class frmViewBasicRainfallSummaries
         'btnShow1dekad
         '
         Me.btnShow1dekad.Enabled = False
-        Me.btnShow1dekad.Location = New System.Drawing.Point(274, 599)
+        Me.btnShow1dekad.Location = New System.Drawing.Point(67, 337)
         Me.btnShow1dekad.Name = "btnShow1dekad"
         Me.btnShow1dekad.Size = New System.Drawing.Size(42, 19)
         Me.btnShow1dekad.TabIndex = 95
@@ -614,7 +614,7 @@ Partial Class frmViewBasicRainfallSummaries
         'btnNextDekad
         '
         Me.btnNextDekad.Enabled = False
-        Me.btnNextDekad.Location = New System.Drawing.Point(322, 599)
+        Me.btnNextDekad.Location = New System.Drawing.Point(115, 337)
         Me.btnNextDekad.Name = "btnNextDekad"
         Me.btnNextDekad.Size = New System.Drawing.Size(25, 19)
         Me.btnNextDekad.TabIndex = 96
@@ -624,7 +624,7 @@ Partial Class frmViewBasicRainfallSummaries
         'btnPreviousDekad
         '
         Me.btnPreviousDekad.Enabled = False
-        Me.btnPreviousDekad.Location = New System.Drawing.Point(243, 599)
+        Me.btnPreviousDekad.Location = New System.Drawing.Point(36, 337)
         Me.btnPreviousDekad.Name = "btnPreviousDekad"
         Me.btnPreviousDekad.Size = New System.Drawing.Size(25, 19)
         Me.btnPreviousDekad.TabIndex = 97

@@ -1,0 +1,262 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports GeoCLIMv1
+Imports gisfunctions
+Imports gisfunctions.gisTypes
+
+''' <summary>
+''' Data, download, schedule and batch jobs, each run through the menu handler, form or console
+''' the user reaches. Paths are lower case because the batch reader lower-cases its arguments.
+''' </summary>
+Public Class DataJobTests
+    Implements IDisposable
+
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "datajobtests_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private ReadOnly Grid As New BilHeader With {.ncols = 2, .nrows = 1, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 0.5}
+    Private Server As Process
+
+    Public Sub New()
+        Directory.CreateDirectory(Dir & "temp")
+        WRSI.ProgramSettingsFilesDirectory = Dir
+        WRSI.ProgramApplicationDataDirectory = Dir
+        WRSI.WRSITempDir = Dir & "temp" & Path.DirectorySeparatorChar
+        WRSI.KEYWORDS = New DictionaryEntry(0) {}
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Server IsNot Nothing AndAlso Not Server.HasExited Then Server.Kill()
+    End Sub
+
+    ''' <summary>Runs a private event handler of the form.</summary>
+    Private Shared Sub Run(ByVal frm As Object, ByVal handler As String)
+        frm.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Runs run() while a timer hands each open form of type T to answer and closes message boxes;
+    ''' after 30 s those forms and every dialog are closed, so that no test waits for ever.
+    ''' </summary>
+    Private Shared Sub Answering(Of T As Form)(ByVal answer As Action(Of T), ByVal run As Action)
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Using tmr As New Timer With {.Interval = 100}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                         If clock.Elapsed.TotalSeconds > 30 AndAlso (f.Modal OrElse TypeOf f Is T) Then
+                                             f.Close()
+                                         ElseIf TypeOf f Is T AndAlso f.Visible Then
+                                             answer(CType(f, T))
+                                         ElseIf f.Modal AndAlso f.GetType().Name.Contains("MessageBox") Then
+                                             f.Close()
+                                         End If
+                                     Next
+                                 End Sub
+            tmr.Start()
+            run()
+        End Using
+    End Sub
+
+    Private Function WriteGrid(ByVal name As String, ByVal cells() As Short, Optional ByVal hdr As BilHeader = Nothing) As String
+        MapIO.writeArrayToBilFile(Dir & name, cells, If(hdr.ncols = 0, Grid, hdr))
+        Return Dir & name
+    End Function
+
+    Private Shared Function ReadGrid(ByVal file As String) As Single()
+        Dim cells() As Single = Nothing
+        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
+        Return cells
+    End Function
+
+    ''' <summary>Starts Python's http.server over folder on a free port of 127.0.0.1 and returns its address.</summary>
+    Private Function StartHttpServer(ByVal folder As String) As String
+        Dim free As New TcpListener(IPAddress.Loopback, 0)
+        free.Start()
+        Dim port As Integer = CType(free.LocalEndpoint, IPEndPoint).Port
+        free.Stop()
+        Server = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m http.server " & port & " --bind 127.0.0.1 -d """ & folder & """") With {.UseShellExecute = False})
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Do
+            Try
+                Using probe As New TcpClient("127.0.0.1", port)
+                End Using
+                Exit Do
+            Catch ex As SocketException When clock.Elapsed.TotalSeconds < 10
+                Threading.Thread.Sleep(100)
+            End Try
+        Loop
+        Return "http://127.0.0.1:" & port
+    End Function
+
+    <Fact>
+    Public Sub DownloadByDate_DailyPetOfAFreshWorkspace_IsSummedIntoTheNewDatasetFolder()
+        ' Ten daily grids of 2.50 and 1.00 (scaled by 100), each in its own archive.
+        Directory.CreateDirectory(Dir & "served")
+        For dayOfDekad As Integer = 1 To 10
+            Dim name As String = "et2401" & dayOfDekad.ToString("00")
+            Using zip As New Ionic.Zip.ZipFile
+                zip.AddFile(WriteGrid(name & ".bil", {250S, 100S}), "")
+                zip.AddFile(Dir & name & ".hdr", "")
+                zip.Save(Dir & "served" & Path.DirectorySeparatorChar & name & ".zip")
+            End Using
+        Next
+        File.WriteAllLines(Dir & "ftpdataregion.txt", {
+            "BEGIN REGION Local DEFAULTREGION", "FTPINFO PETDEKAD", "  remotehost " & StartHttpServer(Dir & "served"), "  remotedirectory /",
+            "  username anonymous", "  password password", "  filedateformat YYMMDD", "  fileprefix et", "  filesuffix .zip",
+            "  uncompresseddataformat bil", "  uncompresseddatadateformat YYMMDD", "  uncompresseddataprefix et", "  uncompresseddatasuffix .bil",
+            "  finaldateformat YYYYEK", "  finaldirectory """ & Dir & "climate" & Path.DirectorySeparatorChar & "pet_dekadal" & Path.DirectorySeparatorChar & """",
+            "  finalprefix PET", "  finalsuffix .bil", "  datascalefactor 100", "  dataparameter Evapotranspiration", "END FTPINFO", "END REGION"})
+        Dim opts As New DownloadOptions With {.DataParameters = {Nothing, "Evapotranspiration"}, .Data_Duration = DataDuration.Dekad,
+                                              .ToDate = New ADate With {.Year = 2024, .Month = 1, .Day = 1}, .NumDekads = 0}
+
+        Answering(Of ConsoleWindow)(Sub(console) If console.wrapper.ThreadComplete Then console.Close(),
+                                    Sub() InternetFunctions.DownloadDatasets(opts, True))
+
+        Assert.Equal(New Single() {25, 10}, ReadGrid(Dir & "climate/pet_dekadal/PET202401.bil"))
+    End Sub
+
+    <Fact>
+    Public Sub ViewAvailableData_ListMissingData_OfAnEmptyDataset_ListsEveryDekadOfTheYearsScanned()
+        Directory.CreateDirectory(Dir & "pet")
+        WRSI.PPTdataset = New ClimateDataset With {.DataFolder = Dir & "pet", .DataPrefix = "rain", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
+        WRSI.PETdataset = New ClimateDataset With {.DataFolder = Dir & "pet", .DataPrefix = "PET", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
+        Dim frm As New frmViewGeoCLIMdata
+        Run(frm, "frmViewGeoCLIMdata_Load")
+        frm.lstParameter.SelectedItem = "P. Evapotranspiration"
+
+        Run(frm, "btnListMissingData_Click")
+
+        Assert.Equal((2200 - 1800 + 1) * 36, frm.ListView1.Items.Count)
+        Assert.Equal("1800 Jan 1", String.Join(" ", frm.ListView1.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Take(3).Select(Function(s) s.Text)))
+        Assert.Equal("2200", frm.ListView1.Items(frm.ListView1.Items.Count - 1).Text)
+    End Sub
+
+    <Fact>
+    Public Sub EditAutoRunSettings_Twice_KeepsOneRunPerScheduleEntry()
+        File.WriteAllLines(Dir & "GeoCLIM_AutoBatchSettings.txt", {"BEGIN AUTOBATCH", "    PROCESSTITLE Download_Data",
+                                                                  "    BATCHFILE """ & Dir & "autodownload.gbl""", "    RUNTIME 07:00",
+                                                                  "    FREQUENCY DEKAD", "    FREQUENCYOFFSET 0", "END AUTOBATCH"})
+        WRSI.ReadBatchAutoSettings()
+
+        For edit As Integer = 1 To 2
+            Answering(Of frmTextEditor)(Sub(editor)
+                                            editor.ExitNow = True
+                                            editor.Close()
+                                        End Sub, Sub() Run(WRSI.mainform, "MenuItemEditAutoRunSettings_Click"))
+        Next
+
+        Assert.Equal(1, WRSI.BatchAutoSettings.GetUpperBound(0))
+        Assert.Equal(7, WRSI.BatchAutoSettings(1).RunTime.Hour)
+    End Sub
+
+    ''' <summary>Runs the batch file in a console window shown modally, as the text editor does, until its job is done.</summary>
+    Private Shared Function RunBatch(ByVal batchfile As String) As ConsoleWindow
+        Dim console As New ConsoleWindow With {.processfunction = "WRSIbatch", .CloseWhenDone = True}
+        console.wrapper.theProcess = "WRSIbatch"
+        console.wrapper.batchcommandsfile = batchfile
+        Answering(Of ConsoleWindow)(Sub(c)
+                                    End Sub, Sub() console.ShowDialog())
+        Return console
+    End Function
+
+    <Fact>
+    Public Sub BatchGridAlgebra_AfterABatchImport_ShowsItsOwnLog()
+        ' The import unpacks into the analysis region's data folder.
+        Directory.CreateDirectory(Dir & "regions")
+        File.WriteAllText(Dir & "regions" & Path.DirectorySeparatorChar & "test.region", "WRSIDataDir, " & Dir & "data")
+        WRSI.readRegions()
+        WRSI.UserModelSettings.AnalysisRegion = "test"
+        Using zip As New Ionic.Zip.ZipFile
+            zip.AddFile(WriteGrid("rain202401.bil", {1S, 2S}), "")
+            zip.AddFile(Dir & "rain202401.hdr", "")
+            zip.Save(Dir & "rain202401.zip")
+        End Using
+        File.WriteAllLines(Dir & "import.gbl", {"IMPORT DEKADAL PPT FILE """ & Dir & "rain202401.zip"""})
+        File.WriteAllLines(Dir & "double.gbl", {"BEGIN GRIDALGEBRA", "rain=""" & Dir & "rain202401.bil""", "double=rain*2",
+                                                "SAVE double """ & Dir & "double.bil""", "END GRIDALGEBRA"})
+        RunBatch(Dir & "import.gbl")
+
+        Dim algebra As ConsoleWindow = RunBatch(Dir & "double.gbl")
+
+        Assert.Equal(New Single() {2, 4}, ReadGrid(Dir & "double.bil"))
+        Assert.Contains("File Saved", algebra.rtxtMonitor.Text)
+    End Sub
+
+    <Fact>
+    Public Sub BatchAssistant_ValidateRfe_TakesTheGridFolderFromTheRainfallDataset()
+        Directory.CreateDirectory(Dir & "rain")
+        Dim datasets(2) As ClimateDataset
+        datasets(1) = New ClimateDataset With {.DatasetName = "rain_dekadal", .DataType = ClimateDataType.ppt, .DataFolder = Dir & "rain", .DataPrefix = "rain", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil", .DataMissingFrom = -9999}
+        datasets(2) = New ClimateDataset With {.DatasetName = "pet_dekadal", .DataType = ClimateDataType.pet, .DataFolder = Dir, .DataPrefix = "pet", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
+        WRSI.ClimateParamDatasetOptions = datasets
+        Dim step3 As frmBatchAssist3 = WRSI.BatchAssistStep3
+        WRSI.BatchAssistStep1.optValidateRFE.Checked = True
+        Run(WRSI.BatchAssistStep1, "cmdNext_Click")
+        Run(WRSI.BatchAssistStep2b, "cmdNext_Click")
+        Assert.Equal({"rain_dekadal"}, step3.cmbClimateDatasets.Items.Cast(Of String)().ToArray())
+        step3.cmbClimateDatasets.SelectedItem = "rain_dekadal"
+        step3.cmdUseGeoCLIMIdataDettingsr.PerformClick()
+        step3.chkst1file.Checked = False
+        step3.txtStationFolder.Text = Dir
+        step3.txtMissingValue.Text = "-9999"
+        step3.txtStationPrefix.Text = "stn"
+        step3.cmbStationDateFormat.SelectedIndex = 1
+        step3.txtStationSuffix.Text = ".csv"
+        Dim script As String = ""
+
+        Answering(Of frmTextEditor)(Sub(editor)
+                                        script = editor.RichTextBox1.Text
+                                        editor.ExitNow = True
+                                        editor.Close()
+                                    End Sub, Sub() Run(step3, "cmdNext_Click"))
+
+        Assert.StartsWith("BEGIN VALIDATERFE", script)
+        Assert.Contains("GRIDFOLDER """ & Dir & "rain\""", script)
+        Assert.Contains("GRIDDATEFORMAT YYYYEK", script)
+    End Sub
+
+    <Fact>
+    Public Sub BatchAssistant_Step3_StationFieldsLieClearOfTheOutputs()
+        Dim step3 As New frmBatchAssist3
+        For Each field As Control In {step3.txtStationPrefix, step3.cmbStationDateFormat, step3.txtStationSuffix, step3.st1txtNumHeaderLines, step3.st1txtColDek36}
+            Assert.True(step3.GroupBoxStations.Top + field.Bottom <= step3.GroupBoxOutputs.Top, field.Name & " lies under the Outputs group")
+        Next
+        Assert.True(step3.GroupBoxOutputs.Bottom <= step3.cmdNext.Top)
+    End Sub
+
+    <Fact>
+    Public Sub ViewNdvi_ShowButton_ReadsTheNdviGrids()
+        ' A region of two 1-degree cells, its mask and its NDVI folder.
+        Directory.CreateDirectory(Dir & "regions")
+        Directory.CreateDirectory(Dir & "data" & Path.DirectorySeparatorChar & "NDVI")
+        Dim mask As String = WriteGrid("mask.bil", {1S, 1S})
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "ndviland.region", {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5",
+                                                                                              "PixelLat, 1", "PixelLon, 1", "MaskName, " & mask, "WRSIDataDir, " & Dir & "data"})
+        WRSI.readRegions()
+        WRSI.UserModelSettings.AnalysisRegion = "ndviland"
+        WriteGrid("data/NDVI/emodis202401.bil", {150S, 100S})
+        WriteGrid("data/NDVI/emodis01.bil", {100S, 100S})
+        File.WriteAllLines(Dir & "rainfallsummaries.ini", {"BEGIN RAINFALLSUMMARIES", "  VECTORMAP False ", "  MASKFILE False ", "  VIEWTOTAL True", "END RAINFALLSUMMARIES"})
+        Dim shown As Boolean = False
+
+        Answering(Of frmViewBasicRainfallSummaries)(Sub(dialog)
+                                                        If Not shown Then
+                                                            shown = True
+                                                            dialog.cmbYearFrom.SelectedItem = "2024"
+                                                            dialog.cmbMonthFrom.SelectedItem = "01"
+                                                            dialog.cmbDekadFrom.SelectedItem = "1"
+                                                            dialog.btnShow1dekad.PerformClick()
+                                                            ' The map viewer of the Total view opens beside the dialog.
+                                                            For Each viewer As Form In Application.OpenForms.OfType(Of frmSpatialDataViewer)().ToList()
+                                                                viewer.Close()
+                                                            Next
+                                                        End If
+                                                        dialog.Close()
+                                                    End Sub, Sub() Run(WRSI.mainform, "MenuItemViewNDVI_Click"))
+
+        Assert.Equal(New Single() {150, 100}, ReadGrid(WRSI.WRSITempDir & "emodis2024011.bil"))
+        Assert.Equal(New Single() {150, 100}, ReadGrid(WRSI.WRSITempDir & "emodis_pct2024011.bil"))
+        Assert.Equal(New Single() {50, 0}, ReadGrid(WRSI.WRSITempDir & "emodis_dif2024011.bil"))
+    End Sub
+
+End Class
