@@ -25,12 +25,6 @@ Public Class AlgebraTests
         Return file
     End Function
 
-    Private Function ReadBack(file As String) As Single()
-        Dim cells() As Single = Nothing
-        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
-        Return cells
-    End Function
-
     Private Shared Sub AssertCells(expected() As Double, actual() As Single)
         Assert.Equal(expected.Length, actual.Length)
         For i As Integer = 0 To expected.Length - 1
@@ -50,11 +44,11 @@ Public Class AlgebraTests
         Assert.True(g.SaveAsOptimumInt("r"))
         Dim saved As String = Path.Combine(dir, "r.bil")
         Assert.Equal(saved, g.UsedVariables(g.GetVarNameIndex("r")).VarFileName)
-        AssertCells({22, 44, 65, 87, -9999, -9999}, ReadBack(saved))
+        AssertCells({22, 44, 65, 87, -9999, -9999}, ReadGrid(saved))
         Dim named As String = Path.Combine(dir, "named.bil")
         g.SetVarFileName("r", named)
         Assert.True(g.Save("r"))
-        AssertCells({22, 44, 65, 87, -9999, -9999}, ReadBack(named))
+        AssertCells({22, 44, 65, 87, -9999, -9999}, ReadGrid(named))
         ' A constant equal to the missing value is not missing data.
         g.ReadAlgebraInfo("m=-9999")
         g.ReadAlgebraInfo("t=min(a, 5) + m*0")
@@ -80,7 +74,7 @@ Public Class AlgebraTests
         Dim outFile As String = Path.Combine(dir, "out.bil")
         ImageAlgebraFunctions.ImageListFunctionsNew(files, statistic, result, outFile, Hdr(2, 1), -9999, -9999, -9999, 50, True, False)
         AssertCells({cell0, cell1}, result)
-        AssertCells({cell0, cell1}, ReadBack(outFile))
+        AssertCells({cell0, cell1}, ReadGrid(outFile))
         ' Two valid grids of three fall short of 70 percent.
         ImageAlgebraFunctions.ImageListFunctionsNew(files, statistic, result, "", Hdr(2, 1), -9999, -9999, -9999, 70, False)
         AssertCells({cell0, -9999}, result)
@@ -97,7 +91,7 @@ Public Class AlgebraTests
         ImageAlgebraFunctions.ImageListCountInRangePerDecade(files, 4, 8, 20, result, "", Hdr(2, 1), -9999, -9999, -9999, 50, False, False)
         AssertCells({0.5, 1}, result)
         ImageAlgebraFunctions.ImageListFunctionsNew(files, "anomalies", result, dir, Hdr(2, 1), -9999, -9999, -9999, 50, True)
-        AssertCells({-1, -9999}, ReadBack(Path.Combine(dir, "anom_g2.bil")))
+        AssertCells({-1, -9999}, ReadGrid(Path.Combine(dir, "anom_g2.bil")))
     End Sub
 
     <Fact>
@@ -117,10 +111,10 @@ Public Class AlgebraTests
         lut(1, 2) = 5 : lut(2, 2) = 10 : lut(3, 2) = 2
         Dim reclassed As String = Path.Combine(dir, "reclass.bil")
         ImageAlgebraFunctions.ImageReclass(Grid("in", 2, 6, -9999, 5, 2), lut, reclassed)
-        AssertCells({2, -9999, 2, 1}, ReadBack(reclassed))
+        AssertCells({2, -9999, 2, 1}, ReadGrid(reclassed))
         Dim filtered As String = Path.Combine(dir, "filtered.bil")
         Filter.LowPassFilter(Grid("f", 3, 1, 2, 3, 4, -9999, 6, 7, 8, 9), filtered, 3, StatisticType.Mean, -9999, False, True)
-        AssertCells({2, 3, 4, 4, -9999, 6, 6, 7, 8}, ReadBack(filtered))
+        AssertCells({2, 3, 4, 4, -9999, 6, 6, 7, 8}, ReadGrid(filtered))
     End Sub
 
     <Fact>
@@ -162,9 +156,9 @@ Public Class AlgebraTests
     Public Sub TrendOfEachCellIsWrittenAsR2InterceptAndSlope()
         Dim files() As String = {Grid("y1", 2, 1, 5), Grid("y2", 2, 3, -9999), Grid("y3", 2, 5, 7)}
         ImageAlgebraFunctions.ImageRegression(files, {0, 1, 2, 3}, dir & Path.DirectorySeparatorChar, "t", Hdr(2, 1), True, -9999, -9999, -9999, 50)
-        AssertCells({100, 100}, ReadBack(Path.Combine(dir, "t_r2.bil")))
-        AssertCells({-1, 4}, ReadBack(Path.Combine(dir, "t_int.bil")))
-        AssertCells({200, 100}, ReadBack(Path.Combine(dir, "t_slp.bil")))
+        AssertCells({100, 100}, ReadGrid(Path.Combine(dir, "t_r2.bil")))
+        AssertCells({-1, 4}, ReadGrid(Path.Combine(dir, "t_int.bil")))
+        AssertCells({200, 100}, ReadGrid(Path.Combine(dir, "t_slp.bil")))
     End Sub
 
     <Fact>
@@ -196,7 +190,7 @@ Public Class AlgebraTests
     Public Sub KMeansSeparatesTwoGroupsOfCells()
         Dim outFile As String = Path.Combine(dir, "clusters.bil")
         Statistics.Cluster_KMeans_Recursive_Distance({Grid("c1", 5, 10, 1, 11, 2, -1), Grid("c2", 5, 10, 1, 12, 1, 3)}, outFile, 2, 5, -1)
-        AssertCells({2, 1, 2, 1, -1}, ReadBack(outFile))
+        AssertCells({2, 1, 2, 1, -1}, ReadGrid(outFile))
     End Sub
 
     <Fact>

@@ -19,47 +19,10 @@ Public Class AnalysisToolTests
         WRSI.KEYWORDS = New DictionaryEntry(0) {}
     End Sub
 
-    Private Shared Sub Run(ByVal obj As Object, ByVal handler As String)
-        obj.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(obj, New Object() {Nothing, EventArgs.Empty})
-    End Sub
-
     Private Function WriteGrid(ByVal name As String, ByVal cells As Array, ByVal ncols As Integer) As String
         MapIO.writeArrayToBilFile(Dir & name, cells, New BilHeader With {.ncols = ncols, .nrows = cells.Length \ ncols, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 0.5})
         Return Dir & name
     End Function
-
-    Private Shared Function ReadGrid(ByVal file As String) As Single()
-        Dim cells() As Single = Nothing
-        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
-        Return cells
-    End Function
-
-    ''' <summary>
-    ''' Runs run(); each form that opens meanwhile is passed once to answer, and message boxes are
-    ''' closed. After 30 seconds the open forms are closed and the test fails.
-    ''' </summary>
-    Private Shared Sub Answering(ByVal answer As Action(Of Form), ByVal run As Action)
-        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Using tmr As New Timer With {.Interval = 50}
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                         If clock.Elapsed.TotalSeconds > 30 Then
-                                             f.Close()
-                                         ElseIf f.Visible AndAlso seen.Add(f) Then
-                                             If f.GetType().Name.Contains("MessageBox") Then
-                                                 f.Close()
-                                             Else
-                                                 f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
-                                             End If
-                                         End If
-                                     Next
-                                 End Sub
-            tmr.Start()
-            run()
-        End Using
-        Assert.True(clock.Elapsed.TotalSeconds <= 30, "a dialog was left unanswered")
-    End Sub
 
     ''' <summary>Presses OK on the main window's prompt.</summary>
     Private Shared Sub PressPromptOK()

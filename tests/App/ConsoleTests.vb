@@ -21,30 +21,6 @@ Public Class ConsoleTests
         Return Path.Combine(Dir, name)
     End Function
 
-    Private Shared Function ReadGrid(ByVal file As String) As Single()
-        Dim cells() As Single = Nothing
-        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
-        Return cells
-    End Function
-
-    ''' <summary>
-    ''' Shows the window modally, as the callers do, and waits for its job; a job still running
-    ''' after 60 s fails the test. Mono can end a modal loop at once when earlier forms of the
-    ''' thread left messages behind, hence the wait after ShowDialog.
-    ''' </summary>
-    Private Shared Sub ShowDialogUntilDone(ByVal console As ConsoleWindow)
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        console.CloseWhenDone = True
-        Using limit As New Timer With {.Interval = 60000}
-            AddHandler limit.Tick, Sub() console.Close()
-            limit.Start()
-            console.ShowDialog()
-        End Using
-        Do Until console.wrapper.ThreadComplete OrElse clock.Elapsed.TotalSeconds > 60
-            Threading.Thread.Sleep(50)
-        Loop
-    End Sub
-
     <Fact>
     Public Sub BatchFileWithGridAlgebraBlock_SavesItsGrid()
         ' The batch player first refreshes the user settings: a region file and a set analysis

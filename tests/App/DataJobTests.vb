@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -27,11 +24,6 @@ Public Class DataJobTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Server IsNot Nothing AndAlso Not Server.HasExited Then Server.Kill()
-    End Sub
-
-    ''' <summary>Runs a private event handler of the form.</summary>
-    Private Shared Sub Run(ByVal frm As Object, ByVal handler As String)
-        frm.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
     End Sub
 
     ''' <summary>
@@ -62,32 +54,6 @@ Public Class DataJobTests
         Return Dir & name
     End Function
 
-    Private Shared Function ReadGrid(ByVal file As String) As Single()
-        Dim cells() As Single = Nothing
-        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
-        Return cells
-    End Function
-
-    ''' <summary>Starts Python's http.server over folder on a free port of 127.0.0.1 and returns its address.</summary>
-    Private Function StartHttpServer(ByVal folder As String) As String
-        Dim free As New TcpListener(IPAddress.Loopback, 0)
-        free.Start()
-        Dim port As Integer = CType(free.LocalEndpoint, IPEndPoint).Port
-        free.Stop()
-        Server = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m http.server " & port & " --bind 127.0.0.1 -d """ & folder & """") With {.UseShellExecute = False})
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Do
-            Try
-                Using probe As New TcpClient("127.0.0.1", port)
-                End Using
-                Exit Do
-            Catch ex As SocketException When clock.Elapsed.TotalSeconds < 10
-                Threading.Thread.Sleep(100)
-            End Try
-        Loop
-        Return "http://127.0.0.1:" & port
-    End Function
-
     <Fact>
     Public Sub DownloadByDate_DailyPetOfAFreshWorkspace_IsSummedIntoTheNewDatasetFolder()
         ' Ten daily grids of 2.50 and 1.00 (scaled by 100), each in its own archive.
@@ -101,7 +67,7 @@ Public Class DataJobTests
             End Using
         Next
         File.WriteAllLines(Dir & "ftpdataregion.txt", {
-            "BEGIN REGION Local DEFAULTREGION", "FTPINFO PETDEKAD", "  remotehost " & StartHttpServer(Dir & "served"), "  remotedirectory /",
+            "BEGIN REGION Local DEFAULTREGION", "FTPINFO PETDEKAD", "  remotehost " & StartServer("http", Dir & "served", Server), "  remotedirectory /",
             "  username anonymous", "  password password", "  filedateformat YYMMDD", "  fileprefix et", "  filesuffix .zip",
             "  uncompresseddataformat bil", "  uncompresseddatadateformat YYMMDD", "  uncompresseddataprefix et", "  uncompresseddatasuffix .bil",
             "  finaldateformat YYYYEK", "  finaldirectory """ & Dir & "climate" & Path.DirectorySeparatorChar & "pet_dekadal" & Path.DirectorySeparatorChar & """",

@@ -32,58 +32,13 @@ Public Class DialogsTests
         CType(Member(frm, button), Button).PerformClick()
     End Sub
 
-    Private Shared Sub RunHandler(ByVal frm As Object, ByVal handler As String)
-        frm.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
-    End Sub
-
-    ''' <summary>
-    ''' Runs run(); each form that opens meanwhile (not one already open) is passed once to answer, and message boxes are
-    ''' closed. When answer fails, or after 20 seconds, the open forms are closed and the test fails.
-    ''' </summary>
-    Private Shared Sub Answering(ByVal answer As Action(Of Form), ByVal run As Action)
-        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Dim failure As Exception = Nothing
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                     If failure IsNot Nothing OrElse clock.Elapsed.TotalSeconds > 20 Then
-                                         f.Close()
-                                     ElseIf f.Visible AndAlso seen.Add(f) Then
-                                         If f.GetType().Name.Contains("MessageBox") Then
-                                             f.Close()
-                                         Else
-                                             ' Posted, so that a dialog the answer opens runs
-                                             ' while no tick is in progress.
-                                             f.BeginInvoke(New MethodInvoker(Sub()
-                                                                                 Try
-                                                                                     answer(f)
-                                                                                 Catch ex As Exception
-                                                                                     failure = ex
-                                                                                 End Try
-                                                                             End Sub))
-                                         End If
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-        Try
-            run()
-        Finally
-            tmr.Stop()
-            tmr.Dispose()
-        End Try
-        If failure IsNot Nothing Then Throw New Exception("answering a dialog failed", failure)
-        Assert.True(clock.Elapsed.TotalSeconds <= 20, "a dialog was left unanswered")
-    End Sub
-
     <Fact>
     Public Sub ListBuilder_ReopensTheListFileOfZipFiles()
         Dim listFile As String = Path.Combine(Dir, "grids.lst")
         File.WriteAllLines(listFile, {"a," & Path.Combine(Dir, "a.bil"), "b," & Path.Combine(Dir, "b.bil")})
         Dim zipForm As New frmZipFiles
         CType(Member(zipForm, "txtListFile"), TextBox).Text = listFile
-        Answering(Sub(f) Click(f, "btnOK"), Sub() RunHandler(zipForm, "cmdLoadImageListFile_Click"))
+        Answering(Sub(f) Click(f, "btnOK"), Sub() Run(zipForm, "cmdLoadImageListFile_Click"))
         Assert.Equal(listFile, zipForm.ImageListFile)
         Assert.Equal("b", zipForm.ImageListArray(1, 1))
         Assert.Equal(Path.Combine(Dir, "b.bil"), zipForm.ImageListArray(2, 1))
@@ -99,7 +54,7 @@ Public Class DialogsTests
                       CType(Member(f, "txtFile"), TextBox).Text = bna
                       CType(Member(f, "chkAdd5pct"), CheckBox).Checked = True
                       Click(f, "btnOK")
-                  End Sub, Sub() RunHandler(region, "btnGetMapExtent_Click"))
+                  End Sub, Sub() Run(region, "btnGetMapExtent_Click"))
         Assert.Equal(-1.0, CDbl(CType(Member(region, "txtMinLatitude"), TextBox).Text))
         Assert.Equal(21.0, CDbl(CType(Member(region, "txtMaxLatitude"), TextBox).Text))
         Assert.Equal(-0.5, CDbl(CType(Member(region, "txtMinLongitude"), TextBox).Text))
@@ -137,7 +92,7 @@ Public Class DialogsTests
                       CType(Member(f, "txtOldValueTo"), TextBox).Text = "5"
                       CType(Member(f, "txtNewValue"), TextBox).Text = "2"
                       Click(f, "btnOK")
-                  End Sub, Sub() RunHandler(stats, "btnAddClass_Click"))
+                  End Sub, Sub() Run(stats, "btnAddClass_Click"))
         Dim row As ListViewItem = CType(Member(stats, "ListView2"), ListView).Items(0)
         Assert.Equal({"1", "5", "2"}, row.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).ToArray())
     End Sub
@@ -177,7 +132,7 @@ Public Class DialogsTests
                       Click(f, "btnOK")
                   End Sub, Sub()
                                CType(Member(batch, "chkStnLocnSeparate"), CheckBox).Checked = True
-                               RunHandler(batch, "btnShowStationLocationFile_Click")
+                               Run(batch, "btnShowStationLocationFile_Click")
                            End Sub)
         Assert.Equal(locations, Member(batch, "LocnDataFile"))
         Assert.Equal("3", CType(Member(batch, "st1txtColLat"), TextBox).Text)

@@ -1,5 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -39,29 +37,6 @@ Public Class DownloadTests
             zip.Save(Path.Combine(Dir, "served", folder, name & ".zip"))
         End Using
     End Sub
-
-    ''' <summary>Starts the server on a free port of 127.0.0.1 and returns the remotehost to write.</summary>
-    Private Function StartServer(ByVal scheme As String) As String
-        Dim free As New TcpListener(IPAddress.Loopback, 0)
-        free.Start()
-        Dim port As Integer = CType(free.LocalEndpoint, IPEndPoint).Port
-        free.Stop()
-        Dim served As String = Path.Combine(Dir, "served")
-        Dim args As String = If(scheme = "ftp", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -d """ & served & """",
-                                "-m http.server " & port & " --bind 127.0.0.1 -d """ & served & """")
-        Server = Process.Start(New ProcessStartInfo("/usr/bin/python3", args) With {.UseShellExecute = False})
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Do
-            Try
-                Using probe As New TcpClient("127.0.0.1", port)
-                End Using
-                Exit Do
-            Catch ex As SocketException When clock.Elapsed.TotalSeconds < 10
-                Threading.Thread.Sleep(100)
-            End Try
-        Loop
-        Return scheme & "://127.0.0.1:" & port
-    End Function
 
     ''' <summary>Writes ftpdataregion.txt with one default region holding one dekadal dataset.</summary>
     Private Sub WriteDataRegion(ByVal host As String, ByVal folder As String, ByVal parameter As String, ByVal finalprefix As String)
@@ -117,7 +92,7 @@ Public Class DownloadTests
     Public Sub TwoDekadsFromFtpServer_EndInTheDatasetFiles()
         ServeGrid("rain", "rain202401", {1S, 2S})
         ServeGrid("rain", "rain202402", {3S, 4S})
-        WriteDataRegion(StartServer("ftp"), "rain", "Rainfall", "ppt")
+        WriteDataRegion(StartServer("ftp", Path.Combine(Dir, "served"), Server), "rain", "Rainfall", "ppt")
 
         Download("Rainfall", 2, 1)
 
@@ -128,7 +103,7 @@ Public Class DownloadTests
     <Fact>
     Public Sub OneDekadFromHttpServer_EndsInTheDatasetFile()
         ServeGrid("pet", "pet202403", {5S, 6S})
-        WriteDataRegion(StartServer("http"), "pet", "PET", "pet")
+        WriteDataRegion(StartServer("http", Path.Combine(Dir, "served"), Server), "pet", "PET", "pet")
 
         Download("PET", 3, 0)
 

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -21,24 +20,9 @@ Public Class FormsTests
         WRSI.KEYWORDS = New DictionaryEntry(0) {}
     End Sub
 
-    ''' <summary>Runs a private event handler of the form (or of the form it inherits).</summary>
-    Private Shared Sub Run(ByVal frm As Object, ByVal handler As String)
-        Dim t As Type = frm.GetType()
-        Do While t.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing
-            t = t.BaseType
-        Loop
-        t.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
-    End Sub
-
     Private Function WriteGrid(ByVal name As String, ByVal cells() As Single, Optional ByVal hdr As BilHeader = Nothing) As String
         MapIO.writeArrayToBilFile(Dir & name, cells, If(hdr.ncols = 0, Grid, hdr))
         Return Dir & name
-    End Function
-
-    Private Shared Function ReadGrid(ByVal file As String) As Single()
-        Dim cells() As Single = Nothing
-        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
-        Return cells
     End Function
 
     ''' <summary>A square polygon over the left column of Grid, with PRIM_ID 7.</summary>

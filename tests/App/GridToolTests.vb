@@ -1,5 +1,4 @@
 Imports System.Drawing
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -19,14 +18,6 @@ Public Class GridToolTests
         Directory.CreateDirectory(Dir)
     End Sub
 
-    Private Shared Sub Run(ByVal frm As Object, ByVal handler As String)
-        Dim t As Type = frm.GetType()
-        Do While t.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing
-            t = t.BaseType
-        Loop
-        t.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
-    End Sub
-
     ''' <summary>Runs the handler, closing each message box it shows.</summary>
     Private Shared Sub RunClosingMessageBoxes(ByVal frm As Object, ByVal handler As String)
         Using tmr As New Timer With {.Interval = 50}
@@ -43,12 +34,6 @@ Public Class GridToolTests
     Private Function WriteGrid(ByVal name As String, ByVal cells As Array) As String
         MapIO.writeArrayToBilFile(Dir & name, cells, Grid)
         Return Dir & name
-    End Function
-
-    Private Shared Function ReadGrid(ByVal file As String) As Single()
-        Dim cells() As Single = Nothing
-        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
-        Return cells
     End Function
 
     <Fact>

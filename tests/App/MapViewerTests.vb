@@ -1,5 +1,4 @@
 Imports System.Drawing
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -19,38 +18,6 @@ Public Class MapViewerTests
         WRSI.ProgramSettingsFilesDirectory = Dir
         WRSI.ProgramApplicationDataDirectory = Dir
         WRSI.WRSITempDir = Dir
-    End Sub
-
-    ''' <summary>Runs a private handler of the viewer with the given event arguments.</summary>
-    Private Shared Sub Run(ByVal frm As Object, ByVal handler As String, Optional ByVal e As EventArgs = Nothing)
-        frm.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, If(e, EventArgs.Empty)})
-    End Sub
-
-    ''' <summary>
-    ''' Runs run(); each dialog it opens is passed once to answer, from a timer inside the dialog's
-    ''' modal loop. After 20 seconds the open dialogs are closed and the test fails.
-    ''' </summary>
-    Private Shared Sub Answering(ByVal answer As Action(Of Form), ByVal run As Action)
-        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                     If clock.Elapsed.TotalSeconds > 20 Then
-                                         f.Close()
-                                     ElseIf f.Visible AndAlso seen.Add(f) Then
-                                         f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-        Try
-            run()
-        Finally
-            tmr.Stop()
-            tmr.Dispose()
-        End Try
-        Assert.True(clock.Elapsed.TotalSeconds <= 20, "a dialog was left unanswered")
     End Sub
 
     ''' <summary>A viewer as Tools > View Spatial Data opens it.</summary>

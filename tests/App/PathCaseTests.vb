@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -29,42 +28,6 @@ Public Class PathCaseTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Dir, True)
-    End Sub
-
-    Private Shared Sub Run(ByVal frm As Object, ByVal handler As String)
-        Dim t As Type = frm.GetType()
-        Do While t.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing
-            t = t.BaseType
-        Loop
-        t.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
-    End Sub
-
-    ''' <summary>
-    ''' Runs run(); each form that opens meanwhile is passed once to answer, on its own thread.
-    ''' After 30 seconds the open forms are closed and the test fails.
-    ''' </summary>
-    Private Shared Sub Answering(ByVal answer As Action(Of Form), ByVal run As Action)
-        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                     If Not f.IsHandleCreated Then
-                                     ElseIf clock.Elapsed.TotalSeconds > 30 Then
-                                         f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
-                                     ElseIf f.Visible AndAlso seen.Add(f) Then
-                                         f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-        Try
-            run()
-        Finally
-            tmr.Stop()
-            tmr.Dispose()
-        End Try
-        Assert.True(clock.Elapsed.TotalSeconds <= 30, "a window was left unanswered")
     End Sub
 
     ''' <summary>Clicks the message box button that has the given text.</summary>
@@ -135,7 +98,7 @@ Public Class PathCaseTests
     Public Sub ClearTemporaryFiles_Yes_EmptiesTheTempFolder()
         Directory.CreateDirectory(Dir & "Temp/sub")
         File.WriteAllText(Dir & "Temp/sub/old.txt", "")
-        Answering(Sub(f) ClickButton(f, "Yes"), Sub() Run(WRSI.mainform, "MenuItemClearTempFiles_Click"))
+        Answering(Sub(f) ClickButton(f, "Yes"), Sub() Run(WRSI.mainform, "MenuItemClearTempFiles_Click"), True)
         Assert.Empty(Directory.GetFileSystemEntries(Dir & "Temp"))
     End Sub
 

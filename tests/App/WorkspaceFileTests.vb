@@ -1,5 +1,4 @@
 Imports System.Drawing
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -23,12 +22,6 @@ Public Class WorkspaceFileTests
         WRSI.ProgramApplicationDataDirectory = Dir
         WRSI.KEYWORDS = New DictionaryEntry(0) {}
     End Sub
-
-    Private Shared Function ReadGrid(ByVal file As String) As Single()
-        Dim cells() As Single = Nothing
-        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
-        Return cells
-    End Function
 
     ''' <summary>A region of the two cells of Grid, made the analysis region.</summary>
     Private Sub UseTwoCellRegion()
@@ -123,15 +116,7 @@ Public Class WorkspaceFileTests
         console.wrapper.batchcommandsfile = Dir & "ire.gbl"
 
         ' As the batch editor's Run shows it; a run still going after 60 s fails the test.
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Using limit As New Timer With {.Interval = 60000}
-            AddHandler limit.Tick, Sub() console.Close()
-            limit.Start()
-            console.ShowDialog()
-        End Using
-        Do Until console.wrapper.ThreadComplete OrElse clock.Elapsed.TotalSeconds > 60
-            Threading.Thread.Sleep(50)
-        Loop
+        ShowDialogUntilDone(console)
 
         Assert.True(File.Exists(Dir & "out" & Path.DirectorySeparatorChar & "ire200101.png"))
     End Sub
@@ -156,7 +141,7 @@ Public Class WorkspaceFileTests
         For day As Integer = 1 To 8
             MapIO.writeArrayToBilFile(Path.Combine(daily, "et0101" & day.ToString("00") & ".bil"), New Short() {CShort(100 * day), 100}, Grid)
         Next
-        InWorkingFolder(Sub() GetType(GeoCLIMmainForm).GetMethod("MenuItem9_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(WRSI.mainform, New Object() {Nothing, EventArgs.Empty}))
+        InWorkingFolder(Sub() Run(WRSI.mainform, "MenuItem9_Click"))
         Assert.Equal(New Single() {36, 8}, ReadGrid(Path.Combine(data, "PET Octadal", "PEToct2001001.bil")))
     End Sub
 
