@@ -722,6 +722,7 @@ Public Class frmExtractStats
 
                 cw.wrapper.extract_mapfilename_ = txtVectorFile.Text
                 cw.wrapper.extract_missingvalue_from_ = CInt(txtMissingFrom.Text)
+                cw.wrapper.extract_missingvalue_to_ = CInt(txtMissingFrom.Text)
                 cw.wrapper.extract_outputfilename_ = txtOutput.Text
                 ' One-based extraction code that follows the designer order of cmbStatistic:
                 ' Average is 1 and Sum is 8.

@@ -150,4 +150,18 @@ Public Class AnalysisToolTests
         Run(frm, "btnOK_Click")
         Assert.Equal(New Single() {15, -9999}, ReadGrid(Dir & "average.bil"))
     End Sub
+
+    <Fact>
+    Public Sub ExtractGridStatistics_Average_KeepsZeroAndNegativeValues()
+        ' One polygon over both cells of a grid holding 0 and -4: their average is -2.
+        File.WriteAllLines(Dir & "all.bna", {"""7"",""all"",5", "0,0", "2,0", "2,1", "0,1", "0,0"})
+        Dim frm As New frmExtractStats
+        frm.txtVectorFile.Text = Dir & "all.bna"
+        frm.cmbField.SelectedIndex = 0
+        frm.ListView1.Items.Add("2020").SubItems.Add(WriteGrid("g.bil", New Short() {0, -4}, 2))
+        frm.cmbStatistic.SelectedIndex = 0
+        frm.txtOutput.Text = Dir & "stats.csv"
+        Run(frm, "btnOK_Click")
+        Assert.Contains("7, -2", File.ReadAllLines(Dir & "stats.csv"))
+    End Sub
 End Class
