@@ -256,13 +256,33 @@ Module ProgrammingUtilities
         End If
     End Function
 
+    ''' <summary>
+    ''' The batch readers lower-case their values. A rooted path gets each part that exists under
+    ''' another letter case spelt as on disk, so it reaches its folder where names are
+    ''' case-sensitive; parts that don't exist yet stay as given, other values come back unchanged.
+    ''' </summary>
+    Public Function ExistingCasePath(ByVal apath As String) As String
+        If apath = Nothing OrElse Not Path.IsPathRooted(apath) Then Return apath
+        Dim pos As Integer = 0
+        For Each part As String In apath.Split("\"c, "/"c)
+            Dim folder As String = apath.Substring(0, pos)
+            If part <> "" AndAlso Directory.Exists(folder) AndAlso Not File.Exists(folder & part) AndAlso Not Directory.Exists(folder & part) Then
+                For Each entry As FileSystemInfo In New DirectoryInfo(folder).GetFileSystemInfos()
+                    If String.Equals(entry.Name, part, StringComparison.OrdinalIgnoreCase) Then apath = folder & entry.Name & apath.Substring(pos + part.Length) : Exit For
+                Next
+            End If
+            pos += part.Length + 1
+        Next
+        Return apath
+    End Function
+
     Public Function GetParamValue(ByVal mainparamname As String, ByVal theArray() As String, ByVal parentparam As String) As String
         ' A missing option returns Nothing without adding an error message. Only a missing value
         ' adds one.
         If Array.IndexOf(theArray, mainparamname) >= 0 Then
             Dim dex As Integer = Array.IndexOf(theArray, mainparamname)
             If theArray.GetUpperBound(0) >= dex + 1 Then
-                Return theArray(dex + 1)
+                Return ExistingCasePath(theArray(dex + 1))
             Else
                 WRSI.ErrorMessage = WRSI.ErrorMessage & parentparam & " Error" & ControlChars.NewLine
                 WRSI.ErrorMessage = WRSI.ErrorMessage & "Too few parameters have been specified for the " & mainparamname & " option." & ControlChars.NewLine
@@ -276,7 +296,7 @@ Module ProgrammingUtilities
         If Array.IndexOf(theArray, mainparamname) >= 0 Then
             Dim dex As Integer = Array.IndexOf(theArray, mainparamname)
             If theArray.GetUpperBound(0) >= dex + 2 Then
-                Return theArray(dex + 2)
+                Return ExistingCasePath(theArray(dex + 2))
             Else
                 WRSI.ErrorMessage = WRSI.ErrorMessage & parentparam & " Error" & ControlChars.NewLine
                 WRSI.ErrorMessage = WRSI.ErrorMessage & "Too few parameters have been specified for the " & mainparamname & " option." & ControlChars.NewLine

@@ -41,8 +41,8 @@ Partial Module WRSI
 
             Dim Value As String
             Dim Value2 As String
-            ' Commands are compared in lower case, and values are taken from lowSplit. Folder
-            ' names, prefixes and suffixes are therefore stored in lower case.
+            ' Commands are compared in lower case, and values are taken from lowSplit. Prefixes and
+            ' suffixes are therefore stored in lower case; folders get their spelling on disk.
             Dim command As String = lowSplit(0).ToLower
 
             '###############################################

@@ -56,8 +56,8 @@ Partial Module WRSI
                 Exit Function
             End If
             ' Every token is lower-cased before use. The branch tests below compare against
-            ' lower-case literals, and that only works because of this. File and folder paths,
-            ' prefixes and suffixes are stored lower-cased as well.
+            ' lower-case literals, and that only works because of this. Prefixes and suffixes are
+            ' stored lower-cased as well; GetParamValue gives paths the spelling found on disk.
             Dim CurMainParamLine(tmp.GetUpperBound(0)) As String
             For i = 0 To tmp.GetUpperBound(0)
                 CurMainParamLine(i) = tmp(i).ToLower

@@ -50,8 +50,9 @@ Partial Module WRSI
 
                 Dim args(Str.GetUpperBound(0)) As String
                 For i = 0 To args.GetUpperBound(0)
-                    ' Every argument is lowercased, including paths and variable names. The "show"
-                    ' lookup therefore compares a lowercased name against UsedVariables.
+                    ' Every argument is lowercased, including variable names (paths get their spelling
+                    ' on disk back from GetParamValue). The "show" lookup therefore compares a
+                    ' lowercased name against UsedVariables.
                     args(i) = Str(i).ToLower
                 Next
 

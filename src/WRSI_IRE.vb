@@ -30,8 +30,8 @@ Partial Module WRSI
             Exit Function
         End If
 
-        ' All names and values are matched in lower case. File paths and option words therefore
-        ' reach anIREstr lowercased.
+        ' All names and values are matched in lower case. Option words therefore reach anIREstr
+        ' lowercased; file paths get their spelling on disk from GetParamValue.
         Dim cmdStringLower(0 To cmdString.GetUpperBound(0)) As String
         For i = 0 To cmdString.GetUpperBound(0)
             cmdStringLower(i) = cmdString(i).ToLower

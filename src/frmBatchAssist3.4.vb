@@ -272,8 +272,8 @@ Partial Public Class frmBatchAssist3
             End If
 
             If BatchAssistStep1.optIDWinterpolation.Checked = True Then
-                ' Only a value of zero is stopped here. Other small values pass on.
-                If CInt(txtMinStns.Text) = 0 Then
+                ' Only a value of zero, or an empty box, is stopped here. Other small values pass on.
+                If Val(txtMinStns.Text) = 0 Then
                     MsgBox("The minimum number of stations cannot be less than 2. Please specify a larger number", MsgBoxStyle.Exclamation, "Missing Information")
                     txtMinStns.SelectAll()
                     txtMinStns.Focus()

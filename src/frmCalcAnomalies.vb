@@ -429,9 +429,9 @@ Public Class frmCalcAnomalies
                 MsgBox(ErrorMessage, MsgBoxStyle.Critical)
                 Exit Function
             End If
-            ' Every token is lowercased, so key matching is case-insensitive. The values, folder
-            ' paths included, also come back lowercased. That is why the date-format codes are
-            ' compared in lower case below.
+            ' Every token is lowercased, so key matching is case-insensitive. The values also come
+            ' back lowercased (folder paths get their spelling on disk from GetParamValue). That
+            ' is why the date-format codes are compared in lower case below.
             ReDim argnamearr(aryAnswer.GetUpperBound(0))
             For k = 0 To aryAnswer.GetUpperBound(0)
                 argnamearr(k) = aryAnswer(k).ToLower()
