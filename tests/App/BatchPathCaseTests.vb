@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -49,11 +48,6 @@ Public Class BatchPathCaseTests
         WRSI.WRSITempDir = FoundTempDir
     End Sub
 
-    ''' <summary>Runs a private event handler of the form.</summary>
-    Private Shared Sub Run(ByVal frm As Object, ByVal handler As String)
-        frm.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
-    End Sub
-
     ''' <summary>
     ''' Runs the batch file in a console window shown modally, as the text editor does, until its job
     ''' is done; message boxes are closed, and after 60 s every window, so that no test waits for ever.
@@ -73,12 +67,6 @@ Public Class BatchPathCaseTests
             console.ShowDialog()
         End Using
         Return console
-    End Function
-
-    Private Shared Function ReadGrid(ByVal file As String) As Single()
-        Dim cells() As Single = Nothing
-        MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
-        Return cells
     End Function
 
     ''' <summary>The lower-case spelling of the test folder was never made.</summary>

@@ -155,6 +155,7 @@ Public Class DataJobTests
         datasets(1) = New ClimateDataset With {.DatasetName = "rain_dekadal", .DataType = ClimateDataType.ppt, .DataFolder = Dir & "rain", .DataPrefix = "rain", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil", .DataMissingFrom = -9999}
         datasets(2) = New ClimateDataset With {.DatasetName = "pet_dekadal", .DataType = ClimateDataType.pet, .DataFolder = Dir, .DataPrefix = "pet", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
         WRSI.ClimateParamDatasetOptions = datasets
+        WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder = Dir & "data"
         Dim step3 As frmBatchAssist3 = WRSI.BatchAssistStep3
         WRSI.BatchAssistStep1.optValidateRFE.Checked = True
         Run(WRSI.BatchAssistStep1, "cmdNext_Click")
@@ -168,6 +169,7 @@ Public Class DataJobTests
         step3.txtStationPrefix.Text = "stn"
         step3.cmbStationDateFormat.SelectedIndex = 1
         step3.txtStationSuffix.Text = ".csv"
+        step3.txtOutputFolder.Text = Dir
         Dim script As String = ""
 
         Answering(Of frmTextEditor)(Sub(editor)
