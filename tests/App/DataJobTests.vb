@@ -32,9 +32,11 @@ Public Class DataJobTests
     ''' </summary>
     Private Shared Sub Answering(Of T As Form)(ByVal answer As Action(Of T), ByVal run As Action)
         Dim clock As Stopwatch = Stopwatch.StartNew()
+        ' Forms that earlier tests left open are not this run's.
+        Dim earlier As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Using tmr As New Timer With {.Interval = 100}
             AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().Except(earlier).ToList()
                                          If clock.Elapsed.TotalSeconds > 30 AndAlso (f.Modal OrElse TypeOf f Is T) Then
                                              f.Close()
                                          ElseIf TypeOf f Is T AndAlso f.Visible Then
