@@ -276,8 +276,8 @@ Partial Module GraphicFuncsFree
                     RS_Y1 = (.ZoomParameters.ZoomYulGeo - (fromForm.MaskMapset.ZoomParams.ImageZoomULyGeo)) * ucZoomRatio
                 End If
 
-                ' Out by half a cell on every side, from the outer cell centres to the cell edges.
-                rect_target = New Rectangle(RS_X1 - fromForm.MaskMapset.ImageHdr.xdim / 2 * ucZoomRatio, RS_Y1 - fromForm.MaskMapset.ImageHdr.ydim / 2 * ucZoomRatio, (RT_X - RS_X1 + fromForm.MaskMapset.ImageHdr.xdim * ucZoomRatio), (RT_Y - RS_Y1 + fromForm.MaskMapset.ImageHdr.ydim * ucZoomRatio))
+                ' Over the outer edges of the whole cells read below, placed as the vectors are.
+                rect_target = Rectangle.FromLTRB(CInt(ScreenXfree(.MaskMapset.ImageHdr.ulxmap + (.MaskMapset.ZoomParams.ImageULzoomCol - 0.5) * .MaskMapset.ImageHdr.xdim, fromForm)), CInt(ScreenYfree(.MaskMapset.ImageHdr.ulymap - (.MaskMapset.ZoomParams.ImageULzoomRow - 0.5) * .MaskMapset.ImageHdr.ydim, fromForm)), CInt(ScreenXfree(.MaskMapset.ImageHdr.ulxmap + (.MaskMapset.ZoomParams.ImageLRzoomCol + 0.5) * .MaskMapset.ImageHdr.xdim, fromForm)), CInt(ScreenYfree(.MaskMapset.ImageHdr.ulymap - (.MaskMapset.ZoomParams.ImageLRzoomRow + 0.5) * .MaskMapset.ImageHdr.ydim, fromForm)))
 
                 ucTargetLEFT = fromForm.MaskMapset.ZoomParams.ImageULzoomCol
                 ucTargetTOP = fromForm.MaskMapset.ZoomParams.ImageULzoomRow
@@ -536,10 +536,10 @@ Partial Module GraphicFuncsFree
                 RS_Y1 = (.ZoomParameters.ZoomYulGeo - (aMapSet.ZoomParams.ImageZoomULyGeo)) * ucZoomRatio
             End If
 
-            ' The target rectangle runs from the zoom's pixel corners, pulled inside to the outer
-            ' cell centres where the zoom is larger than the raster, and then out by half a cell
-            ' on every side to the edges of the cells drawn.
-            rect_target = New Rectangle(CInt(RS_X1 - aMapSet.ImageHdr.xdim / 2 * ucZoomRatio), CInt(RS_Y1 - aMapSet.ImageHdr.ydim / 2 * ucZoomRatio), CInt(RT_X - RS_X1 + aMapSet.ImageHdr.xdim * ucZoomRatio), CInt(RT_Y - RS_Y1 + aMapSet.ImageHdr.ydim * ucZoomRatio))
+            ' The target rectangle runs over the outer edges of the whole cells read below, placed
+            ' as the vectors and the status bar place them, so any zoom and any map height draw
+            ' each cell where its header puts it.
+            rect_target = Rectangle.FromLTRB(CInt(ScreenXfree(aMapSet.ImageHdr.ulxmap + (aMapSet.ZoomParams.ImageULzoomCol - 0.5) * aMapSet.ImageHdr.xdim, fromForm)), CInt(ScreenYfree(aMapSet.ImageHdr.ulymap - (aMapSet.ZoomParams.ImageULzoomRow - 0.5) * aMapSet.ImageHdr.ydim, fromForm)), CInt(ScreenXfree(aMapSet.ImageHdr.ulxmap + (aMapSet.ZoomParams.ImageLRzoomCol + 0.5) * aMapSet.ImageHdr.xdim, fromForm)), CInt(ScreenYfree(aMapSet.ImageHdr.ulymap - (aMapSet.ZoomParams.ImageLRzoomRow + 0.5) * aMapSet.ImageHdr.ydim, fromForm)))
 
             ucTargetLEFT = aMapSet.ZoomParams.ImageULzoomCol
             ucTargetTOP = aMapSet.ZoomParams.ImageULzoomRow

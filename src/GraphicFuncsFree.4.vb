@@ -544,13 +544,14 @@ Partial Module GraphicFuncsFree
         ' count.
         ReDim intmp.MapDisplayIndex(i), intmp.MapDisplayDataType(i)
         intmp.TotalNumberOfMaps = intmp.MapDisplayIndex.GetUpperBound(0)
-        ' The extent comes from the header: the upper-left corner plus columns and rows times cell
-        ' size, with y decreasing downward. Example: ulx 30, uly 10, and 100 columns and rows of
-        ' 0.05 give x from 30 to 35 and y from 5 to 10.
-        xmin = ImageHeader.ulxmap
-        ymax = ImageHeader.ulymap
-        xmax = ImageHeader.ulxmap + ImageHeader.ncols * ImageHeader.xdim
-        ymin = ImageHeader.ulymap - ImageHeader.nrows * ImageHeader.ydim
+        ' The extent comes from the header: ulxmap and ulymap are the upper-left cell centre, so
+        ' the outer cell edges lie half a cell beyond the outer centres, with y decreasing
+        ' downward. Example: ulx 30, uly 10, and 100 columns and rows of 0.05 give x from 29.975
+        ' to 34.975 and y from 5.025 to 10.025.
+        xmin = ImageHeader.ulxmap - ImageHeader.xdim / 2
+        ymax = ImageHeader.ulymap + ImageHeader.ydim / 2
+        xmax = ImageHeader.ulxmap + ImageHeader.ncols * ImageHeader.xdim - ImageHeader.xdim / 2
+        ymin = ImageHeader.ulymap - ImageHeader.nrows * ImageHeader.ydim + ImageHeader.ydim / 2
 
 
         If acolortable = "" Then

@@ -123,12 +123,12 @@ Partial Module GraphicFuncsFree
         aBilHeader = MapIO.ReadBil_HeaderFile(imageFileToDisplay)
 
 
-        Dim ulxgeo As Single = aBilHeader.ulxmap
-        Dim ulygeo As Single = aBilHeader.ulymap
+        Dim ulxgeo As Single = aBilHeader.ulxmap - aBilHeader.xdim / 2
+        Dim ulygeo As Single = aBilHeader.ulymap + aBilHeader.ydim / 2
         Dim lrxgeo As Single
         Dim lrygeo As Single
-        lrxgeo = aBilHeader.ulxmap + aBilHeader.ncols * aBilHeader.xdim
-        lrygeo = aBilHeader.ulymap - aBilHeader.nrows * aBilHeader.ydim
+        lrxgeo = aBilHeader.ulxmap + aBilHeader.ncols * aBilHeader.xdim - aBilHeader.xdim / 2
+        lrygeo = aBilHeader.ulymap - aBilHeader.nrows * aBilHeader.ydim + aBilHeader.ydim / 2
 
         'the image could have been read by gdal and the image file was a geotiff
         If File.Exists(thecolortablefile_or_ramp_and_numclasses) = True Then
@@ -394,10 +394,10 @@ Partial Module GraphicFuncsFree
         ' All four extents at zero means no extent was given, so the raster's own extent is used.
         ' An exact 0,0,0,0 extent therefore cannot be requested.
         If uLxGeo = 0 And ULyGeo = 0 And LRxGeo = 0 And LRyGeo = 0 Then ' we will assume map extents to be the imageFileToDisplay and no raster graphic has yet been displayed on the graphic canvas
-            uLxGeo = aBilHeader.ulxmap
-            ULyGeo = aBilHeader.ulymap
-            LRxGeo = aBilHeader.ulxmap + aBilHeader.ncols * aBilHeader.xdim
-            LRyGeo = aBilHeader.ulymap - aBilHeader.nrows * aBilHeader.ydim
+            uLxGeo = aBilHeader.ulxmap - aBilHeader.xdim / 2
+            ULyGeo = aBilHeader.ulymap + aBilHeader.ydim / 2
+            LRxGeo = aBilHeader.ulxmap + aBilHeader.ncols * aBilHeader.xdim - aBilHeader.xdim / 2
+            LRyGeo = aBilHeader.ulymap - aBilHeader.nrows * aBilHeader.ydim + aBilHeader.ydim / 2
         End If
 
         'the image could have been read by gdal and the image file was a geotiff
@@ -603,10 +603,10 @@ Partial Module GraphicFuncsFree
 
 
         If uLxGeo = 0 And ULyGeo = 0 And LRxGeo = 0 And LRyGeo = 0 Then ' we will assume map extents to be the imageFileToDisplay and no raster graphic has yet been displayed on the graphic canvas
-            uLxGeo = aBilHeader.ulxmap
-            ULyGeo = aBilHeader.ulymap
-            LRxGeo = aBilHeader.ulxmap + aBilHeader.ncols * aBilHeader.xdim
-            LRyGeo = aBilHeader.ulymap - aBilHeader.nrows * aBilHeader.ydim
+            uLxGeo = aBilHeader.ulxmap - aBilHeader.xdim / 2
+            ULyGeo = aBilHeader.ulymap + aBilHeader.ydim / 2
+            LRxGeo = aBilHeader.ulxmap + aBilHeader.ncols * aBilHeader.xdim - aBilHeader.xdim / 2
+            LRyGeo = aBilHeader.ulymap - aBilHeader.nrows * aBilHeader.ydim + aBilHeader.ydim / 2
         End If
 
         'the image could have been read by gdal and the image file was a geotiff

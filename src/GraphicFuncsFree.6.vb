@@ -251,14 +251,14 @@ Partial Module GraphicFuncsFree
         Dim MaxExistingVectorMaps As Int32
         Dim filenameforImage As String
 
-        ' All four zero means no window was given, so the full grid extent comes from the header.
-        ' For example, ulx 30, ncols 100, xdim 0.5 gives LRx 80. Y decreases downward, so LRy is
-        ' ulymap minus nrows*ydim.
+        ' All four zero means no window was given, so the full grid extent comes from the header,
+        ' out to the outer cell edges half a cell beyond the outer cell centres. For example, ulx
+        ' 30, ncols 100, xdim 0.5 gives ULx 29.75 and LRx 79.75. Y decreases downward.
         If uLxGeo = 0.0 And ULyGeo = 0.0 And LRxGeo = 0.0 And LRyGeo = 0.0 Then 'if none specified load in whole image
-            uLxGeo = abilheader.ulxmap
-            ULyGeo = abilheader.ulymap
-            LRxGeo = abilheader.ulxmap + abilheader.ncols * abilheader.xdim
-            LRyGeo = abilheader.ulymap - abilheader.nrows * abilheader.ydim
+            uLxGeo = abilheader.ulxmap - abilheader.xdim / 2
+            ULyGeo = abilheader.ulymap + abilheader.ydim / 2
+            LRxGeo = abilheader.ulxmap + abilheader.ncols * abilheader.xdim - abilheader.xdim / 2
+            LRyGeo = abilheader.ulymap - abilheader.nrows * abilheader.ydim + abilheader.ydim / 2
         End If
 
         If IO.File.Exists(thecolortablefile_or_ramp_and_numclasses) Then

@@ -262,7 +262,7 @@ Partial Module GraphicFuncsFree
         fromform.RasterMaps(newmapindex).ImageHdr = imageheader
         fromform.RasterMaps(newmapindex).MapUL.X = imageheader.ulxmap
         fromform.RasterMaps(newmapindex).MapUL.Y = imageheader.ulymap
-        ' Lower-right corner, for example ulxmap 10, xdim 0.5, ncols 5 gives 12. Y decreases
+        ' Lower-right cell centre, for example ulxmap 10, xdim 0.5, ncols 5 gives 12. Y decreases
         ' downward, so ulymap 40, ydim 0.5, nrows 5 gives 38.
         fromform.RasterMaps(newmapindex).MapLR.X = imageheader.ulxmap + imageheader.xdim * (imageheader.ncols - 1)
         fromform.RasterMaps(newmapindex).MapLR.Y = imageheader.ulymap - imageheader.ydim * (imageheader.nrows - 1)
@@ -334,10 +334,10 @@ Partial Module GraphicFuncsFree
 
                 ' Four zero corners mean "fit the whole image". An extent whose corners are all
                 ' exactly zero therefore can't be requested.
-                .ZoomParameters.ZoomXlrGeo = imageheader.ulxmap + (imageheader.ncols - 1) * imageheader.xdim
-                .ZoomParameters.ZoomYulGeo = imageheader.ulymap
-                .ZoomParameters.ZoomXulGeo = imageheader.ulxmap
-                .ZoomParameters.ZoomYlrGeo = imageheader.ulymap - (imageheader.nrows - 1) * imageheader.ydim
+                .ZoomParameters.ZoomXlrGeo = imageheader.ulxmap + (imageheader.ncols - 0.5) * imageheader.xdim
+                .ZoomParameters.ZoomYulGeo = imageheader.ulymap + imageheader.ydim / 2
+                .ZoomParameters.ZoomXulGeo = imageheader.ulxmap - imageheader.xdim / 2
+                .ZoomParameters.ZoomYlrGeo = imageheader.ulymap - (imageheader.nrows - 0.5) * imageheader.ydim
 
             Else
 

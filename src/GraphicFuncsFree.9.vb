@@ -139,10 +139,10 @@ Partial Module GraphicFuncsFree
                 'if external call does not define a portion of the image or all the image
                 ' if an overview image just set the zoom geo extents to the all data dimensions
                 ' if not set the zoom extents to the image extents, else set it to mapdataset.aoi
-                .ZoomParameters.ZoomXlrGeo = CSng(BilHdr.ulxmap + ((BilHdr.ncols - 1) * BilHdr.xdim))
-                .ZoomParameters.ZoomYulGeo = CSng(BilHdr.ulymap)
-                .ZoomParameters.ZoomXulGeo = CSng(BilHdr.ulxmap)
-                .ZoomParameters.ZoomYlrGeo = CSng(BilHdr.ulymap - ((BilHdr.nrows - 1) * BilHdr.ydim))
+                .ZoomParameters.ZoomXlrGeo = CSng(BilHdr.ulxmap + ((BilHdr.ncols - 0.5) * BilHdr.xdim))
+                .ZoomParameters.ZoomYulGeo = CSng(BilHdr.ulymap + 0.5 * BilHdr.ydim)
+                .ZoomParameters.ZoomXulGeo = CSng(BilHdr.ulxmap - 0.5 * BilHdr.xdim)
+                .ZoomParameters.ZoomYlrGeo = CSng(BilHdr.ulymap - ((BilHdr.nrows - 0.5) * BilHdr.ydim))
             Else
                 .ZoomParameters.ZoomXlrGeo = LRxGeo
                 .ZoomParameters.ZoomYulGeo = ULyGeo
@@ -280,7 +280,7 @@ Partial Module GraphicFuncsFree
         fromform.RasterMaps(numberRasterMaps).ImageHdr = BilHdr
         fromform.RasterMaps(numberRasterMaps).MapUL.X = BilHdr.ulxmap
         fromform.RasterMaps(numberRasterMaps).MapUL.Y = BilHdr.ulymap
-        ' MapLR is the origin of the last pixel, one cell short of the outer edge used for the
+        ' MapLR is the centre of the last cell, half a cell short of the outer edge used for the
         ' zoom below. Example: ulxmap 100, xdim 0.5, ncols 4 gives MapLR.X 101.5.
         fromform.RasterMaps(numberRasterMaps).MapLR.X = BilHdr.ulxmap + (BilHdr.xdim * (BilHdr.ncols - 1))
         fromform.RasterMaps(numberRasterMaps).MapLR.Y = BilHdr.ulymap - (BilHdr.ydim * (BilHdr.nrows - 1))
@@ -338,10 +338,10 @@ Partial Module GraphicFuncsFree
                 'if external call does not define a portion of the image or all the image
                 ' if an overview image just set the zoom geo extents to the all data dimensions
                 ' if not set the zoom extents to the image extents, else set it to mapdataset.aoi
-                .ZoomParameters.ZoomXlrGeo = CSng(BilHdr.ulxmap + (BilHdr.ncols - 1) * BilHdr.xdim + (1 * BilHdr.xdim))
-                .ZoomParameters.ZoomYulGeo = CSng(BilHdr.ulymap)
-                .ZoomParameters.ZoomXulGeo = CSng(BilHdr.ulxmap)
-                .ZoomParameters.ZoomYlrGeo = CSng(BilHdr.ulymap - ((BilHdr.nrows - 1) * BilHdr.ydim) - (1 * BilHdr.ydim))
+                .ZoomParameters.ZoomXlrGeo = CSng(BilHdr.ulxmap + (BilHdr.ncols - 1) * BilHdr.xdim + (0.5 * BilHdr.xdim))
+                .ZoomParameters.ZoomYulGeo = CSng(BilHdr.ulymap + 0.5 * BilHdr.ydim)
+                .ZoomParameters.ZoomXulGeo = CSng(BilHdr.ulxmap - 0.5 * BilHdr.xdim)
+                .ZoomParameters.ZoomYlrGeo = CSng(BilHdr.ulymap - ((BilHdr.nrows - 1) * BilHdr.ydim) - (0.5 * BilHdr.ydim))
             Else
                 .ZoomParameters.ZoomXlrGeo = LRxGeo
                 .ZoomParameters.ZoomYulGeo = ULyGeo
@@ -462,7 +462,7 @@ Partial Module GraphicFuncsFree
         fromform.RasterMaps(numberRasterMaps).ImageHdr = BilHdr
         fromform.RasterMaps(numberRasterMaps).MapUL.X = BilHdr.ulxmap
         fromform.RasterMaps(numberRasterMaps).MapUL.Y = BilHdr.ulymap
-        ' MapLR is the last pixel's origin, one cell short of the zoom extent below.
+        ' MapLR is the last cell's centre, half a cell short of the zoom extent below.
         fromform.RasterMaps(numberRasterMaps).MapLR.X = BilHdr.ulxmap + (BilHdr.xdim * (BilHdr.ncols - 1))
         fromform.RasterMaps(numberRasterMaps).MapLR.Y = BilHdr.ulymap - (BilHdr.ydim * (BilHdr.nrows - 1))
         MapIO = New MapIO
@@ -517,10 +517,10 @@ Partial Module GraphicFuncsFree
                 'if external call does not define a portion of the image or all the image
                 ' if an overview image just set the zoom geo extents to the all data dimensions
                 ' if not set the zoom extents to the image extents, else set it to mapdataset.aoi
-                .ZoomParameters.ZoomXlrGeo = CSng(BilHdr.ulxmap + (BilHdr.ncols - 1) * BilHdr.xdim + (1 * BilHdr.xdim))
-                .ZoomParameters.ZoomYulGeo = CSng(BilHdr.ulymap)
-                .ZoomParameters.ZoomXulGeo = CSng(BilHdr.ulxmap)
-                .ZoomParameters.ZoomYlrGeo = CSng(BilHdr.ulymap - ((BilHdr.nrows - 1) * BilHdr.ydim) - (1 * BilHdr.ydim))
+                .ZoomParameters.ZoomXlrGeo = CSng(BilHdr.ulxmap + (BilHdr.ncols - 1) * BilHdr.xdim + (0.5 * BilHdr.xdim))
+                .ZoomParameters.ZoomYulGeo = CSng(BilHdr.ulymap + 0.5 * BilHdr.ydim)
+                .ZoomParameters.ZoomXulGeo = CSng(BilHdr.ulxmap - 0.5 * BilHdr.xdim)
+                .ZoomParameters.ZoomYlrGeo = CSng(BilHdr.ulymap - ((BilHdr.nrows - 1) * BilHdr.ydim) - (0.5 * BilHdr.ydim))
             Else
                 .ZoomParameters.ZoomXlrGeo = LRxGeo
                 .ZoomParameters.ZoomYulGeo = ULyGeo

@@ -435,20 +435,22 @@ Partial Public Class frmSpatialDataViewer
 
                 For ThisMap As Integer = 1 To RasterMaps.GetUpperBound(0)
 
-                    If RasterMaps(ThisMap).MapLR.X >= RightMapX Then
-                        RightMapX = RasterMaps(ThisMap).MapLR.X
+                    ' A raster's MapUL and MapLR are its outer cell centres; its extent runs half a
+                    ' cell further, to the outer cell edges.
+                    If RasterMaps(ThisMap).MapLR.X + RasterMaps(ThisMap).ImageHdr.xdim / 2 >= RightMapX Then
+                        RightMapX = RasterMaps(ThisMap).MapLR.X + RasterMaps(ThisMap).ImageHdr.xdim / 2
                     End If
 
-                    If RasterMaps(ThisMap).MapUL.Y >= UpperMapY Then
-                        UpperMapY = RasterMaps(ThisMap).MapUL.Y
+                    If RasterMaps(ThisMap).MapUL.Y + RasterMaps(ThisMap).ImageHdr.ydim / 2 >= UpperMapY Then
+                        UpperMapY = RasterMaps(ThisMap).MapUL.Y + RasterMaps(ThisMap).ImageHdr.ydim / 2
                     End If
 
-                    If RasterMaps(ThisMap).MapUL.X <= LeftMapX Then
-                        LeftMapX = RasterMaps(ThisMap).MapUL.X
+                    If RasterMaps(ThisMap).MapUL.X - RasterMaps(ThisMap).ImageHdr.xdim / 2 <= LeftMapX Then
+                        LeftMapX = RasterMaps(ThisMap).MapUL.X - RasterMaps(ThisMap).ImageHdr.xdim / 2
                     End If
 
-                    If RasterMaps(ThisMap).MapLR.Y <= LowerMapY Then
-                        LowerMapY = RasterMaps(ThisMap).MapLR.Y
+                    If RasterMaps(ThisMap).MapLR.Y - RasterMaps(ThisMap).ImageHdr.ydim / 2 <= LowerMapY Then
+                        LowerMapY = RasterMaps(ThisMap).MapLR.Y - RasterMaps(ThisMap).ImageHdr.ydim / 2
                     End If
 
                 Next

@@ -103,24 +103,49 @@ Public Class MapViewerTests
         Assert.True(frm.ShowMapTitleToolStripMenuItem.Checked)
     End Sub
 
+    ''' <summary>
+    ''' Paints the viewer, then checks that the raster is drawn over the edges of the cells it reads, where the
+    ''' vectors and the status bar's Lat/Long put them, and that the status bar reads the cell under x, y.
+    ''' </summary>
+    Private Shared Sub AssertCellsOnTheHeader(ByVal frm As frmSpatialDataViewer, ByVal x As Double, ByVal y As Double)
+        Using bmp As New Bitmap(frm.PictureBox1.Width, frm.PictureBox1.Height), g As Graphics = Graphics.FromImage(bmp)
+            Run(frm, "PictureBox1_Paint", New PaintEventArgs(g, New Rectangle(0, 0, bmp.Width, bmp.Height)))
+        End Using
+        Dim drawn As Rectangle = frm.RasterMaps(1).Target_Rect, cells As Rectangle = frm.RasterMaps(1).Source_Rect
+        Assert.InRange(drawn.Left, GraphicFuncsFree.ScreenXfree(cells.Left, frm) - 1, GraphicFuncsFree.ScreenXfree(cells.Left, frm) + 1)
+        Assert.InRange(drawn.Right, GraphicFuncsFree.ScreenXfree(cells.Right, frm) - 1, GraphicFuncsFree.ScreenXfree(cells.Right, frm) + 1)
+        Assert.InRange(drawn.Top, GraphicFuncsFree.ScreenYfree(20 - cells.Top, frm) - 1, GraphicFuncsFree.ScreenYfree(20 - cells.Top, frm) + 1)
+        Assert.InRange(drawn.Bottom, GraphicFuncsFree.ScreenYfree(20 - cells.Bottom, frm) - 1, GraphicFuncsFree.ScreenYfree(20 - cells.Bottom, frm) + 1)
+        Run(frm, "PictureBox1_MouseMove", New MouseEventArgs(MouseButtons.None, 0, CInt(GraphicFuncsFree.ScreenXfree(x, frm)), CInt(GraphicFuncsFree.ScreenYfree(y, frm)), 0))
+        Assert.Equal("Value: " & (10 * (19 - Int(y)) + Int(x)), frm.StatusLabel_Value.Text)
+    End Sub
+
     <Fact>
     Public Sub Raster_CellsAreDrawnOnTheHeaderCellEdgesAndTheStatusBarReadsThem()
         Dim frm As frmSpatialDataViewer = NewViewer()
         LoadGrid(frm)
         frm.SelectedMap = 1
-        Using bmp As New Bitmap(frm.PictureBox1.Width, frm.PictureBox1.Height), g As Graphics = Graphics.FromImage(bmp)
-            Run(frm, "PictureBox1_Paint", New PaintEventArgs(g, New Rectangle(0, 0, bmp.Width, bmp.Height)))
-        End Using
-        Dim drawn As Rectangle = frm.RasterMaps(1).Target_Rect
-        Assert.Equal(New Rectangle(0, 0, 20, 20), frm.RasterMaps(1).Source_Rect)
-        Assert.InRange(drawn.Left, GraphicFuncsFree.ScreenXfree(0, frm) - 1, GraphicFuncsFree.ScreenXfree(0, frm) + 1)
-        Assert.InRange(drawn.Right, GraphicFuncsFree.ScreenXfree(20, frm) - 1, GraphicFuncsFree.ScreenXfree(20, frm) + 1)
-        Assert.InRange(drawn.Top, GraphicFuncsFree.ScreenYfree(20, frm) - 1, GraphicFuncsFree.ScreenYfree(20, frm) + 1)
-        Assert.InRange(drawn.Bottom, GraphicFuncsFree.ScreenYfree(0, frm) - 1, GraphicFuncsFree.ScreenYfree(0, frm) + 1)
+        ' The first view and Full Extent frame the grid out to its outer cell edges.
+        For Each fit As Action In {Sub() Return, Sub() Run(frm, "ToolStripButtonZoomExtent_Click")}
+            fit()
+            Assert.Equal({0.0F, 20.0F, 20.0F, 0.0F}, {frm.ZoomParameters.ZoomXulGeo, frm.ZoomParameters.ZoomYulGeo, frm.ZoomParameters.ZoomXlrGeo, frm.ZoomParameters.ZoomYlrGeo})
+            ' Row 12, column 9 spans x 9 to 10 and y 7 to 8; the cursor is near its lower right corner.
+            AssertCellsOnTheHeader(frm, 9.85, 7.15)
+            Assert.Equal(New Rectangle(0, 0, 20, 20), frm.RasterMaps(1).Source_Rect)
+        Next
+    End Sub
 
-        ' Row 12, column 9 spans x 9 to 10 and y 7 to 8; the cursor is near its lower right corner.
-        Run(frm, "PictureBox1_MouseMove", New MouseEventArgs(MouseButtons.None, 0, CInt(GraphicFuncsFree.ScreenXfree(9.85, frm)), CInt(GraphicFuncsFree.ScreenYfree(7.15, frm)), 0))
-        Assert.Equal("Value: 129", frm.StatusLabel_Value.Text)
+    <Fact>
+    Public Sub ZoomIn_RasterStaysOnTheHeaderCells()
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        LoadGrid(frm)
+        frm.SelectedMap = 1
+        frm.ToolStripButtonZoomIn.Checked = True
+        Run(frm, "ToolStripButtonZoomIn_Click")
+        For Each click As Double() In {New Double() {7.3, 12.6}, New Double() {8.2, 11.3}}
+            Run(frm, "PictureBox1_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(GraphicFuncsFree.ScreenXfree(click(0), frm)), CInt(GraphicFuncsFree.ScreenYfree(click(1), frm)), 0))
+        Next
+        AssertCellsOnTheHeader(frm, 8.9, 11.1)
     End Sub
 
 End Class
