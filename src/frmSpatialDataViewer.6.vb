@@ -140,6 +140,9 @@ Partial Public Class frmSpatialDataViewer
             ShowMapTitleToolStripMenuItem.Checked = True
             ShowMapTitle = True
         End If
+        ' The view is fitted again to the map area the title leaves, before it is painted.
+        checkFreeZoomParams(Me)
+        CalculateFreeZoomHistory(Me)
         PictureBox1.Refresh()
     End Sub
 
@@ -151,6 +154,9 @@ Partial Public Class frmSpatialDataViewer
             ShowLegendToolStripMenuItem.Checked = True
             ShowLegend = True
         End If
+        ' The view is fitted again to the width the legend leaves, so the legend is drawn at once.
+        checkFreeZoomParams(Me)
+        CalculateFreeZoomHistory(Me)
         PictureBox1.Refresh()
     End Sub
 
@@ -164,6 +170,8 @@ Partial Public Class frmSpatialDataViewer
             MapTitleFont = frmMapTitle.textFont
             ShowMapTitle = True
             ShowMapTitleToolStripMenuItem.Checked = True
+            checkFreeZoomParams(Me)
+            CalculateFreeZoomHistory(Me)
             PictureBox1.Refresh()
         End If
     End Sub

@@ -148,4 +148,28 @@ Public Class MapViewerTests
         AssertCellsOnTheHeader(frm, 8.9, 11.1)
     End Sub
 
+    <Fact>
+    Public Sub ShowMapTitle_RasterAndVectorsFitAboveTheTitleTogether()
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        LoadGrid(frm)
+        frm.SelectedMap = 1
+        frm.MapTitle = "Rainfall"
+        Run(frm, "ShowMapTitleToolStripMenuItem_Click")
+        AssertCellsOnTheHeader(frm, 9.85, 7.15)
+        Assert.InRange(frm.RasterMaps(1).Target_Rect.Bottom, 0, frm.ZoomParameters.AvailableHeight + 1)
+    End Sub
+
+    <Fact>
+    Public Sub ShowLegend_AfterHidingIt_IsDrawnAtOnceBesideTheMap()
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        LoadGrid(frm)
+        frm.SelectedMap = 1
+        Run(frm, "ShowLegendToolStripMenuItem_Click")
+        AssertCellsOnTheHeader(frm, 9.85, 7.15)
+        Run(frm, "ShowLegendToolStripMenuItem_Click")
+        AssertCellsOnTheHeader(frm, 9.85, 7.15)
+        Assert.Equal(frm.PictureBox1.Width - frm.LegendWidth, frm.LegendMinX)
+        Assert.InRange(frm.RasterMaps(1).Target_Rect.Right, 0, frm.LegendMinX + 1)
+    End Sub
+
 End Class
