@@ -334,31 +334,32 @@ Partial Module GraphicFuncsFree
                 .ScreenPixelSizeGeoX = (.ZoomParameters.WindowZoomLRxGeo - .ZoomParameters.WindowZoomULxGeo) / .ZoomParameters.AvailableWidth
 
 
-                ' Clip the zoom window to the raster's cell centres. ulxmap and ulymap are the
-                ' centre of the upper-left cell, so the centres run from ulxmap to ulxmap +
-                ' (ncols-1)*xdim, and from ulymap down to ulymap - (nrows-1)*ydim. Geographic Y
-                ' decreases downward. Example: ulymap 995, nrows 100, ydim 10 gives a bottom
-                ' centre of 5. The cells are drawn half a cell beyond these centres.
-                If .ZoomParameters.ZoomYulGeo <= .RasterMaps(i).ImageHdr.ulymap Then
-                    .RasterMaps(i).ZoomParams.ImageZoomULyGeo = .ZoomParameters.ZoomYulGeo
+                ' Clip the window shown, which may reach beyond the zoom extent asked for, to the
+                ' raster's cell centres. ulxmap and ulymap are the centre of the upper-left cell,
+                ' so the centres run from ulxmap to ulxmap + (ncols-1)*xdim, and from ulymap down
+                ' to ulymap - (nrows-1)*ydim. Geographic Y decreases downward. Example: ulymap 995,
+                ' nrows 100, ydim 10 gives a bottom centre of 5. The cells are drawn half a cell
+                ' beyond these centres.
+                If .ZoomParameters.WindowZoomULyGeo <= .RasterMaps(i).ImageHdr.ulymap Then
+                    .RasterMaps(i).ZoomParams.ImageZoomULyGeo = .ZoomParameters.WindowZoomULyGeo
                 Else
                     .RasterMaps(i).ZoomParams.ImageZoomULyGeo = .RasterMaps(i).ImageHdr.ulymap
                 End If
 
-                If .ZoomParameters.ZoomXulGeo <= .RasterMaps(i).ImageHdr.ulxmap Then
+                If .ZoomParameters.WindowZoomULxGeo <= .RasterMaps(i).ImageHdr.ulxmap Then
                     .RasterMaps(i).ZoomParams.ImageZoomULxGeo = .RasterMaps(i).ImageHdr.ulxmap
                 Else
-                    .RasterMaps(i).ZoomParams.ImageZoomULxGeo = .ZoomParameters.ZoomXulGeo
+                    .RasterMaps(i).ZoomParams.ImageZoomULxGeo = .ZoomParameters.WindowZoomULxGeo
                 End If
 
-                If .ZoomParameters.ZoomYlrGeo >= (.RasterMaps(i).ImageHdr.ulymap - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim)) Then
-                    .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = .ZoomParameters.ZoomYlrGeo
+                If .ZoomParameters.WindowZoomLRyGeo >= (.RasterMaps(i).ImageHdr.ulymap - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim)) Then
+                    .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = .ZoomParameters.WindowZoomLRyGeo
                 Else
                     .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = .RasterMaps(i).ImageHdr.ulymap - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim)
                 End If
 
-                If .ZoomParameters.ZoomXlrGeo <= (.RasterMaps(i).ImageHdr.ulxmap + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim)) Then
-                    .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = .ZoomParameters.ZoomXlrGeo
+                If .ZoomParameters.WindowZoomLRxGeo <= (.RasterMaps(i).ImageHdr.ulxmap + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim)) Then
+                    .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = .ZoomParameters.WindowZoomLRxGeo
                 Else
                     .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = .RasterMaps(i).ImageHdr.ulxmap + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim)
                 End If
@@ -384,26 +385,26 @@ Partial Module GraphicFuncsFree
                 ' And does not short-circuit, so File.Exists is called even when UseMask is False.
                 ' A header with ncols 0 is skipped.
                 If .UseMask And System.IO.File.Exists(.MaskImageName) And .MaskMapset.ImageHdr.ncols <> 0 Then
-                    If .ZoomParameters.ZoomYulGeo <= (.MaskMapset.ImageHdr.ulymap) Then
-                        .MaskMapset.ZoomParams.ImageZoomULyGeo = .ZoomParameters.ZoomYulGeo
+                    If .ZoomParameters.WindowZoomULyGeo <= (.MaskMapset.ImageHdr.ulymap) Then
+                        .MaskMapset.ZoomParams.ImageZoomULyGeo = .ZoomParameters.WindowZoomULyGeo
                     Else
                         .MaskMapset.ZoomParams.ImageZoomULyGeo = .MaskMapset.ImageHdr.ulymap
                     End If
 
-                    If .ZoomParameters.ZoomXulGeo <= (.MaskMapset.ImageHdr.ulxmap) Then
+                    If .ZoomParameters.WindowZoomULxGeo <= (.MaskMapset.ImageHdr.ulxmap) Then
                         .MaskMapset.ZoomParams.ImageZoomULxGeo = .MaskMapset.ImageHdr.ulxmap
                     Else
-                        .MaskMapset.ZoomParams.ImageZoomULxGeo = .ZoomParameters.ZoomXulGeo
+                        .MaskMapset.ZoomParams.ImageZoomULxGeo = .ZoomParameters.WindowZoomULxGeo
                     End If
 
-                    If .ZoomParameters.ZoomYlrGeo >= (.MaskMapset.ImageHdr.ulymap - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim)) Then
-                        .MaskMapset.ZoomParams.ImageZoomLRyGeo = .ZoomParameters.ZoomYlrGeo
+                    If .ZoomParameters.WindowZoomLRyGeo >= (.MaskMapset.ImageHdr.ulymap - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim)) Then
+                        .MaskMapset.ZoomParams.ImageZoomLRyGeo = .ZoomParameters.WindowZoomLRyGeo
                     Else
                         .MaskMapset.ZoomParams.ImageZoomLRyGeo = .MaskMapset.ImageHdr.ulymap - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim)
                     End If
 
-                    If .ZoomParameters.ZoomXlrGeo <= (.MaskMapset.ImageHdr.ulxmap + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim)) Then
-                        .MaskMapset.ZoomParams.ImageZoomLRxGeo = .ZoomParameters.ZoomXlrGeo
+                    If .ZoomParameters.WindowZoomLRxGeo <= (.MaskMapset.ImageHdr.ulxmap + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim)) Then
+                        .MaskMapset.ZoomParams.ImageZoomLRxGeo = .ZoomParameters.WindowZoomLRxGeo
                     Else
                         .MaskMapset.ZoomParams.ImageZoomLRxGeo = .MaskMapset.ImageHdr.ulxmap + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim)
                     End If

@@ -135,16 +135,21 @@ Public Class MapViewerTests
         Next
     End Sub
 
+    ''' <summary>Zoom In, clicked at each geographic point in turn.</summary>
+    Private Shared Sub ZoomIn(ByVal frm As frmSpatialDataViewer, ByVal ParamArray points As PointF())
+        frm.ToolStripButtonZoomIn.Checked = True
+        Run(frm, "ToolStripButtonZoomIn_Click")
+        For Each p As PointF In points
+            Run(frm, "PictureBox1_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(GraphicFuncsFree.ScreenXfree(p.X, frm)), CInt(GraphicFuncsFree.ScreenYfree(p.Y, frm)), 0))
+        Next
+    End Sub
+
     <Fact>
     Public Sub ZoomIn_RasterStaysOnTheHeaderCells()
         Dim frm As frmSpatialDataViewer = NewViewer()
         LoadGrid(frm)
         frm.SelectedMap = 1
-        frm.ToolStripButtonZoomIn.Checked = True
-        Run(frm, "ToolStripButtonZoomIn_Click")
-        For Each click As Double() In {New Double() {7.3, 12.6}, New Double() {8.2, 11.3}}
-            Run(frm, "PictureBox1_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(GraphicFuncsFree.ScreenXfree(click(0), frm)), CInt(GraphicFuncsFree.ScreenYfree(click(1), frm)), 0))
-        Next
+        ZoomIn(frm, New PointF(7.3, 12.6), New PointF(8.2, 11.3))
         AssertCellsOnTheHeader(frm, 8.9, 11.1)
     End Sub
 
@@ -164,12 +169,16 @@ Public Class MapViewerTests
         Dim frm As frmSpatialDataViewer = NewViewer()
         LoadGrid(frm)
         frm.SelectedMap = 1
+        ZoomIn(frm, New PointF(14, 10), New PointF(14, 10), New PointF(14, 10))
+        Assert.Equal(18, frm.RasterMaps(1).ZoomParams.ImageLRzoomCol)
+        ' Hidden, the legend leaves its strip to the map, where the raster's last column shows.
         Run(frm, "ShowLegendToolStripMenuItem_Click")
-        AssertCellsOnTheHeader(frm, 9.85, 7.15)
+        AssertCellsOnTheHeader(frm, 12.85, 9.15)
+        Assert.Equal(19, frm.RasterMaps(1).ZoomParams.ImageLRzoomCol)
         Run(frm, "ShowLegendToolStripMenuItem_Click")
-        AssertCellsOnTheHeader(frm, 9.85, 7.15)
+        AssertCellsOnTheHeader(frm, 12.85, 9.15)
         Assert.Equal(frm.PictureBox1.Width - frm.LegendWidth, frm.LegendMinX)
-        Assert.InRange(frm.RasterMaps(1).Target_Rect.Right, 0, frm.LegendMinX + 1)
+        Assert.Equal(18, frm.RasterMaps(1).ZoomParams.ImageLRzoomCol)
     End Sub
 
 End Class
