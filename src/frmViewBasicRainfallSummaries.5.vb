@@ -10,6 +10,8 @@ Partial Public Class frmViewBasicRainfallSummaries
     ''' the mask, writes four .bil files to the temp folder, and displays each checked output.
     ''' </summary>
     Private Sub btnShow1dekad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShow1dekad.Click
+        ' A viewer the user closed is disposed, so the next map opens in a new one.
+        If RainfallDisplayer.IsDisposed Then RainfallDisplayer = New frmSpatialDataViewer
         If ViewingNDVI Then Show1Dekad_NDVI() : Exit Sub
 
         Dim g As New GridAlgebra()

@@ -132,8 +132,8 @@ Partial Public Class frmViewBasicRainfallSummaries
     Dim adataset As ClimateDataset = Module_GenericDatasetFunctions.GetSelectedDataset(seldatatype)
     Dim atimeinterval As TimeInterval = Module_GenericDatasetFunctions.GetTimeInterval(seldatatype)
     ''' <summary>
-    ''' The viewer form is created once per instance, so every display from this form goes through
-    ''' the same viewer object.
+    ''' Every display from this form goes through this viewer until the user closes it; Show then
+    ''' makes a new one.
     ''' </summary>
     Dim RainfallDisplayer As New frmSpatialDataViewer
     ''' <summary>

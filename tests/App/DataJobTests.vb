@@ -195,7 +195,7 @@ Public Class DataJobTests
     End Sub
 
     <Fact>
-    Public Sub ViewNdvi_ShowButton_ReadsTheNdviGrids()
+    Public Sub ViewNdvi_ShowButton_ReadsTheNdviGrids_AndOpensANewMapOnceItsMapIsClosed()
         ' A region of two 1-degree cells, its mask and its NDVI folder.
         Directory.CreateDirectory(Dir & "regions")
         Directory.CreateDirectory(Dir & "data" & Path.DirectorySeparatorChar & "NDVI")
@@ -207,7 +207,7 @@ Public Class DataJobTests
         WriteGrid("data/NDVI/emodis202401.bil", {150S, 100S})
         WriteGrid("data/NDVI/emodis01.bil", {100S, 100S})
         File.WriteAllLines(Dir & "rainfallsummaries.ini", {"BEGIN RAINFALLSUMMARIES", "  VECTORMAP False ", "  MASKFILE False ", "  VIEWTOTAL True", "END RAINFALLSUMMARIES"})
-        Dim shown As Boolean = False
+        Dim shown As Boolean = False, reopened As Boolean = False
 
         Answering(Of frmViewBasicRainfallSummaries)(Sub(dialog)
                                                         If Not shown Then
@@ -215,15 +215,20 @@ Public Class DataJobTests
                                                             dialog.cmbYearFrom.SelectedItem = "2024"
                                                             dialog.cmbMonthFrom.SelectedItem = "01"
                                                             dialog.cmbDekadFrom.SelectedItem = "1"
-                                                            dialog.btnShow1dekad.PerformClick()
-                                                            ' The map viewer of the Total view opens beside the dialog.
-                                                            For Each viewer As Form In Application.OpenForms.OfType(Of frmSpatialDataViewer)().ToList()
-                                                                viewer.Close()
+                                                            ' The map viewer of the Total view opens beside the dialog; once the
+                                                            ' user closed it, Show opens a new one.
+                                                            For i As Integer = 1 To 2
+                                                                dialog.btnShow1dekad.PerformClick()
+                                                                reopened = Application.OpenForms.OfType(Of frmSpatialDataViewer)().Any(Function(v) v.Visible)
+                                                                For Each viewer As Form In Application.OpenForms.OfType(Of frmSpatialDataViewer)().ToList()
+                                                                    viewer.Close()
+                                                                Next
                                                             Next
                                                         End If
                                                         dialog.Close()
                                                     End Sub, Sub() Run(WRSI.mainform, "MenuItemViewNDVI_Click"))
 
+        Assert.True(reopened)
         Assert.Equal(New Single() {150, 100}, ReadGrid(WRSI.WRSITempDir & "emodis2024011.bil"))
         Assert.Equal(New Single() {150, 100}, ReadGrid(WRSI.WRSITempDir & "emodis_pct2024011.bil"))
         Assert.Equal(New Single() {50, 0}, ReadGrid(WRSI.WRSITempDir & "emodis_dif2024011.bil"))
