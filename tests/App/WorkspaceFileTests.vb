@@ -65,6 +65,22 @@ Public Class WorkspaceFileTests
         Assert.All(spi.SPIgridX100, Sub(v) Assert.InRange(v, 1, 99))
     End Sub
 
+    <Fact>
+    Public Sub ShippedColourTables_DrawTheValuesOfTheirMapsInDistinctClasses()
+        ' Each table with values its caller draws: a 0/1 mask (Manually Edit Mask), rainfall sums of
+        ' up to three dekads (rainfall summaries), r² x 100 (Climatological Analysis trend).
+        For Each drawn In {Tuple.Create("Mask.clr", New Short() {0, 1}), Tuple.Create("DRFE.CLR", New Short() {0, 60, 120, 300}),
+                           Tuple.Create("count100_0-10.clr", New Short() {0, 30, 50, 70, 100})}
+            Dim cells(drawn.Item2.Length - 1, 0) As Short
+            For i As Integer = 0 To drawn.Item2.Length - 1 : cells(i, 0) = drawn.Item2(i) : Next
+            ' The class each cell is painted with, as the viewer reads and matches the table; 0 is black.
+            Dim table = GraphicFuncsFree.ReadColorTableToCatGraphics(Shipped & "colors" & Path.DirectorySeparatorChar & drawn.Item1)
+            Dim classes = RasterDisplayFunctions.FormatByteImageTo2DByteArrayForClrTbl0(cells, GraphicFuncsFree.ReadCatGraphicsToColorTableInfo(table), 1, drawn.Item2.Length).Cast(Of Byte)()
+            Assert.DoesNotContain(CByte(0), classes)
+            Assert.Equal(drawn.Item2.Length, classes.Distinct().Count())
+        Next
+    End Sub
+
     ''' <summary>An 8 x 8 JPEG whose EXIF DateTimeOriginal is taken ("yyyy:MM:dd HH:mm:ss").</summary>
     Private Shared Sub WritePhoto(ByVal photo As String, ByVal taken As String)
         Dim jpeg As New MemoryStream
