@@ -68,10 +68,11 @@ Public Class WorkspaceFileTests
     <Fact>
     Public Sub ShippedColourTables_DrawTheValuesOfTheirMapsInDistinctClasses()
         ' Each table with values its caller draws: a 0/1 mask (Manually Edit Mask), rainfall sums of up
-        ' to three, up to nine and more dekads (rainfall summaries), r² x 100 (Climatological Analysis trend).
+        ' to three, up to nine and more dekads (rainfall summaries), r² x 100 and the coefficient of variation
+        ' in percent (Climatological Analysis).
         For Each drawn In {Tuple.Create("Mask.clr", New Short() {0, 1}), Tuple.Create("DRFE.CLR", New Short() {0, 60, 120, 300}),
                            Tuple.Create("DRFE_HIGH.CLR", New Short() {0, 250, 450, 900}), Tuple.Create("DRFE_VHIGH.CLR", New Short() {0, 1000, 2000, 3000}),
-                           Tuple.Create("count100_0-10.clr", New Short() {0, 30, 50, 70, 100})}
+                           Tuple.Create("count100_0-10.clr", New Short() {0, 30, 50, 70, 100}), Tuple.Create("count.clr", New Short() {0, 20, 60, 150})}
             Dim cells(drawn.Item2.Length - 1, 0) As Short
             For i As Integer = 0 To drawn.Item2.Length - 1 : cells(i, 0) = drawn.Item2(i) : Next
             ' The class each cell is painted with, as the viewer reads and matches the table; 0 is black.
