@@ -232,7 +232,8 @@ Public Class ImageAlgebraFunctions
     ''' <summary>
     ''' Reclassifies a grid: a cell from Classes(1, c) up to but not including Classes(2, c) gets
     ''' Classes(3, c), the first class that fits winning (classes c from 1); other cells keep their
-    ''' value. The result holds class numbers, so it is written rounded as an integer grid.
+    ''' value. A result of whole numbers only (such as Make Contours' bands) is written as an integer
+    ''' grid, any other as 32-bit floats, so fractional values are kept.
     ''' </summary>
     Public Shared Sub ImageReclass(ByVal InputFile As String, ByVal Classes(,) As Double, ByVal OutputFile As String)
         Dim cells() As Single = Nothing
@@ -245,7 +246,11 @@ Public Class ImageAlgebraFunctions
                 End If
             Next
         Next
-        MapIO.WriteArrayToOptimumIntBilFile(OutputFile, cells, MapIO.ReadBil_HeaderFile(InputFile))
+        If cells.All(Function(v) v = Math.Round(v)) Then
+            MapIO.WriteArrayToOptimumIntBilFile(OutputFile, cells, MapIO.ReadBil_HeaderFile(InputFile))
+        Else
+            MapIO.writeArrayToBilFile(OutputFile, cells, MapIO.ReadBil_HeaderFile(InputFile))
+        End If
     End Sub
 
     ''' <summary>A / B cell by cell; MissingValue where either is MissingValue or B is 0.</summary>

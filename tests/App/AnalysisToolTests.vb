@@ -54,18 +54,16 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
-    Public Sub ReclassifyGrids_OK_WritesTheClassesAsAnIntegerGrid()
-        File.WriteAllLines(Dir & "list.lst", {"in," & WriteGrid("in.bil", New Single() {0.5, 7.2, -9999, 12.9}, 2)})
+    Public Sub ReclassifyGrids_OK_KeepsFractionalClassValues()
+        File.WriteAllLines(Dir & "list.lst", {"in," & WriteGrid("in.bil", New Single() {0.5, 7.2, -9999, 10.5}, 2)})
         Dim frm As New frmExtractStats With {.PerformReclassify = True}
         frm.LoadListFile(Dir & "list.lst")
         frm.ListView2.Items.Add(New ListViewItem({"0", "5", "1"}))
-        frm.ListView2.Items.Add(New ListViewItem({"5", "10", "2"}))
-        frm.ListView2.Items.Add(New ListViewItem({"10", "20", "3"}))
+        frm.ListView2.Items.Add(New ListViewItem({"5", "10", "4.5"}))
         frm.txtOutput.Text = Dir
         frm.txtPrefix.Text = "r_"
         Run(frm, "btnOK_Click")
-        Assert.Equal(New Single() {1, 2, -9999, 3}, ReadGrid(Dir & "r_in.bil"))
-        Assert.Equal(16, MapIO.ReadBil_HeaderFile(Dir & "r_in.bil").nbits)
+        Assert.Equal(New Single() {1, 4.5, -9999, 10.5}, ReadGrid(Dir & "r_in.bil"))
     End Sub
 
     <Fact>
