@@ -229,13 +229,13 @@ Partial Public Class MapIO
 
     ''' <summary>
     ''' Writes the cells rounded to whole numbers (halves away from zero) in the smallest of byte,
-    ''' 16-bit and 32-bit integers that holds them all. NaN is written as -9999.
+    ''' 16-bit and 32-bit integers that holds them all. NaN and infinities are written as -9999.
     ''' </summary>
     Public Shared Sub WriteArrayToOptimumIntBilFile(ByVal BilFile As String, ByVal Cells As Array, ByVal Header As BilHeader)
         Dim whole(Cells.Length - 1) As Double
         For i As Integer = 0 To whole.Length - 1
             whole(i) = CDbl(Cells.GetValue(i))
-            whole(i) = If(Double.IsNaN(whole(i)), -9999, Math.Round(whole(i), MidpointRounding.AwayFromZero))
+            whole(i) = If(Double.IsNaN(whole(i)) OrElse Double.IsInfinity(whole(i)), -9999, Math.Round(whole(i), MidpointRounding.AwayFromZero))
         Next
         Dim low As Double = If(whole.Length = 0, 0, whole.Min), high As Double = If(whole.Length = 0, 0, whole.Max)
         Dim t As Type = If(low >= Byte.MinValue And high <= Byte.MaxValue, GetType(Byte), If(low >= Short.MinValue And high <= Short.MaxValue, GetType(Short), GetType(Integer)))

@@ -67,6 +67,20 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
+    Public Sub PercentOfOther_EpsilonZero_WritesAZeroDenominatorAsMissing()
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region", {"DefaultMapFile, " & Dir & "none.shp"})
+        WRSI.readRegions()
+        WRSI.UserModelSettings.AnalysisRegion = "tiny"
+        Dim frm As New frmPercentOfOther
+        frm.txtNumerator.Text = WriteGrid("num.bil", New Short() {10, 5, 0}, 3)
+        frm.txtDenominator.Text = WriteGrid("den.bil", New Short() {40, 0, 0}, 3)
+        frm.txtEpsilon.Text = "0"
+        frm.txtOutput.Text = Dir & "pct.bil"
+        Run(frm, "btnOK_Click")
+        Assert.Equal(New Single() {25, -9999, -9999}, ReadGrid(Dir & "pct.bil"))
+    End Sub
+
+    <Fact>
     Public Sub ClimatologicalSOS_WithOwnAverages_WritesTheFourGrids()
         ' Cell 1 is wet in dekads 10 to 20, cell 2 in dekads 30 to 3 across the year end; PET is
         ' 40 throughout, so rain of 50 is above half PET and above PET.
