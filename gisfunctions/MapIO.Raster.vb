@@ -22,12 +22,12 @@ Partial Public Class MapIO
 
     ''' <summary>
     ''' Reads GridFile's .hdr, in either the BIL or the ESRI float layout. Keys match in any case.
-    ''' A missing header, a missing size or a value that is not a number gives ncols 0.
+    ''' No name, a missing header, a missing size or a value that is not a number gives ncols 0.
     ''' </summary>
     Public Shared Function ReadBilOrFloat_Headerfile(ByVal GridFile As String) As BilHeader
         Dim hdr As BilHeader
         Dim HeaderFile As String = Path.ChangeExtension(GridFile, ".hdr")
-        If Not (File.Exists(HeaderFile) OrElse File.Exists(Path.GetFullPath(HeaderFile))) Then Return hdr
+        If Not (File.Exists(HeaderFile) OrElse (HeaderFile <> "" AndAlso File.Exists(Path.GetFullPath(HeaderFile)))) Then Return hdr
         Dim keys As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         For Each line As String In File.ReadAllLines(HeaderFile)
             Dim parts() As String = line.Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)

@@ -417,7 +417,9 @@ Module GISfuncs
         Dim tmpStr() As String
         Dim cnter As Integer
         readHeaderFile = False
-        ' Assumes a three-character extension, so "rain.bil" becomes "rain.hdr" and "rain.blw".
+        ' Assumes a three-character extension, so "rain.bil" becomes "rain.hdr" and "rain.blw". A
+        ' name shorter than that, such as a region's empty LGP name, has no header.
+        If Len(bilFile) < 3 Then Return False
         fname = Left(bilFile, Len(bilFile) - 3) + "hdr"
         blwName = Left(bilFile, Len(bilFile) - 3) + "blw"
 

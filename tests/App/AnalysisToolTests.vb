@@ -81,6 +81,16 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
+    Public Sub ReadLGP_RegionDefault_IsNotFoundWhenTheRegionNamesNoLGPGrid()
+        ' As Dry Spells reads it for the season on the shipped Africa region, which names no LGP grid.
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region",
+                           {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1"})
+        WRSI.readRegions()
+        Dim wb As New WRSI.WaterBalanceGridDataSet With {.aRegionSet = WRSI.ReadARegion("tiny")}
+        Assert.False(WRSI.ReadLGP(True, New UserSetting With {.UseLGPtype = LGPtype.Default_}, wb))
+    End Sub
+
+    <Fact>
     Public Sub ClimatologicalSOS_WithOwnAverages_WritesTheFourGrids()
         ' Cell 1 is wet in dekads 10 to 20, cell 2 in dekads 30 to 3 across the year end; PET is
         ' 40 throughout, so rain of 50 is above half PET and above PET.
