@@ -22,12 +22,12 @@ Partial Public Class MapIO
 
     ''' <summary>
     ''' Reads GridFile's .hdr, in either the BIL or the ESRI float layout. Keys match in any case.
-    ''' A missing header, a missing size or a value that is not a number gives ncols 0.
+    ''' No name, a missing header, a missing size or a value that is not a number gives ncols 0.
     ''' </summary>
     Public Shared Function ReadBilOrFloat_Headerfile(ByVal GridFile As String) As BilHeader
         Dim hdr As BilHeader
         Dim HeaderFile As String = Path.ChangeExtension(GridFile, ".hdr")
-        If Not (File.Exists(HeaderFile) OrElse File.Exists(Path.GetFullPath(HeaderFile))) Then Return hdr
+        If Not (File.Exists(HeaderFile) OrElse (HeaderFile <> "" AndAlso File.Exists(Path.GetFullPath(HeaderFile)))) Then Return hdr
         Dim keys As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         For Each line As String In File.ReadAllLines(HeaderFile)
             Dim parts() As String = line.Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
@@ -229,13 +229,13 @@ Partial Public Class MapIO
 
     ''' <summary>
     ''' Writes the cells rounded to whole numbers (halves away from zero) in the smallest of byte,
-    ''' 16-bit and 32-bit integers that holds them all. NaN is written as -9999.
+    ''' 16-bit and 32-bit integers that holds them all. NaN and infinities are written as -9999.
     ''' </summary>
     Public Shared Sub WriteArrayToOptimumIntBilFile(ByVal BilFile As String, ByVal Cells As Array, ByVal Header As BilHeader)
         Dim whole(Cells.Length - 1) As Double
         For i As Integer = 0 To whole.Length - 1
             whole(i) = CDbl(Cells.GetValue(i))
-            whole(i) = If(Double.IsNaN(whole(i)), -9999, Math.Round(whole(i), MidpointRounding.AwayFromZero))
+            whole(i) = If(Double.IsNaN(whole(i)) OrElse Double.IsInfinity(whole(i)), -9999, Math.Round(whole(i), MidpointRounding.AwayFromZero))
         Next
         Dim low As Double = If(whole.Length = 0, 0, whole.Min), high As Double = If(whole.Length = 0, 0, whole.Max)
         Dim t As Type = If(low >= Byte.MinValue And high <= Byte.MaxValue, GetType(Byte), If(low >= Short.MinValue And high <= Short.MaxValue, GetType(Short), GetType(Integer)))

@@ -54,18 +54,40 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
-    Public Sub ReclassifyGrids_OK_WritesTheClassesAsAnIntegerGrid()
-        File.WriteAllLines(Dir & "list.lst", {"in," & WriteGrid("in.bil", New Single() {0.5, 7.2, -9999, 12.9}, 2)})
+    Public Sub ReclassifyGrids_OK_KeepsFractionalClassValues()
+        File.WriteAllLines(Dir & "list.lst", {"in," & WriteGrid("in.bil", New Single() {0.5, 7.2, -9999, 10.5}, 2)})
         Dim frm As New frmExtractStats With {.PerformReclassify = True}
         frm.LoadListFile(Dir & "list.lst")
         frm.ListView2.Items.Add(New ListViewItem({"0", "5", "1"}))
-        frm.ListView2.Items.Add(New ListViewItem({"5", "10", "2"}))
-        frm.ListView2.Items.Add(New ListViewItem({"10", "20", "3"}))
+        frm.ListView2.Items.Add(New ListViewItem({"5", "10", "4.5"}))
         frm.txtOutput.Text = Dir
         frm.txtPrefix.Text = "r_"
         Run(frm, "btnOK_Click")
-        Assert.Equal(New Single() {1, 2, -9999, 3}, ReadGrid(Dir & "r_in.bil"))
-        Assert.Equal(16, MapIO.ReadBil_HeaderFile(Dir & "r_in.bil").nbits)
+        Assert.Equal(New Single() {1, 4.5, -9999, 10.5}, ReadGrid(Dir & "r_in.bil"))
+    End Sub
+
+    <Fact>
+    Public Sub PercentOfOther_EpsilonZero_WritesAZeroDenominatorAsMissing()
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region", {"DefaultMapFile, " & Dir & "none.shp"})
+        WRSI.readRegions()
+        WRSI.UserModelSettings.AnalysisRegion = "tiny"
+        Dim frm As New frmPercentOfOther
+        frm.txtNumerator.Text = WriteGrid("num.bil", New Short() {10, 5, 0}, 3)
+        frm.txtDenominator.Text = WriteGrid("den.bil", New Short() {40, 0, 0}, 3)
+        frm.txtEpsilon.Text = "0"
+        frm.txtOutput.Text = Dir & "pct.bil"
+        Run(frm, "btnOK_Click")
+        Assert.Equal(New Single() {25, -9999, -9999}, ReadGrid(Dir & "pct.bil"))
+    End Sub
+
+    <Fact>
+    Public Sub ReadLGP_RegionDefault_IsNotFoundWhenTheRegionNamesNoLGPGrid()
+        ' As Dry Spells reads it for the season on the shipped Africa region, which names no LGP grid.
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region",
+                           {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1"})
+        WRSI.readRegions()
+        Dim wb As New WRSI.WaterBalanceGridDataSet With {.aRegionSet = WRSI.ReadARegion("tiny")}
+        Assert.False(WRSI.ReadLGP(True, New UserSetting With {.UseLGPtype = LGPtype.Default_}, wb))
     End Sub
 
     <Fact>
