@@ -498,22 +498,21 @@ Module Module_GenericDatasetFunctions
     End Function
 
     ''' <summary>
-    ''' Lists every day between the first and last available file (with no file, every day of the
-    ''' years 1800 to 2200) whose file is absent or off-region. Results are 1-based. If none
+    ''' Lists every day between the first and last available file whose file is absent or
+    ''' off-region; with no file there is no span and nothing is listed. Results are 1-based. If none
     ''' qualify, MissingDays and offregion are not touched and keep whatever the caller passed in.
     ''' </summary>
     Public Sub GetMissingDatesFromUserDataset(ByVal adataset As ClimateDataset, ByVal aregion As String, ByRef offregion() As Boolean, ByRef MissingDays() As ADate)
         Dim AvailableDays() As ADate
         Dim inregion() As Boolean
         Call GetAvailableDatesFromUserDataset(adataset, aregion, inregion, AvailableDays)
-        If IsNothing(AvailableDays) Then AvailableDays = {Nothing, DateFunctions.MakeDayDate(1, 1, 1800), DateFunctions.MakeDayDate(31, 12, 2200)}
+        If IsNothing(AvailableDays) Then Exit Sub
         Dim confn As String = adataset.DataFolder
         If Not confn.EndsWith("\") Then confn += "\"
         Dim bday As ADate
         Dim num As Integer = 0
         ' Entries start at index 1, so the span runs from the earliest to the latest file found,
-        ' and gaps before the first or after the last file are never reported. With no file at
-        ' all, the span is the whole of the years scanned.
+        ' and gaps before the first or after the last file are never reported.
         Dim diff As Integer = DateFunctions.Subtract2Days(AvailableDays(AvailableDays.GetUpperBound(0)), AvailableDays(1))
         Dim offile As String
         ' Every step between the first and last available day is tested on disk again rather than
@@ -548,13 +547,13 @@ Module Module_GenericDatasetFunctions
 
     ''' <summary>
     ''' Same as the daily version, stepping by pentad between the first and last available pentad;
-    ''' the same empty-dataset span and 1-based layout apply.
+    ''' the same empty-dataset rule and 1-based layout apply.
     ''' </summary>
     Public Sub GetMissingDatesFromUserDataset(ByVal adataset As ClimateDataset, ByVal aregion As String, ByRef offregion() As Boolean, ByRef MissingPentads() As PentadDate)
         Dim AvailablePentads() As PentadDate
         Dim inregion() As Boolean
         Call GetAvailableDatesFromUserDataset(adataset, aregion, inregion, AvailablePentads)
-        If IsNothing(AvailablePentads) Then AvailablePentads = {Nothing, DateFunctions.MakePentadDate(1, 1, 1800), DateFunctions.MakePentadDate(6, 12, 2200)}
+        If IsNothing(AvailablePentads) Then Exit Sub
         Dim confn As String = adataset.DataFolder
         If Not confn.EndsWith("\") Then confn += "\"
         Dim bday As PentadDate
@@ -591,7 +590,7 @@ Module Module_GenericDatasetFunctions
         Dim AvailableDekads() As DekDate
         Dim inregion() As Boolean
         Call GetAvailableDatesFromUserDataset(adataset, aregion, inregion, AvailableDekads)
-        If IsNothing(AvailableDekads) Then AvailableDekads = {Nothing, DateFunctions.MakeDekDate(1, 1, 1800), DateFunctions.MakeDekDate(3, 12, 2200)}
+        If IsNothing(AvailableDekads) Then Exit Sub
         Dim confn As String = adataset.DataFolder
         If Not confn.EndsWith("\") Then confn += "\"
         Dim bday As DekDate
@@ -628,7 +627,7 @@ Module Module_GenericDatasetFunctions
         Dim AvailableMonths() As MonthDate
         Dim inregion() As Boolean
         Call GetAvailableDatesFromUserDataset(adataset, aregion, inregion, AvailableMonths)
-        If IsNothing(AvailableMonths) Then AvailableMonths = {Nothing, DateFunctions.MakeMonthDate(1, 1800), DateFunctions.MakeMonthDate(12, 2200)}
+        If IsNothing(AvailableMonths) Then Exit Sub
         Dim confn As String = adataset.DataFolder
         If Not confn.EndsWith("\") Then confn += "\"
         Dim bday As MonthDate

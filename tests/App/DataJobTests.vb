@@ -84,7 +84,7 @@ Public Class DataJobTests
     End Sub
 
     <Fact>
-    Public Sub ViewAvailableData_ListMissingData_OfAnEmptyDataset_ListsEveryDekadOfTheYearsScanned()
+    Public Sub ViewAvailableData_ListMissingData_OfAnEmptyDataset_ListsNone()
         Directory.CreateDirectory(Dir & "pet")
         WRSI.PPTdataset = New ClimateDataset With {.DataFolder = Dir & "pet", .DataPrefix = "rain", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
         WRSI.PETdataset = New ClimateDataset With {.DataFolder = Dir & "pet", .DataPrefix = "PET", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
@@ -94,9 +94,7 @@ Public Class DataJobTests
 
         Run(frm, "btnListMissingData_Click")
 
-        Assert.Equal((2200 - 1800 + 1) * 36, frm.ListView1.Items.Count)
-        Assert.Equal("1800 Jan 1", String.Join(" ", frm.ListView1.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Take(3).Select(Function(s) s.Text)))
-        Assert.Equal("2200", frm.ListView1.Items(frm.ListView1.Items.Count - 1).Text)
+        Assert.Equal(0, frm.ListView1.Items.Count)
     End Sub
 
     <Fact>
