@@ -522,7 +522,7 @@ Partial Public Class GeoCLIMmainForm
         Dim BaseFloatArray() As Single
         Dim OriginalHeader As BilHeader
         If Not PETFolder.EndsWith("\") Then PETFolder = PETFolder & "\"
-        Dim temppath As String = PETFolder & "\temp"
+        Dim temppath As String = Path.GetFullPath(PETFolder & "temp")
         If Not Directory.Exists(temppath) Then Directory.CreateDirectory(temppath)
         DateFunctions.MakeOctadsFromDaily(2001, 2011, UserSpecifiedFolder, "et", "YYMMDD", ".bil", temppath, "PEToct", "YYYYOC1", ".bil", -9999, -9999)
         ' Every .bil in the temp folder is converted, including any left there from an earlier

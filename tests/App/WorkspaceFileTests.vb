@@ -141,8 +141,12 @@ Public Class WorkspaceFileTests
         For day As Integer = 1 To 8
             MapIO.writeArrayToBilFile(Path.Combine(daily, "et0101" & day.ToString("00") & ".bil"), New Short() {CShort(100 * day), 100}, Grid)
         Next
-        InWorkingFolder(Sub() Run(WRSI.mainform, "MenuItem9_Click"))
-        Assert.Equal(New Single() {36, 8}, ReadGrid(Path.Combine(data, "PET Octadal", "PEToct2001001.bil")))
+        ' The README's folders hold for a second run.
+        For pass As Integer = 1 To 2
+            File.Delete(Path.Combine(data, "PET Octadal", "PEToct2001001.bil"))
+            InWorkingFolder(Sub() Run(WRSI.mainform, "MenuItem9_Click"))
+            Assert.Equal(New Single() {36, 8}, ReadGrid(Path.Combine(data, "PET Octadal", "PEToct2001001.bil")))
+        Next
     End Sub
 
 End Class
