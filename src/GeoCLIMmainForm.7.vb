@@ -385,10 +385,9 @@ Partial Public Class GeoCLIMmainForm
         NewBilHeader.ncols = 720
         NewBilHeader.nrows = 360
         NewBilHeader.nbands = 1
-        ' The header holds the outer corner (-180, 90), while ulx and uly below are the centre of
-        ' that corner cell, half a cell further in.
-        NewBilHeader.ulxmap = -180
-        NewBilHeader.ulymap = 90
+        ' The header holds the centre of the upper-left cell, as ulx and uly below do.
+        NewBilHeader.ulxmap = -179.75
+        NewBilHeader.ulymap = 89.75
 
         'these values I determined myself based on information from the file
         ulx = -179.75

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports GeoCLIMv1
 Imports gisfunctions
@@ -95,6 +96,26 @@ Public Class DataJobTests
         Run(frm, "btnListMissingData_Click")
 
         Assert.Equal(0, frm.ListView1.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub UnivOfDelawareToBil_HeaderGivesTheCentreOfTheUpperLeftCell()
+        ' The one line of a year's file for the upper-left cell: longitude, latitude and twelve months, 8 characters each.
+        File.WriteAllText(Dir & "precip.2001", String.Concat(New Single() {-179.75, 89.75, 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12}.Select(Function(v) v.ToString().PadLeft(8))))
+        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        TestUi.Answering(Sub(f)
+                             Dim dialog As CommonDialog = f.GetType().GetField("owner", flags).GetValue(f)
+                             If TypeOf dialog Is FolderBrowserDialog Then
+                                 CType(dialog, FolderBrowserDialog).SelectedPath = Path.GetDirectoryName(Dir)
+                                 f.DialogResult = DialogResult.OK
+                             Else
+                                 CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = Dir & "precip.2001"
+                                 CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+                             End If
+                         End Sub, Sub() Run(WRSI.mainform, "MenuItemUnivDelToBil_Click"))
+        Dim hdr As BilHeader = MapIO.ReadBilOrFloat_Headerfile(Dir & "precip200103.bil")
+        Assert.Equal({-179.75, 89.75}, {hdr.ulxmap, hdr.ulymap})
+        Assert.Equal(3, ReadGrid(Dir & "precip200103.bil")(0))
     End Sub
 
     <Fact>
