@@ -385,10 +385,9 @@ Partial Public Class GeoCLIMmainForm
         NewBilHeader.ncols = 720
         NewBilHeader.nrows = 360
         NewBilHeader.nbands = 1
-        ' The header holds the outer corner (-180, 90), while ulx and uly below are the centre of
-        ' that corner cell, half a cell further in.
-        NewBilHeader.ulxmap = -180
-        NewBilHeader.ulymap = 90
+        ' The header holds the centre of the upper-left cell, as ulx and uly below do.
+        NewBilHeader.ulxmap = -179.75
+        NewBilHeader.ulymap = 89.75
 
         'these values I determined myself based on information from the file
         ulx = -179.75
@@ -522,7 +521,7 @@ Partial Public Class GeoCLIMmainForm
         Dim BaseFloatArray() As Single
         Dim OriginalHeader As BilHeader
         If Not PETFolder.EndsWith("\") Then PETFolder = PETFolder & "\"
-        Dim temppath As String = PETFolder & "\temp"
+        Dim temppath As String = Path.GetFullPath(PETFolder & "temp")
         If Not Directory.Exists(temppath) Then Directory.CreateDirectory(temppath)
         DateFunctions.MakeOctadsFromDaily(2001, 2011, UserSpecifiedFolder, "et", "YYMMDD", ".bil", temppath, "PEToct", "YYYYOC1", ".bil", -9999, -9999)
         ' Every .bil in the temp folder is converted, including any left there from an earlier
