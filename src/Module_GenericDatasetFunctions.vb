@@ -670,10 +670,10 @@ Module Module_GenericDatasetFunctions
         Dim num As Integer = 0
         For i = 1800 To 2200 'for every year
             Dim jand As ADate = DateFunctions.MakeDayDate(1, 1, i)
-            For j = 1 To 366 'for every date within the year
+            For j = 0 To 365 'for every date within the year
                 bday = DateFunctions.AddDays(jand, j)
-                ' Up to 366 steps are taken from 1 January, and in a shorter year the last steps
-                ' fall in the next year. This test keeps only dates still inside year i.
+                ' Up to 365 steps are taken from 1 January, and in a shorter year the last step
+                ' falls in the next year. This test keeps only dates still inside year i.
                 If bday.Year = i Then
                     Dim offile As String = confn + DateFunctions.MakeDateFileName(adataset.DataDateFormat, bday, adataset.DataPrefix, adataset.DataSuffix)
                     If System.IO.File.Exists(offile) Then

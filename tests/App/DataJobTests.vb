@@ -85,9 +85,9 @@ Public Class DataJobTests
     End Sub
 
     <Fact>
-    Public Sub ViewAvailableData_ListMissingData_OfAnEmptyDataset_ListsNone()
+    Public Sub ViewAvailableData_ListMissingData_OfAnEmptyDataset_ListsNone_AndOfADailyOne_TheDaysBetweenItsFiles()
         Directory.CreateDirectory(Dir & "pet")
-        WRSI.PPTdataset = New ClimateDataset With {.DataFolder = Dir & "pet", .DataPrefix = "rain", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
+        WRSI.PPTdataset = New ClimateDataset With {.DataFolder = Dir & "pet", .DataPrefix = "rain", .DataDateFormat = "YYYYMMDD", .DataSuffix = ".bil"}
         WRSI.PETdataset = New ClimateDataset With {.DataFolder = Dir & "pet", .DataPrefix = "PET", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}
         Dim frm As New frmViewGeoCLIMdata
         Run(frm, "frmViewGeoCLIMdata_Load")
@@ -96,6 +96,17 @@ Public Class DataJobTests
         Run(frm, "btnListMissingData_Click")
 
         Assert.Equal(0, frm.ListView1.Items.Count)
+
+        ' Files on 1 and 3 January: the 2nd is missing.
+        Directory.CreateDirectory(Dir & "regions")
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "two.region", {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1"})
+        WRSI.UserModelSettings.AnalysisRegion = "two"
+        MapIO.writeArrayToBilFile(Dir & "pet" & Path.DirectorySeparatorChar & "rain20240101.bil", New Single() {1, 2}, Grid)
+        MapIO.writeArrayToBilFile(Dir & "pet" & Path.DirectorySeparatorChar & "rain20240103.bil", New Single() {1, 2}, Grid)
+        frm.lstParameter.SelectedItem = "Rainfall"
+        Run(frm, "btnListMissingData_Click")
+
+        Assert.Contains(frm.ListView1.Items.Cast(Of ListViewItem)(), Function(row) row.SubItems(2).Text = "2")
     End Sub
 
     <Fact>
@@ -150,6 +161,8 @@ Public Class DataJobTests
     Public Sub BatchGridAlgebra_AfterABatchImport_ShowsItsOwnLog()
         ' The import unpacks into the analysis region's data folder.
         Directory.CreateDirectory(Dir & "regions")
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "two.region", {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1"})
+        WRSI.UserModelSettings.AnalysisRegion = "two"
         File.WriteAllText(Dir & "regions" & Path.DirectorySeparatorChar & "test.region", "WRSIDataDir, " & Dir & "data")
         WRSI.readRegions()
         WRSI.UserModelSettings.AnalysisRegion = "test"
@@ -217,6 +230,8 @@ Public Class DataJobTests
     Public Sub ViewNdvi_ShowButton_ReadsTheNdviGrids_AndOpensANewMapOnceItsMapIsClosed()
         ' A region of two 1-degree cells, its mask and its NDVI folder.
         Directory.CreateDirectory(Dir & "regions")
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "two.region", {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1"})
+        WRSI.UserModelSettings.AnalysisRegion = "two"
         Directory.CreateDirectory(Dir & "data" & Path.DirectorySeparatorChar & "NDVI")
         Dim mask As String = WriteGrid("mask.bil", {1S, 1S})
         File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "ndviland.region", {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5",
