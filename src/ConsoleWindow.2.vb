@@ -78,7 +78,6 @@ Partial Public Class ConsoleWindow
                     If messageread.ToLower.StartsWith("import") Then
                         'with import, do not use the genericinternetfunctions algebra, 
                         'but do the next steps manually.
-                        ConsoleWindow.UsePublicMessage = True
                         theProcess = "WRSIbatch"
 
 
@@ -1279,12 +1278,11 @@ Partial Public Class ConsoleWindow
                         Dim theDownloadOption As DownloadOptions = WRSI.readDownloadBatchCommand(readLine)
                         InternetFunctions.DownloadOption = theDownloadOption
                         InternetFunctions.DownloadSilently = True
-                        Dim DownloadThread As New System.Threading.Thread(AddressOf InternetFunctions.DownloadDatasets)
-
-                        ' The thread is started and never joined. The next commands in the file
+                        ' The download shows its own console, so it is handed to the thread of
+                        ' this batch's window, and not waited for. The next commands in the file
                         ' run while the download may still be going, so a later command cannot
                         ' count on the downloaded files being there.
-                        DownloadThread.Start()
+                        ParentForm.BeginInvoke(New MethodInvoker(AddressOf InternetFunctions.DownloadDatasets))
                     Else
                         ' Unrecognised lines raise no error. Whatever WRSI.ErrorMessage holds at
                         ' that moment is appended, which is empty for a line that set no error.

@@ -18,6 +18,7 @@ Partial Public Class ConsoleWindow
     Private Sub ConsoleWindow_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim job As ThreadStart
         UsePublicMessage = False
+        wrapper.ParentForm = Me
         wrapper.allftpdownloadinfo = allftpdownloadinfo
         wrapper.alldecompressioninfo = alldecompressioninfo
         wrapper.DataReader_MyDataFolder = DataReader_MyDataFolder
@@ -59,7 +60,7 @@ Partial Public Class ConsoleWindow
 
         ''' <summary>
         ''' Adds a line to both logs: the batch player keeps the whole log in ConsoleMessage, the
-        ''' download loop in ConsoleMessageLog. After a batch IMPORT the window shows
+        ''' download loop in ConsoleMessageLog. While UsePublicMessage is set the window shows
         ''' WRSI.PublicMessage instead, so the line goes there too.
         ''' </summary>
         Private Sub AddToLog(ByVal amessage As String)

@@ -6,7 +6,7 @@ Partial Public Class ConsoleWindow
     Public Shared FromForm As GeoCLIMmainForm
     ''' <summary>
     ''' This is Shared, so it applies to every console window at once; each window's Load clears
-    ''' it, and a batch IMPORT sets it for the rest of that run.
+    ''' it. A batch IMPORT leaves it alone, so the window keeps showing the batch's own log.
     ''' </summary>
     Public Shared UsePublicMessage As Boolean = False
     Private thisprocess As Integer
@@ -120,14 +120,16 @@ Partial Public Class ConsoleWindow
             End If
             ' The box is rewritten only when the log changes, so the selection and scroll position
             ' are not reset on every tick. VB treats Nothing and an empty string as equal, so an
-            ' empty log causes no first rewrite.
-            If previousMessage <> wrapper.ConsoleMessageLog Then
-                rtxtMonitor.Text = wrapper.ConsoleMessageLog
+            ' empty log causes no first rewrite. The job appends to the log meanwhile, so it is
+            ' read once: text added after that read is shown on the next tick.
+            Dim currentMessage As String = wrapper.ConsoleMessageLog
+            If previousMessage <> currentMessage Then
+                rtxtMonitor.Text = currentMessage
                 ' Moving the caret to the end and scrolling keeps the newest line visible.
                 rtxtMonitor.SelectionStart = rtxtMonitor.Text.Length
                 rtxtMonitor.ScrollToCaret()
             End If
-            previousMessage = wrapper.ConsoleMessageLog
+            previousMessage = currentMessage
         Else
             If wrapper.ThreadComplete = True Then
                 cmdCancel.Text = "Close"

@@ -11,8 +11,6 @@ Public Class DoStuff
     Public Sub RunStuff()
         InProcess = True
         PhotoModule.GetPhotoInfo(batcharray)
-        MsgBox("Processing Complete" & Chr(13) & Chr(10) & photos.NumberPhotosProcessed & " photos processed",MsgBoxStyle.Information)
-        ' Cleared only after the message box is dismissed, because MsgBox blocks this thread.
         InProcess = False
     End Sub
 End Class

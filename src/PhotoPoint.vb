@@ -57,6 +57,8 @@ Public Class PhotoPoint
         Else
             Timer1.Stop()
             lblStatus.Text = Runner.photos.NumberPhotosProcessed & " photos processed"
+            ' Shown here, on the form's thread, once the worker has finished.
+            MsgBox("Processing Complete" & Chr(13) & Chr(10) & Runner.photos.NumberPhotosProcessed & " photos processed", MsgBoxStyle.Information)
         End If
     End Sub
 
