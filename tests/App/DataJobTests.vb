@@ -128,7 +128,7 @@ Public Class DataJobTests
     End Function
 
     <Fact>
-    Public Sub BatchGridAlgebra_AfterABatchImport_ShowsItsOwnLog()
+    Public Sub BatchImportThenGridAlgebra_LogsBoth()
         ' The import unpacks into the analysis region's data folder.
         Directory.CreateDirectory(Dir & "regions")
         File.WriteAllText(Dir & "regions" & Path.DirectorySeparatorChar & "test.region", "WRSIDataDir, " & Dir & "data")
@@ -139,15 +139,15 @@ Public Class DataJobTests
             zip.AddFile(Dir & "rain202401.hdr", "")
             zip.Save(Dir & "rain202401.zip")
         End Using
-        File.WriteAllLines(Dir & "import.gbl", {"IMPORT DEKADAL PPT FILE """ & Dir & "rain202401.zip"""})
-        File.WriteAllLines(Dir & "double.gbl", {"BEGIN GRIDALGEBRA", "rain=""" & Dir & "rain202401.bil""", "double=rain*2",
+        File.WriteAllLines(Dir & "double.gbl", {"IMPORT DEKADAL PPT FILE """ & Dir & "rain202401.zip""", "BEGIN GRIDALGEBRA",
+                                                "rain=""" & Dir & "rain202401.bil""", "double=rain*2",
                                                 "SAVE double """ & Dir & "double.bil""", "END GRIDALGEBRA"})
-        RunBatch(Dir & "import.gbl")
 
-        Dim algebra As ConsoleWindow = RunBatch(Dir & "double.gbl")
+        Dim console As ConsoleWindow = RunBatch(Dir & "double.gbl")
 
         Assert.Equal(New Single() {2, 4}, ReadGrid(Dir & "double.bil"))
-        Assert.Contains("File Saved", algebra.rtxtMonitor.Text)
+        Assert.Contains("Extracted 2 file(s) from rain202401.zip", console.rtxtMonitor.Text)
+        Assert.Contains("File Saved", console.rtxtMonitor.Text)
     End Sub
 
     <Fact>

@@ -66,7 +66,7 @@ Public Class WorkspaceFileTests
     End Sub
 
     ''' <summary>An 8 x 8 JPEG whose EXIF DateTimeOriginal is taken ("yyyy:MM:dd HH:mm:ss").</summary>
-    Private Shared Sub WritePhoto(ByVal photo As String, ByVal taken As String)
+    Friend Shared Sub WritePhoto(ByVal photo As String, ByVal taken As String)
         Dim jpeg As New MemoryStream
         Using bmp As New Bitmap(8, 8)
             bmp.Save(jpeg, Imaging.ImageFormat.Jpeg)
