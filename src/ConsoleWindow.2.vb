@@ -1287,8 +1287,10 @@ Partial Public Class ConsoleWindow
                         DownloadThread.Start()
                     Else
                         ' Unrecognised lines raise no error. Whatever WRSI.ErrorMessage holds at
-                        ' that moment is appended, which is empty for a line that set no error.
+                        ' that moment is appended once, which is empty for a line that set no error.
+                        ' A block reader that stopped at an error leaves the block's other lines here.
                         ConsoleMessage &= WRSI.ErrorMessage
+                        WRSI.ErrorMessage = ""
                         ConsoleMessageLog = ConsoleMessage
                     End If
                 End While

@@ -22,7 +22,7 @@ Partial Module WRSI
             aLine = calcWRSI_SR.ReadLine
 
             'split line by two to first eliminate comment lines
-            Dim split() As String = ProgrammingUtilities.FixLineArguments(aLine, True)
+            Dim split() As String = If(ErrorMessage = "", ProgrammingUtilities.FixLineArguments(aLine, True), Nothing)
 
             ' This check sees the errors appended while handling the previous line. That includes
             ' the pass for the closing line, so the last keyword's errors are also caught. Reading

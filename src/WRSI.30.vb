@@ -42,12 +42,13 @@ Partial Module WRSI
                  (CurLine.ToLower.Trim.Equals("end interpolategeoclim") = False) And _
                  (CurLine.ToLower.Trim.Equals("end validaterfe") = False)
             CurLine = calcWRSI_SR.ReadLine
-            Dim tmp() As String = FixLineArguments(CurLine, True)
+            Dim tmp() As String = If(ErrorMessage = "", FixLineArguments(CurLine, True), Nothing)
 
             ' A non-empty ErrorMessage here can come from FixLineArguments or from the setting
-            ' handled on the previous pass, because top-level branches only add to the text. So an
-            ' error in a top-level setting is shown, and the function left, only after the
-            ' following line has been read.
+            ' handled on the previous pass, because top-level branches only add to the text and
+            ' FixLineArguments, which clears it, is skipped while it holds an error. So an error in
+            ' a top-level setting is shown, and the function left, only after the following line
+            ' has been read.
             If ErrorMessage <> "" Then
                 MsgBox(ErrorMessage, MsgBoxStyle.Critical)
                 ' Exit Function returns without assigning the result, so the caller gets the
@@ -98,7 +99,7 @@ Partial Module WRSI
 
                         CurLine = calcWRSI_SR.ReadLine()
 
-                        tmp = FixLineArguments(CurLine, True)
+                        tmp = If(ErrorMessage = "", FixLineArguments(CurLine, True), Nothing)
                         If ErrorMessage <> "" Then
                             MsgBox(ErrorMessage, MsgBoxStyle.Critical)
                             Exit Function

@@ -36,7 +36,7 @@ Partial Module WRSI
                 wrapper.ConsoleMessageLog = wrapper.ConsoleMessage
                 br.ReadAlgebraInfo(CurrL)
             Else
-                Str = FixLineArguments(CurrL, True)
+                Str = If(ErrorMessage = "", FixLineArguments(CurrL, True), Nothing)
 
                 ' Errors recorded by a command are only acted on when the next non-expression line
                 ' is read. The end marker goes through this branch too, so an error from the last
