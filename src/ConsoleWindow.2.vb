@@ -56,7 +56,6 @@ Partial Public Class ConsoleWindow
                 Dim ahistfiles(3) As String
                 Dim abackgridfiles(3) As String
                 Dim abackgnd As String
-                ClearIREstruct()
                 Dim readLine As New StreamReader(aBatchStream)
                 ' Settings are refreshed once before the first command, not between commands.
                 WRSI.refreshUserSettings(ConsoleWindow.FromForm)
@@ -66,6 +65,8 @@ Partial Public Class ConsoleWindow
                 While Not (readLine.EndOfStream())
                     'read next line
                     messageread = readLine.ReadLine()
+                    ' Each command starts from cleared settings, so no block's settings carry into the next.
+                    ClearIREstruct()
                     'React based on the command type.
 
                     If messageread.ToLower.TrimStart.StartsWith("begin gridalgebra") Then
