@@ -19,6 +19,7 @@ Partial Public Class ConsoleWindow
             Dim band as Double(,), stnBand As Double()
             Dim returnv As Integer, FLSEarray(,) As Double
             Dim FLSEline As Double()
+            Dim validated As Boolean = False
 
             Dim dumArray(,) As Double = Nothing, stringarray(,) As String = nothing
 
@@ -72,6 +73,7 @@ Partial Public Class ConsoleWindow
                         pp.validaterfe()
 
                         If pp.ErrorMessage = "" Then
+                            validated = True
                             ConsoleMessage = ConsoleMessage & "Validation complete. Created File: " & vbNewLine
                             ConsoleMessageLog = ConsoleMessage
 
@@ -107,6 +109,12 @@ Partial Public Class ConsoleWindow
                 End If
             End If
 
+            ' A refused or failed run wrote no rows, so it adds no statistics and draws no graphs.
+            If Not validated Then
+                ThreadComplete = True
+                Exit Sub
+            End If
+
             'Now try and make graphs of the Station/Grid comparison
 
             'First define the lat and long columns in the CSV file
@@ -114,9 +122,9 @@ Partial Public Class ConsoleWindow
             Dim latcol As Integer = 2, longcol As Integer = 3
 
 
-            ' This runs after every branch above, including failed ones, so it reads whatever is
-            ' at pp.outputstatsfile. Latitude and longitude sit in CSV columns 2 and 3; the
-            ' returned array holds station (1), interpolated pixel (2) and grid (3) values.
+            ' This reads the rows the validation above wrote to pp.outputstatsfile. Latitude and
+            ' longitude sit in CSV columns 2 and 3; the returned array holds station (1),
+            ' interpolated pixel (2) and grid (3) values.
             gisfunctions.MapIO.read_xy_multi_z(FLSEarray, dumArray, pp.outputstatsfile, True, latcol, longcol, ",", pp.missingvalue_from, False, stringarray, 0, "")
 
             ' Nothing here means no rows were read, so a text note is written in place of the
