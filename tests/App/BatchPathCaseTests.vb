@@ -52,7 +52,7 @@ Public Class BatchPathCaseTests
     ''' Runs the batch file in a console window shown modally, as the text editor does, until its job
     ''' is done; message boxes are closed, and after 60 s every window, so that no test waits for ever.
     ''' </summary>
-    Private Shared Function RunBatch(ByVal batchfile As String) As ConsoleWindow
+    Friend Shared Function RunBatch(ByVal batchfile As String) As ConsoleWindow
         Dim console As New ConsoleWindow With {.processfunction = "WRSIbatch", .CloseWhenDone = True}
         console.wrapper.theProcess = "WRSIbatch"
         console.wrapper.batchcommandsfile = batchfile

@@ -1,0 +1,115 @@
+Imports System.Windows.Forms
+Imports GeoCLIMv1
+Imports gisfunctions
+Imports gisfunctions.gisTypes
+
+''' <summary>
+''' Batch blocks run from the text editor: errors in their settings, settings carried from one
+''' block to the next, and validation runs that are refused.
+''' </summary>
+Public Class BatchBlockTests
+    Implements IDisposable
+
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "BatchBlock_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private ReadOnly Output As String = Dir & "Output" & Path.DirectorySeparatorChar
+    ''' <summary>The output and temporary folders the other tests find, put back after the folder is deleted.</summary>
+    Private ReadOnly FoundOutputFolder As String = WRSI.Settings4Outputs.OutputFolder, FoundTempDir As String = WRSI.WRSITempDir
+
+    Public Sub New()
+        ' A copy of the shipped workspace: the IRE map picture reads its colour table.
+        Dim shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ProgramSettings")
+        For Each afile As String In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
+            Dim copy As String = Dir & afile.Substring(shipped.Length + 1)
+            Directory.CreateDirectory(Path.GetDirectoryName(copy))
+            File.Copy(afile, copy)
+        Next
+        Directory.CreateDirectory(Output)
+        Directory.CreateDirectory(Dir & "Temp")
+        File.WriteAllText(Dir & "regions" & Path.DirectorySeparatorChar & "test.region", "WRSIDataDir, " & Dir & "data" & vbCrLf)
+        WRSI.ProgramSettingsFilesDirectory = Dir
+        WRSI.ProgramApplicationDataDirectory = Dir
+        WRSI.WRSITempDir = Dir & "Temp" & Path.DirectorySeparatorChar
+        WRSI.KEYWORDS = New DictionaryEntry(0) {}
+        ' The region list is read again from this workspace, whose test region keeps its data here.
+        WRSI.regionList.Clear()
+        WRSI.UserModelSettings.AnalysisRegion = "test"
+        WRSI.Settings4Outputs.OutputFolder = Output
+        GISfuncs.userMaps = New VectorMapSet(0) {}
+        MapIO.writeArrayToBilFile(Dir & "rain202001.bil", {20S, 40S, 30S, 50S}, New BilHeader With {.ncols = 2, .nrows = 2, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 1.5})
+        File.WriteAllLines(Dir & "stn202001.csv", {"a,0.6,1.4,25", "b,1.4,1.4,45", "c,0.6,0.6,35", "d,1.4,0.6,55"})
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Dir, True)
+        WRSI.regionList.Clear()
+        ' Messages the closed windows left behind would end the next test's first modal loop at once.
+        For i As Integer = 1 To 10
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
+        WRSI.Settings4Outputs.OutputFolder = FoundOutputFolder
+        WRSI.WRSITempDir = FoundTempDir
+    End Sub
+
+    ''' <summary>An IRE block over the test's station file and grid, with its header and date bracket.</summary>
+    Private Function IreBlock(ByVal header As String, ByVal datebracket As String, ParamArray more() As String) As String()
+        Return {"BEGIN " & header, "  STATIONFOLDER """ & Dir & """", "  STATIONPREFIX stn", "  STATIONDATEFORMAT YYYYEK", "  STATIONSUFFIX .csv",
+                "  GRIDFOLDER """ & Dir & """", "  GRIDPREFIX rain", "  GRIDDATEFORMAT YYYYEK", "  GRIDSUFFIX .bil", "  DATEBRACKET " & datebracket}.Concat(more).Concat({"END " & header}).ToArray
+    End Function
+
+    <Fact>
+    Public Sub BatchBlocks_WithABadSetting_ShowTheErrorAndRunNothing()
+        File.WriteAllLines(Dir & "bad.gbl", IreBlock("IRE", "FROM 2020/13/1 TO 2020/01/1", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX ire", "  OUTPUTDATEFORMAT YYYYEK", "  OUTPUTSUFFIX .bil").Concat(
+                           {"BEGIN GRIDALGEBRA", "SETANALYSISIMAGE """ & Dir & "none.bil""", "rain=""" & Dir & "rain202001.bil""", "SAVE rain """ & Output & "rain.bil""", "END GRIDALGEBRA"}))
+
+        Dim console As ConsoleWindow = BatchPathCaseTests.RunBatch(Dir & "bad.gbl")
+
+        ' The IRE block's message once; the algebra block's is shown in its message box only, after the line before SAVE ran.
+        Dim datebracket As String = "datebracket Error" & vbCrLf & "The datebracket does not contain appropriate 'to' and 'from' date brackets" & vbCrLf
+        Assert.Equal("Reading batch commands... " & vbCrLf & datebracket & "Calculating: rain=""" & Dir & "rain202001.bil""" & vbCrLf, console.wrapper.ConsoleMessageLog)
+        Assert.Empty(Directory.GetFiles(Output))
+    End Sub
+
+    <Fact>
+    Public Sub BatchIreGeoclimAfterIre_WritesThePptGridInTheRegionData()
+        File.WriteAllLines(Dir & "ire.gbl", IreBlock("IRE", "FROM 2020/01/1 TO 2020/01/1", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX ire", "  OUTPUTDATEFORMAT YYYYEK", "  OUTPUTSUFFIX .bil").Concat(
+                           IreBlock("IREGEOCLIM", "FROM 2020/01/1 TO 2020/01/1")))
+
+        BatchPathCaseTests.RunBatch(Dir & "ire.gbl")
+
+        Assert.Empty(Directory.GetFiles(Output, "*ppt*"))
+        Assert.Equal(4, ReadGrid(Dir & "data/PPT/ppt202001.bil").Length)
+    End Sub
+
+    <Fact>
+    Public Sub ValidateChirp_RefusedForANegativeStationValue_AddsNoRowsAndDrawsNoGraphs()
+        ' The statistics table of an earlier run.
+        Dim stats As String = Output & "OutputStatsFile.csv"
+        File.WriteAllLines(stats, {"Station,Latitude,Longitude,Station Value,Pixel Value,Grid Value", "a,0.6,1.4,25,25,20", "b,1.4,1.4,45,45,40", "c,0.6,0.6,35,35,30"})
+        Dim earlier As String = File.ReadAllText(stats)
+        File.WriteAllLines(Dir & "negative.csv", {"a,0.6,1.4,25", "b,1.4,1.4,-5"})
+        Dim frm As New frmValidateRFE
+        Run(frm, "frmValidateRFE_Load")
+        frm.txtstnfile.Text = Dir & "negative.csv"
+        frm.txtBgFile.Text = Dir & "rain202001.bil"
+        frm.txtOutput.Text = Output & "val.csv"
+        Dim console As ConsoleWindow = Nothing
+        ' A run that goes on opens its table and graph in the stand-ins beside the program; the README's start
+        ' puts that folder on PATH and runs from another folder.
+        Dim startFolder As String = Environment.CurrentDirectory
+        Environment.SetEnvironmentVariable("PATH", Environment.GetEnvironmentVariable("PATH") & Path.PathSeparator & AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar))
+        Environment.CurrentDirectory = Dir
+        Try
+            Answering(Sub(f)
+                          If TypeOf f Is ConsoleWindow Then console = CType(f, ConsoleWindow) : console.CloseWhenDone = True Else f.Close()
+                      End Sub, Sub() Run(frm, "btnOK_Click"))
+        Finally
+            Environment.CurrentDirectory = startFolder
+        End Try
+
+        Assert.Contains("Station data has negative rainfall values", console.wrapper.ConsoleMessageLog)
+        Assert.Equal(earlier, File.ReadAllText(stats))
+        Assert.Equal({stats}, Directory.GetFiles(Output))
+    End Sub
+
+End Class
