@@ -56,7 +56,6 @@ Partial Public Class ConsoleWindow
                 Dim ahistfiles(3) As String
                 Dim abackgridfiles(3) As String
                 Dim abackgnd As String
-                ClearIREstruct()
                 Dim readLine As New StreamReader(aBatchStream)
                 ' Settings are refreshed once before the first command, not between commands.
                 WRSI.refreshUserSettings(ConsoleWindow.FromForm)
@@ -66,6 +65,8 @@ Partial Public Class ConsoleWindow
                 While Not (readLine.EndOfStream())
                     'read next line
                     messageread = readLine.ReadLine()
+                    ' Each command starts from cleared settings, so no block's settings carry into the next.
+                    ClearIREstruct()
                     'React based on the command type.
 
                     If messageread.ToLower.TrimStart.StartsWith("begin gridalgebra") Then
@@ -1285,8 +1286,10 @@ Partial Public Class ConsoleWindow
                         ParentForm.BeginInvoke(New MethodInvoker(AddressOf InternetFunctions.DownloadDatasets))
                     Else
                         ' Unrecognised lines raise no error. Whatever WRSI.ErrorMessage holds at
-                        ' that moment is appended, which is empty for a line that set no error.
+                        ' that moment is appended once, which is empty for a line that set no error.
+                        ' A block reader that stopped at an error leaves the block's other lines here.
                         ConsoleMessage &= WRSI.ErrorMessage
+                        WRSI.ErrorMessage = ""
                         ConsoleMessageLog = ConsoleMessage
                     End If
                 End While
