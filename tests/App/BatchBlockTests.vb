@@ -17,12 +17,7 @@ Public Class BatchBlockTests
 
     Public Sub New()
         ' A copy of the shipped workspace: the IRE map picture reads its colour table.
-        Dim shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ProgramSettings")
-        For Each afile As String In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
-            Dim copy As String = Dir & afile.Substring(shipped.Length + 1)
-            Directory.CreateDirectory(Path.GetDirectoryName(copy))
-            File.Copy(afile, copy)
-        Next
+        CopyShippedWorkspace(Dir)
         Directory.CreateDirectory(Output)
         Directory.CreateDirectory(Dir & "Temp")
         File.WriteAllText(Dir & "regions" & Path.DirectorySeparatorChar & "test.region", "WRSIDataDir, " & Dir & "data" & vbCrLf)
@@ -42,11 +37,7 @@ Public Class BatchBlockTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Dir, True)
         WRSI.regionList.Clear()
-        ' Messages the closed windows left behind would end the next test's first modal loop at once.
-        For i As Integer = 1 To 10
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Next
+        Settle()
         WRSI.Settings4Outputs.OutputFolder = FoundOutputFolder
         WRSI.WRSITempDir = FoundTempDir
     End Sub

@@ -20,12 +20,7 @@ Public Class BatchPathCaseTests
 
     Public Sub New()
         ' A copy of the shipped workspace: the IRE map picture reads its colour table.
-        Dim shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ProgramSettings")
-        For Each afile As String In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
-            Dim copy As String = Dir & afile.Substring(shipped.Length + 1)
-            Directory.CreateDirectory(Path.GetDirectoryName(copy))
-            File.Copy(afile, copy)
-        Next
+        CopyShippedWorkspace(Dir)
         Directory.CreateDirectory(Rain)
         Directory.CreateDirectory(Output)
         Directory.CreateDirectory(Dir & "Temp")
@@ -53,6 +48,7 @@ Public Class BatchPathCaseTests
     ''' is done; message boxes are closed, and after 60 s every window, so that no test waits for ever.
     ''' </summary>
     Friend Shared Function RunBatch(ByVal batchfile As String) As ConsoleWindow
+        Settle()
         Dim console As New ConsoleWindow With {.processfunction = "WRSIbatch", .CloseWhenDone = True}
         console.wrapper.theProcess = "WRSIbatch"
         console.wrapper.batchcommandsfile = batchfile

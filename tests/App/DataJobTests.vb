@@ -32,6 +32,7 @@ Public Class DataJobTests
     ''' after 30 s those forms and every dialog are closed, so that no test waits for ever.
     ''' </summary>
     Private Shared Sub Answering(Of T As Form)(ByVal answer As Action(Of T), ByVal run As Action)
+        Settle()
         Dim clock As Stopwatch = Stopwatch.StartNew()
         ' Forms that earlier tests left open are not this run's.
         Dim earlier As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())

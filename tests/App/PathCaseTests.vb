@@ -14,12 +14,7 @@ Public Class PathCaseTests
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "pathcase_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
 
     Public Sub New()
-        Dim shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ProgramSettings")
-        For Each afile As String In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
-            Dim copy As String = Dir & afile.Substring(shipped.Length + 1)
-            Directory.CreateDirectory(Path.GetDirectoryName(copy))
-            File.Copy(afile, copy)
-        Next
+        CopyShippedWorkspace(Dir)
         WRSI.ProgramSettingsFilesDirectory = Dir
         WRSI.ProgramApplicationDataDirectory = Dir
         WRSI.KEYWORDS = New DictionaryEntry(0) {}

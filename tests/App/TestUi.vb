@@ -18,11 +18,23 @@ Friend Module TestUi
     End Sub
 
     ''' <summary>
+    ''' Handles the messages that earlier tests' windows left behind, on which Mono would end the
+    ''' next modal loop of the thread at once.
+    ''' </summary>
+    Sub Settle()
+        For i As Integer = 1 To 10
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Runs run(); each form that opens meanwhile (not one already open) is passed once to answer, on its own thread,
     ''' and message boxes are closed unless answerMessageBoxes is set. When answer fails, or after 30 seconds, the
     ''' open forms are closed and the test fails.
     ''' </summary>
     Sub Answering(ByVal answer As Action(Of Form), ByVal run As Action, Optional ByVal answerMessageBoxes As Boolean = False)
+        Settle()
         Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim failure As Exception = Nothing
         Dim clock As Stopwatch = Stopwatch.StartNew()
@@ -56,6 +68,16 @@ Friend Module TestUi
         Assert.True(clock.Elapsed.TotalSeconds <= 30, "a dialog was left unanswered")
     End Sub
 
+    ''' <summary>Copies the workspace the program ships (ProgramSettings beside it) into dir.</summary>
+    Sub CopyShippedWorkspace(ByVal dir As String)
+        Dim shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ProgramSettings")
+        For Each afile As String In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
+            Dim copy As String = dir & afile.Substring(shipped.Length + 1)
+            Directory.CreateDirectory(Path.GetDirectoryName(copy))
+            File.Copy(afile, copy)
+        Next
+    End Sub
+
     Function ReadGrid(ByVal file As String) As Single()
         Dim cells() As Single = Nothing
         MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
@@ -68,6 +90,7 @@ Friend Module TestUi
     ''' thread left messages behind, hence the wait after ShowDialog.
     ''' </summary>
     Sub ShowDialogUntilDone(ByVal console As ConsoleWindow)
+        Settle()
         Dim clock As Stopwatch = Stopwatch.StartNew()
         console.CloseWhenDone = True
         Using limit As New Timer With {.Interval = 60000}
