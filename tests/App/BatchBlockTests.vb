@@ -84,19 +84,7 @@ Public Class BatchBlockTests
         frm.txtstnfile.Text = Dir & "negative.csv"
         frm.txtBgFile.Text = Dir & "rain202001.bil"
         frm.txtOutput.Text = Output & "val.csv"
-        Dim console As ConsoleWindow = Nothing
-        ' A run that goes on opens its table and graph in the stand-ins beside the program; the README's start
-        ' puts that folder on PATH and runs from another folder.
-        Dim startFolder As String = Environment.CurrentDirectory
-        Environment.SetEnvironmentVariable("PATH", Environment.GetEnvironmentVariable("PATH") & Path.PathSeparator & AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar))
-        Environment.CurrentDirectory = Dir
-        Try
-            Answering(Sub(f)
-                          If TypeOf f Is ConsoleWindow Then console = CType(f, ConsoleWindow) : console.CloseWhenDone = True Else f.Close()
-                      End Sub, Sub() Run(frm, "btnOK_Click"))
-        Finally
-            Environment.CurrentDirectory = startFolder
-        End Try
+        Dim console As ConsoleWindow = RunValidateRFE(frm, Dir)
 
         Assert.Contains("Station data has negative rainfall values", console.wrapper.ConsoleMessageLog)
         Assert.Equal(earlier, File.ReadAllText(stats))

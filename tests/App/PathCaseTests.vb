@@ -147,18 +147,7 @@ Public Class PathCaseTests
         frm.txtBgFile.Text = Dir & "rfe.bil"
         frm.txtOutput.Text = Dir & "val.csv"
 
-        ' The job opens its table and graph in the stand-ins beside the program; the README's start
-        ' puts that folder on PATH and runs from another folder.
-        Dim startFolder As String = Environment.CurrentDirectory
-        Environment.SetEnvironmentVariable("PATH", Environment.GetEnvironmentVariable("PATH") & Path.PathSeparator & AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar))
-        Environment.CurrentDirectory = Dir
-        Try
-            Answering(Sub(f)
-                          If TypeOf f Is ConsoleWindow Then CType(f, ConsoleWindow).CloseWhenDone = True Else f.Close()
-                      End Sub, Sub() Run(frm, "btnOK_Click"))
-        Finally
-            Environment.CurrentDirectory = startFolder
-        End Try
+        RunValidateRFE(frm, Dir)
 
         Assert.StartsWith("a,10.25,0.75,50,", File.ReadAllLines(Dir & "output/OutputStatsFile.csv")(1))
     End Sub

@@ -78,6 +78,26 @@ Friend Module TestUi
         Next
     End Sub
 
+    ''' <summary>
+    ''' Presses OK on the Validate CHIRP form and returns its console. A run that goes on opens its
+    ''' table and graph in the stand-ins beside the program; the README's start puts that folder on
+    ''' PATH and runs from another folder, here dir.
+    ''' </summary>
+    Function RunValidateRFE(ByVal frm As frmValidateRFE, ByVal dir As String) As ConsoleWindow
+        Dim console As ConsoleWindow = Nothing
+        Dim startFolder As String = Environment.CurrentDirectory
+        Environment.SetEnvironmentVariable("PATH", Environment.GetEnvironmentVariable("PATH") & Path.PathSeparator & AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar))
+        Environment.CurrentDirectory = dir
+        Try
+            Answering(Sub(f)
+                          If TypeOf f Is ConsoleWindow Then console = CType(f, ConsoleWindow) : console.CloseWhenDone = True Else f.Close()
+                      End Sub, Sub() Run(frm, "btnOK_Click"))
+        Finally
+            Environment.CurrentDirectory = startFolder
+        End Try
+        Return console
+    End Function
+
     Function ReadGrid(ByVal file As String) As Single()
         Dim cells() As Single = Nothing
         MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
