@@ -157,7 +157,7 @@ Partial Module WRSI
 
                     Dim ok As Boolean
                     Dim voutputfile As String = GetParamValue("save", args, "algebra")
-                    Dim vscale As String = Get2ndParamValue("save", args, "algebra")
+                    Dim vscale As String = If(args.Length > 2, Get2ndParamValue("save", args, "algebra"), "")
 
                     If voutputfile <> vbNullString Then
                         wrapper.ConsoleMessage += "Saving " & voutputfile & vbCrLf
@@ -183,7 +183,7 @@ Partial Module WRSI
 
                     Dim ok As Boolean
                     Dim voutputfile As String = GetParamValue("saveas8bit", args, "algebra")
-                    Dim vscale As String = Get2ndParamValue("saveas8bit", args, "algebra")
+                    Dim vscale As String = If(args.Length > 2, Get2ndParamValue("saveas8bit", args, "algebra"), "")
 
                     If voutputfile <> vbNullString Then
                         wrapper.ConsoleMessage += "Saving " & voutputfile & " as 8-bit file " & vbCrLf
@@ -206,7 +206,7 @@ Partial Module WRSI
 
                     Dim ok As Boolean
                     Dim voutputfile As String = GetParamValue("saveas16bit", args, "algebra")
-                    Dim vscale As String = Get2ndParamValue("saveas16bit", args, "algebra")
+                    Dim vscale As String = If(args.Length > 2, Get2ndParamValue("saveas16bit", args, "algebra"), "")
 
                     If voutputfile <> vbNullString Then
                         wrapper.ConsoleMessage += "Saving " & voutputfile & " as 16-bit file " & vbCrLf
@@ -229,7 +229,7 @@ Partial Module WRSI
 
                     Dim ok As Boolean
                     Dim voutputfile As String = GetParamValue("saveasoptimum", args, "algebra")
-                    Dim vscale As String = Get2ndParamValue("saveasoptimum", args, "algebra")
+                    Dim vscale As String = If(args.Length > 2, Get2ndParamValue("saveasoptimum", args, "algebra"), "")
 
                     If voutputfile <> vbNullString Then
                         wrapper.ConsoleMessage += "Saving " & voutputfile & " as optimum file type " & vbCrLf
@@ -253,7 +253,7 @@ Partial Module WRSI
 
                     Dim ok As Boolean
                     Dim voutputfile As String = GetParamValue("saveasoptimumint", args, "algebra")
-                    Dim vscale As String = Get2ndParamValue("saveasoptimumint", args, "algebra")
+                    Dim vscale As String = If(args.Length > 2, Get2ndParamValue("saveasoptimumint", args, "algebra"), "")
 
                     If voutputfile <> vbNullString Then
                         wrapper.ConsoleMessage += "Saving " & voutputfile & " as optimum integer file type" & vbCrLf
@@ -275,7 +275,7 @@ Partial Module WRSI
                 ElseIf ArgKey = "show" Then 'Show
 
                     Dim voutputfile As String = GetParamValue("show", args, "algebra")
-                    Dim vcropfile_bil As String = Get2ndParamValue("show", args, "algebra")
+                    Dim vcropfile_bil As String = If(args.Length > 2, Get2ndParamValue("show", args, "algebra"), "")
 
                     If voutputfile <> vbNullString Then
                         ' An existing file is shown directly. A file whose header has zero columns

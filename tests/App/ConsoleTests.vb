@@ -22,7 +22,7 @@ Public Class ConsoleTests
     End Function
 
     <Fact>
-    Public Sub BatchFileWithGridAlgebraBlock_SavesItsGrid()
+    Public Sub BatchFileWithGridAlgebraBlock_SavesItsGrids()
         ' The batch player first refreshes the user settings: a region file and a set analysis
         ' region keep it from asking the user for a region. Its reader needs the keyword list
         ' that the program sets up at start.
@@ -34,15 +34,14 @@ Public Class ConsoleTests
         WRSI.UserModelSettings.AnalysisRegion = "none"
         Dim rain As String = WriteGrid("rain.bil", {1S, 3S})
         Dim batchfile As String = Path.Combine(Dir, "double.gbl")
-        File.WriteAllLines(batchfile, {"BEGIN GRIDALGEBRA", "rain=""" & rain & """", "double=rain*2",
-                                       "SAVE double """ & Path.Combine(Dir, "double.bil") & """", "END GRIDALGEBRA"})
-        Dim console As New ConsoleWindow With {.processfunction = "WRSIbatch"}
-        console.wrapper.theProcess = "WRSIbatch"
-        console.wrapper.batchcommandsfile = batchfile
+        ' A SAVE without its optional file name writes into the output folder and the block goes on.
+        File.WriteAllLines(batchfile, {"BEGIN GRIDALGEBRA", "SETOUTPUTFOLDER """ & Dir & """", "rain=""" & rain & """", "double=rain*2",
+                                       "SAVE double", "triple=rain*3", "SAVE triple """ & Path.Combine(Dir, "triple.bil") & """", "END GRIDALGEBRA"})
 
-        ShowDialogUntilDone(console)
+        BatchPathCaseTests.RunBatch(batchfile)
 
         Assert.Equal(New Single() {2, 6}, ReadGrid(Path.Combine(Dir, "double.bil")))
+        Assert.Equal(New Single() {3, 9}, ReadGrid(Path.Combine(Dir, "triple.bil")))
     End Sub
 
     <Fact>
