@@ -44,6 +44,13 @@ Public Class frmTextEditor
     Public WorkingFolder As String
 
     Private Sub RunBatchFileToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles RunBatchFileToolStripMenuItem.Click
+        ' The F5 shortcut fires this Click while the menu's key handling holds its lock. The run
+        ' shows its console modally and a picture's viewer disposed on the batch thread waits for
+        ' that lock, so the run starts only after the key handling has returned.
+        BeginInvoke(New MethodInvoker(AddressOf RunTextAsBatchFile))
+    End Sub
+
+    Private Sub RunTextAsBatchFile()
         If RichTextBox1.Text = "" Then
             MsgBox("There is nothing in this batch file, it will not run.", MsgBoxStyle.Exclamation, "Empty Batch File")
         Else
