@@ -1280,10 +1280,10 @@ Partial Public Class ConsoleWindow
                         InternetFunctions.DownloadOption = theDownloadOption
                         InternetFunctions.DownloadSilently = True
                         ' The download shows its own console, so it is handed to the thread of
-                        ' this batch's window, and not waited for. The next commands in the file
-                        ' run while the download may still be going, so a later command cannot
-                        ' count on the downloaded files being there.
-                        ParentForm.BeginInvoke(New MethodInvoker(AddressOf InternetFunctions.DownloadDatasets))
+                        ' this batch's window, and waited for: the next commands in the file run
+                        ' once that console is closed. So each block downloads with its own
+                        ' settings, and the consoles of two blocks open one after the other.
+                        ParentForm.Invoke(New MethodInvoker(AddressOf InternetFunctions.DownloadDatasets))
                     Else
                         ' Unrecognised lines raise no error. Whatever WRSI.ErrorMessage holds at
                         ' that moment is appended once, which is empty for a line that set no error.
