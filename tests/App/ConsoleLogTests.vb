@@ -22,7 +22,7 @@ Public Class ConsoleLogTests
     End Sub
 
     <Fact>
-    Public Sub BatchDownload_ShowsItsConsoleOnTheBatchWindowsThread_WithTheMissingDekad()
+    Public Sub BatchDownloads_ShowTheirConsolesOnTheBatchWindowsThread_EachWithItsOwnDekads()
         ' The batch player refreshes the user settings first, which needs a region and the keywords.
         WRSI.KEYWORDS = New DictionaryEntry(0) {}
         WRSI.ProgramSettingsFilesDirectory = Dir
@@ -31,14 +31,16 @@ Public Class ConsoleLogTests
         Directory.CreateDirectory(Dir & "regions")
         File.WriteAllText(Dir & "regions" & Path.DirectorySeparatorChar & "test.region", "")
         WRSI.UserModelSettings.AnalysisRegion = "none"
-        ' The server holds the first dekad only.
+        ' The server holds the first and third dekads only.
         Directory.CreateDirectory(Dir & "served")
-        MapIO.writeArrayToBilFile(Dir & "rain202401.bil", New Short() {1, 2}, New BilHeader With {.ncols = 2, .nrows = 1, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 0.5})
-        Using zip As New Ionic.Zip.ZipFile
-            zip.AddFile(Dir & "rain202401.bil", "")
-            zip.AddFile(Dir & "rain202401.hdr", "")
-            zip.Save(Dir & "served" & Path.DirectorySeparatorChar & "rain202401.zip")
-        End Using
+        For Each name As String In {"rain202401", "rain202403"}
+            MapIO.writeArrayToBilFile(Dir & name & ".bil", New Short() {1, 2}, New BilHeader With {.ncols = 2, .nrows = 1, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 0.5})
+            Using zip As New Ionic.Zip.ZipFile
+                zip.AddFile(Dir & name & ".bil", "")
+                zip.AddFile(Dir & name & ".hdr", "")
+                zip.Save(Dir & "served" & Path.DirectorySeparatorChar & name & ".zip")
+            End Using
+        Next
         File.WriteAllLines(Dir & "ftpdataregion.txt", {
             "BEGIN REGION Local DEFAULTREGION", "FTPINFO PPTDEKAD", "  remotehost " & StartServer("ftp", Dir & "served", Server), "  remotedirectory /",
             "  username anonymous", "  password password", "  filedateformat YYYYEK", "  fileprefix rain", "  filesuffix .zip",
@@ -46,7 +48,8 @@ Public Class ConsoleLogTests
             "  finaldateformat YYYYEK", "  finaldirectory """ & Dir & "data" & Path.DirectorySeparatorChar & """", "  finalprefix ppt",
             "  finalsuffix .bil", "  dataparameter Rainfall", "END FTPINFO", "END REGION"})
         File.WriteAllLines(Dir & "download.gbl", {"BEGIN DOWNLOAD", "  DATAPARAMETERS Rainfall", "  DATEBRACKET FROM 2024/01/1 TO 2024/01/2",
-                                                  "  DATADURATION Dekad", "END DOWNLOAD"})
+                                                  "  DATADURATION Dekad", "END DOWNLOAD", "BEGIN DOWNLOAD", "  DATAPARAMETERS Rainfall",
+                                                  "  DATEBRACKET FROM 2024/01/3 TO 2024/01/4", "  DATADURATION Dekad", "END DOWNLOAD"})
         Dim batch As New ConsoleWindow With {.processfunction = "WRSIbatch"}
         batch.wrapper.theProcess = "WRSIbatch"
         batch.wrapper.batchcommandsfile = Dir & "download.gbl"
@@ -67,6 +70,7 @@ Public Class ConsoleLogTests
         Assert.False(download.InvokeRequired)
         Assert.Contains("Could not download", download.rtxtMonitor.Text)
         Assert.True(File.Exists(Dir & "data" & Path.DirectorySeparatorChar & "ppt202401.bil"))
+        Assert.True(File.Exists(Dir & "data" & Path.DirectorySeparatorChar & "ppt202403.bil"))
     End Sub
 
     <Fact>
