@@ -35,11 +35,7 @@ Public Class ConsoleLogTests
         Directory.CreateDirectory(Dir & "served")
         For Each name As String In {"rain202401", "rain202403"}
             MapIO.writeArrayToBilFile(Dir & name & ".bil", New Short() {1, 2}, New BilHeader With {.ncols = 2, .nrows = 1, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 0.5})
-            Using zip As New Ionic.Zip.ZipFile
-                zip.AddFile(Dir & name & ".bil", "")
-                zip.AddFile(Dir & name & ".hdr", "")
-                zip.Save(Dir & "served" & Path.DirectorySeparatorChar & name & ".zip")
-            End Using
+            ZipGrid(Dir & name & ".bil", Dir & "served" & Path.DirectorySeparatorChar & name & ".zip")
         Next
         File.WriteAllLines(Dir & "ftpdataregion.txt", {
             "BEGIN REGION Local DEFAULTREGION", "FTPINFO PPTDEKAD", "  remotehost " & StartServer("ftp", Dir & "served", Server), "  remotedirectory /",

@@ -64,11 +64,7 @@ Public Class DataJobTests
         Directory.CreateDirectory(Dir & "served")
         For dayOfDekad As Integer = 1 To 10
             Dim name As String = "et2401" & dayOfDekad.ToString("00")
-            Using zip As New Ionic.Zip.ZipFile
-                zip.AddFile(WriteGrid(name & ".bil", {250S, 100S}), "")
-                zip.AddFile(Dir & name & ".hdr", "")
-                zip.Save(Dir & "served" & Path.DirectorySeparatorChar & name & ".zip")
-            End Using
+            ZipGrid(WriteGrid(name & ".bil", {250S, 100S}), Dir & "served" & Path.DirectorySeparatorChar & name & ".zip")
         Next
         File.WriteAllLines(Dir & "ftpdataregion.txt", {
             "BEGIN REGION Local DEFAULTREGION", "FTPINFO PETDEKAD", "  remotehost " & StartServer("http", Dir & "served", Server), "  remotedirectory /",
@@ -167,11 +163,7 @@ Public Class DataJobTests
         File.WriteAllText(Dir & "regions" & Path.DirectorySeparatorChar & "test.region", "WRSIDataDir, " & Dir & "data")
         WRSI.readRegions()
         WRSI.UserModelSettings.AnalysisRegion = "test"
-        Using zip As New Ionic.Zip.ZipFile
-            zip.AddFile(WriteGrid("rain202401.bil", {1S, 2S}), "")
-            zip.AddFile(Dir & "rain202401.hdr", "")
-            zip.Save(Dir & "rain202401.zip")
-        End Using
+        ZipGrid(WriteGrid("rain202401.bil", {1S, 2S}), Dir & "rain202401.zip")
         File.WriteAllLines(Dir & "double.gbl", {"IMPORT DEKADAL PPT FILE """ & Dir & "rain202401.zip""", "BEGIN GRIDALGEBRA",
                                                 "rain=""" & Dir & "rain202401.bil""", "double=rain*2",
                                                 "SAVE double """ & Dir & "double.bil""", "END GRIDALGEBRA"})

@@ -31,11 +31,7 @@ Public Class DownloadTests
         Dim grid As String = Path.Combine(Dir, name & ".bil")
         MapIO.writeArrayToBilFile(grid, cells, New BilHeader With {.ncols = 2, .nrows = 1, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 0.5})
         Directory.CreateDirectory(Path.Combine(Dir, "served", folder))
-        Using zip As New Ionic.Zip.ZipFile
-            zip.AddFile(grid, "")
-            zip.AddFile(Path.ChangeExtension(grid, ".hdr"), "")
-            zip.Save(Path.Combine(Dir, "served", folder, name & ".zip"))
-        End Using
+        ZipGrid(grid, Path.Combine(Dir, "served", folder, name & ".zip"))
     End Sub
 
     ''' <summary>Writes ftpdataregion.txt with one default region holding one dekadal dataset.</summary>

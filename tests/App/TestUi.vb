@@ -98,6 +98,15 @@ Friend Module TestUi
         Return console
     End Function
 
+    ''' <summary>Writes zipfile holding the grid and its header, both at the archive's top.</summary>
+    Sub ZipGrid(ByVal grid As String, ByVal zipfile As String)
+        Using zip As New Ionic.Zip.ZipFile
+            zip.AddFile(grid, "")
+            zip.AddFile(Path.ChangeExtension(grid, ".hdr"), "")
+            zip.Save(zipfile)
+        End Using
+    End Sub
+
     Function ReadGrid(ByVal file As String) As Single()
         Dim cells() As Single = Nothing
         MapIO.ReadAnyBilImageTo1D_FloatArray(file, cells)
