@@ -49,14 +49,15 @@ Partial Public Class ConsoleWindow
                 Dim countGridAlgebra As Integer = 0
                 ' Rows are counted from 1 and column index 0 is never written. Each valid date
                 ' adds one row through ReDim Preserve, which can only grow the last dimension, so
-                ' the date count is kept there. The array is shared by every command in the file,
-                ' and countGridAlgebra says how many rows belong to the current one.
+                ' the date count is kept there. Each command starts it afresh with the columns its
+                ' mode needs, and countGridAlgebra says how many rows it holds.
                 Dim gridalgebralistofdays(,) As String
                 ' Indices 1 to 3 hold the three dekads of a month, and index 0 is not used.
                 Dim ahistfiles(3) As String
                 Dim abackgridfiles(3) As String
                 Dim abackgnd As String
                 Dim readLine As New StreamReader(aBatchStream)
+                Try
                 ' Settings are refreshed once before the first command, not between commands.
                 WRSI.refreshUserSettings(ConsoleWindow.FromForm)
                 Dim messageread As String
@@ -136,11 +137,11 @@ Partial Public Class ConsoleWindow
                                     Dim aDesStream As New FileStream(desfilename, FileMode.Open, FileAccess.Read, FileShare.Read)
                                     Dim aStatsReader As New StreamReader(aDesStream)
                                     'check if the des contains the text message saying an rfeffefer file, then an fclim file then an rfeavg file
-                                    Dim firstline As String
-                                    Dim secondline As String
-                                    Dim thirdline As String
+                                    Dim firstline As String = ""
+                                    Dim secondline As String = ""
+                                    Dim thirdline As String = ""
                                     ' If the .des file has fewer than three lines, the remaining
-                                    ' line variables are never assigned here.
+                                    ' line variables keep their empty value.
                                     If Not (aStatsReader.EndOfStream) Then firstline = aStatsReader.ReadLine
                                     If Not (aStatsReader.EndOfStream) Then secondline = aStatsReader.ReadLine
                                     If Not (aStatsReader.EndOfStream) Then thirdline = aStatsReader.ReadLine
@@ -208,9 +209,9 @@ Partial Public Class ConsoleWindow
                                     Dim aDesStream As New FileStream(desfilename, FileMode.Open, FileAccess.Read, FileShare.Read)
                                     Dim aStatsReader As New StreamReader(aDesStream)
                                     'check if the des contains the text message saying an rfeffefer file, then an fclim file then an rfeavg file
-                                    Dim firstline As String
-                                    Dim secondline As String
-                                    Dim thirdline As String
+                                    Dim firstline As String = ""
+                                    Dim secondline As String = ""
+                                    Dim thirdline As String = ""
                                     ' The lines are lowercased before the checks, so the markers
                                     ' are matched whatever their case.
                                     If Not (aStatsReader.EndOfStream) Then firstline = aStatsReader.ReadLine.ToLower
@@ -542,6 +543,7 @@ Partial Public Class ConsoleWindow
                         ' get this count, which is the number of dates that passed their file
                         ' checks.
                         countGridAlgebra = 0
+                        ReDim gridalgebralistofdays(If(WRSI.anIREstr.IRE_DAY Or WRSI.anIREstr.IRE_PENTAD Or WRSI.anIREstr.IRE_DEKAD Or WRSI.anIREstr.IRE_MONTH, 9, 10), 0)
 
                         'define the begin and end:
                         For j = 0 To nrOfDays 'subtract the first date, from the end
@@ -1104,7 +1106,7 @@ Partial Public Class ConsoleWindow
                                 ' 6 hold the three dekadal output names and columns 7 to 9 the
                                 ' three dekadal background grids starting at that dekad. Column 10
                                 ' holds the date label, so this mode needs 10 columns where the
-                                ' others use 9.
+                                ' other modes except month-grid-to-dekad use 9.
                                 If rundate.Dekad = 1 Then
                                     'Autogeneration of gridalgebra
 
@@ -1190,14 +1192,14 @@ Partial Public Class ConsoleWindow
                                     aOutput = WRSI.anIREstr.OUTPUTFOLDER & MakeMonthDateFileName("yyyymm", themonth, WRSI.anIREstr.OUTPUTPREFIX, WRSI.anIREstr.OUTPUTSUFFIX)
                                     If (System.IO.File.Exists(abackgnd) = True) And (System.IO.File.Exists(astations) = True) And ProgrammingUtilities.IsValidOutputFile(aOutput) = True Then
                                         countGridAlgebra += 1
-                                        ReDim Preserve gridalgebralistofdays(9, countGridAlgebra)
+                                        ReDim Preserve gridalgebralistofdays(10, countGridAlgebra)
                                         gridalgebralistofdays(1, countGridAlgebra) = astations
                                         gridalgebralistofdays(2, countGridAlgebra) = abackgnd
                                         gridalgebralistofdays(3, countGridAlgebra) = aOutput
                                         gridalgebralistofdays(4, countGridAlgebra) = ahistfiles(1)
                                         gridalgebralistofdays(5, countGridAlgebra) = ahistfiles(2)
                                         gridalgebralistofdays(6, countGridAlgebra) = ahistfiles(3)
-                                        gridalgebralistofdays(4, countGridAlgebra) = rundate.Dekad & "/" & ProgrammingUtilities.justify2digitstr(rundate.Month) & "/" & rundate.Year
+                                        gridalgebralistofdays(10, countGridAlgebra) = rundate.Dekad & "/" & ProgrammingUtilities.justify2digitstr(rundate.Month) & "/" & rundate.Year
 
                                     Else
                                         If System.IO.File.Exists(abackgnd) = False Then
@@ -1248,6 +1250,7 @@ Partial Public Class ConsoleWindow
                         ' instead of a date range.
                         WRSI.anIREstr = WRSI.ReadIREbatchcommand(messageread)
                         countGridAlgebra = 0
+                        ReDim gridalgebralistofdays(9, 0)
                         If WRSI.ErrorMessage = "" Then
                             ' For "iregeoclim" the output path is forced to the dekadal ppt grid
                             ' for DATE_ in the program's data folder.
@@ -1267,6 +1270,7 @@ Partial Public Class ConsoleWindow
                             ' Closing the StreamReader also closes the batch FileStream under it,
                             ' so the early Exit Sub does not leave the batch file open.
                             readLine.Close()
+                            ThreadComplete = True
                             Exit Sub
                         End If
 
@@ -1294,11 +1298,13 @@ Partial Public Class ConsoleWindow
                     End If
                 End While
 
+                Finally
                 'close the batch file
                 readLine.Close()
                 ' This runs after every command, or after an Exit While that ended the batch
                 ' early.
                 aBatchStream.Close()
+                End Try
                 ' ThreadComplete is the only sign of completion this method gives. It is set on
                 ' both the normal path and the no-file path.
                 ThreadComplete = True
