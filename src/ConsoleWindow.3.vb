@@ -318,8 +318,8 @@ Partial Public Class ConsoleWindow
 
             Else
                 ' FileMode.Open throws if the list file does not exist.
-                Dim afileComplete As New FileStream(aFileName, FileMode.Open)
-                Dim astreamComplete As New StreamReader(afileComplete)
+                Using afileComplete As New FileStream(aFileName, FileMode.Open, FileAccess.Read)
+                Using astreamComplete As New StreamReader(afileComplete)
                 Dim astr As String
                 Dim splitstr() As String
                 Do While (Not (astreamComplete.EndOfStream))
@@ -337,6 +337,7 @@ Partial Public Class ConsoleWindow
 
                     If withheadervar Then
                         splitstr = astr.Split(New Char() {","c})
+                        If splitstr.GetUpperBound(0) < 1 Then Continue Do
                         aheader = gisfunctions.MapIO.ReadBilOrFloat_Headerfile(splitstr(1)) 'try binary
                         If aheader.xdim <> 0.0 Then
                             j += 1
@@ -357,6 +358,8 @@ Partial Public Class ConsoleWindow
                         End If
                     End If
                 Loop
+                End Using
+                End Using
             End If
             ' An empty list file leaves this as Nothing. A file with no accepted lines leaves one
             ' blank row.
