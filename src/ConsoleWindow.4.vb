@@ -107,6 +107,7 @@ Partial Public Class ConsoleWindow
          Dim MissingValue As Integer
          Dim ss1, ss2, ss3, ss4, ss5, ss6, ss7 As String
          Dim CoInterpDisplayed As Boolean = False
+         Dim StatsFileStarted As Boolean = False
 
          If numValidDekads > 0 Then
             'process the Station files here
@@ -252,10 +253,11 @@ Partial Public Class ConsoleWindow
                      'perform the co-interpolation here
                      'first we have to set up the information required by the GeoCLIM co-Interpolation function
 
-                     If i = 1 Then
-                        ' Only list entry 1 starts with appendtoexistingfile False, even if entry
-                        ' 1 was skipped for a missing file or negative values.
+                     If Not StatsFileStarted Then
+                        ' Only the first dekad that reaches co-interpolation starts with
+                        ' appendtoexistingfile False, even if earlier entries were skipped.
                         pp.appendtoexistingfile = False
+                        StatsFileStarted = True
                      Else
                         pp.appendtoexistingfile = True
                      End If
