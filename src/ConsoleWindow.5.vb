@@ -111,8 +111,8 @@ Partial Public Class ConsoleWindow
                                 GraphicUpload = False
                             End If
                             p.WriteLine(LastUpldLogID & " idw " & justify2digitstr(Now.Day) & "/" & justify2digitstr(Now.Month) & "/" & Now.Year & " " & justify2digitstr(Now.Hour) & ":" & justify2digitstr(Now.Minute) & ":" & justify2digitstr(Now.Second) & " " & "idw" & " " & Chr(34) & pp.outputfile & Chr(34) & " " & "Upload=" & GraphicUpload)
-                            p.Close()
                         End If
+                        p.Close()
                     Else
                         ConsoleMessage &= pp.ErrorMessage
                         ConsoleMessageLog = ConsoleMessage
