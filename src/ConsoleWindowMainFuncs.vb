@@ -913,14 +913,16 @@ Partial Public Class ConsoleWindow
                 f.Close()
                 ConsoleMessage = ConsoleMessage & "Done" & vbCrLf
                 ConsoleMessageLog = ConsoleMessage
-                ' ThreadComplete is set only on this path, after the files are written and the
-                ' maps are shown.
+                ' On this path ThreadComplete is set after the files are written and the maps
+                ' are shown.
                 ThreadComplete = True
 
 
             Else
                 ' When no view is selected, the method returns without writing any files or
                 ' creating any displays.
+                f.Close()
+                ThreadComplete = True
                 Exit Sub
             End If
 
