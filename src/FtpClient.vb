@@ -88,8 +88,7 @@ Public Class FTPClient
 
         'Get File Size
         RemoteFileLength = GetFileSize(infoRequest)
-        ' The request overload returns the byte count of the whole listing reply, not a size field
-        ' parsed from it.
+        ' The request overload parses the size field from the file's listing line.
         Return RemoteFileLength
     End Function
 
@@ -101,6 +100,9 @@ Public Class FTPClient
 
         'Get Details About File
         Dim downloadRequest As FtpWebRequest = FtpWebRequest.Create(ftpURI)
+
+        'Set Credentials
+        downloadRequest.Credentials = New NetworkCredential(username, password)
 
         ' SIZE is sent as a raw command string, and the server's answer comes back in
         ' ContentLength.
@@ -228,10 +230,8 @@ Public Class FTPClient
                         read = datastream.Read(buffer, 0, buffer.Length)
 
                         filestream.Write(buffer, 0, read)
-                        ' This adds one past the index of the last nonzero byte anywhere in the
-                        ' 2048-byte buffer rather than read, so trailing zero bytes are not
-                        ' counted.
-                        totalread = totalread + (Array.FindLastIndex(buffer, AddressOf NotEqualNothing) + 1)
+                        ' Only the bytes returned by this read are counted.
+                        totalread = totalread + read
                     Loop Until read = 0
                     datastream.Close()
                     filestream.Flush()
@@ -359,16 +359,13 @@ Public Class FTPClient
 
     Public Function GetFileSize(ByVal ftp As FtpWebRequest) As Integer
         ' Uses the ftp site system to identify the file size
-        Dim ftpStream As MemoryStream
+        Dim directorydetails() As FileDetails
 
-        'Set request to list directory details
-        ftp.Method = WebRequestMethods.Ftp.ListDirectoryDetails
-
-        'Get the file details
-        ftpStream = GetResponseInMemory(ftp)
+        'Get the file details; GetDirectoryDetails lists them and parses the size field
+        directorydetails = GetDirectoryDetails(ftp)
 
         'Get File Size
-        Return ftpStream.Length
+        Return directorydetails(1).Size
 
     End Function
 
