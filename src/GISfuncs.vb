@@ -4,6 +4,7 @@ Imports gisfunctions.gisGraphics
 Imports gisfunctions.gisGeoRegions
 Imports gisfunctions.gisTypes
 Imports System.IO
+Imports System.Globalization
 Imports System.Math
 Imports System.Windows.Forms
 Imports System.Drawing
@@ -450,28 +451,28 @@ Module GISfuncs
                     hdr_layout = tmpStr(1)
                     cnter += 1
                 Case "nbits"
-                    hdr_nbits = CInt(tmpStr(1))
+                    hdr_nbits = CInt(Double.Parse(tmpStr(1), CultureInfo.InvariantCulture))
                     cnter += 1
                 Case "xdim"
-                    hdr_xdim = CSng(tmpStr(1))
+                    hdr_xdim = Single.Parse(tmpStr(1), CultureInfo.InvariantCulture)
                     cnter += 1
                 Case "ydim"
-                    hdr_ydim = CSng(tmpStr(1))
+                    hdr_ydim = Single.Parse(tmpStr(1), CultureInfo.InvariantCulture)
                     cnter += 1
                 Case "ncols"
-                    hdr_ncols = CInt(tmpStr(1))
+                    hdr_ncols = CInt(Double.Parse(tmpStr(1), CultureInfo.InvariantCulture))
                     cnter += 1
                 Case "nrows"
-                    hdr_nrows = CInt(tmpStr(1))
+                    hdr_nrows = CInt(Double.Parse(tmpStr(1), CultureInfo.InvariantCulture))
                     cnter += 1
                 Case "nbands"
-                    hdr_nbands = CInt(tmpStr(1))
+                    hdr_nbands = CInt(Double.Parse(tmpStr(1), CultureInfo.InvariantCulture))
                     cnter += 1
                 Case "ulxmap"
-                    hdr_ulxmap = CSng(tmpStr(1))
+                    hdr_ulxmap = Single.Parse(tmpStr(1), CultureInfo.InvariantCulture)
                     cnter += 1
                 Case "ulymap"
-                    hdr_ulymap = CSng(tmpStr(1))
+                    hdr_ulymap = Single.Parse(tmpStr(1), CultureInfo.InvariantCulture)
                     cnter += 1
             End Select
 
@@ -487,17 +488,17 @@ Module GISfuncs
             FileOpen(filenbr, blwName, OpenMode.Input)
 
             sLine = LineInput(filenbr)
-            hdr_xdim = CSng(sLine)
+            hdr_xdim = Single.Parse(sLine, CultureInfo.InvariantCulture)
             sLine = LineInput(filenbr)
             sLine = LineInput(filenbr)
             sLine = LineInput(filenbr)
             ' The world file stores the y cell size as a negative step down the rows. It is
             ' negated so hdr_ydim stays positive like the .hdr value.
-            hdr_ydim = -1 * CSng(sLine)
+            hdr_ydim = -1 * Single.Parse(sLine, CultureInfo.InvariantCulture)
             sLine = LineInput(filenbr)
-            hdr_ulxmap = CSng(sLine)
+            hdr_ulxmap = Single.Parse(sLine, CultureInfo.InvariantCulture)
             sLine = LineInput(filenbr)
-            hdr_ulymap = CSng(sLine)
+            hdr_ulymap = Single.Parse(sLine, CultureInfo.InvariantCulture)
             FileClose(filenbr)
         End If
         Return True
@@ -520,6 +521,7 @@ Module GISfuncs
         ' FileMode.Open throws if the settings file does not exist.
         FS1 = New FileStream(fname, FileMode.Open)
         sr1 = New StreamReader(FS1)
+        Try
         numMaps = 0
         While Not sr1.EndOfStream
             numMaps += 1
@@ -549,7 +551,9 @@ Module GISfuncs
             End If
         End While
 
-        sr1.Close()
+        Finally
+            sr1.Close()
+        End Try
     End Sub
 
     Public Sub displayMaps2()
