@@ -9,13 +9,13 @@ Module Gamma
 
         Dim y As Double
         If alpha > 0 And beta > 0 And x > 0 Then
-            ' Beyond ten times the mean the CDF is taken as exactly 1, which also keeps the series
-            ' in logincgammafunction short.
-            If x > 10 * alpha * beta Then
+            ' Beyond ten times the mean, and beyond x/beta = 20 where the upper tail is negligible,
+            ' the CDF is taken as exactly 1, which also keeps the series in logincgammafunction short.
+            If x > 10 * alpha * beta And x > 20 * beta Then
                 gamma_cdf = 1
                 Exit Function
             End If
-            If x <= 10 * alpha * beta Then
+            If x <= 10 * alpha * beta Or x <= 20 * beta Then
                 y = gammaln(alpha)
                 Dim w As Double = logincgammafunction(alpha, x / beta)
 
