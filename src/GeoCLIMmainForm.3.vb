@@ -15,7 +15,7 @@ Partial Public Class GeoCLIMmainForm
                 ' Minutes since midnight are compared, so a run time of 06:30 is 390. Once the
                 ' clock reaches 06:31 (391), the flag clears and the job can fire again at 06:30
                 ' the next day.
-                If (((BatchAutoSettings(i).RunTime.Hour * 60) + BatchAutoSettings(i).RunTime.Minute) < ((Now.Hour * 60) + Now.Minute)) Then
+                If (((BatchAutoSettings(i).RunTime.Hour * 60) + BatchAutoSettings(i).RunTime.Minute) <> ((Now.Hour * 60) + Now.Minute)) Then
                     BatchAutoSettings(i).HasRunToday = False
                 End If
                 If BatchAutoSettings(i).HasRunToday = False Then
@@ -66,7 +66,7 @@ Partial Public Class GeoCLIMmainForm
         ' account name that cannot be resolved, is swallowed so startup continues.
         Try
             adirectory = Directory.GetAccessControl(ProgramApplicationDataDirectory)
-            rule = New FileSystemAccessRule(New NTAccount("BUILTIN", "User"), _
+            rule = New FileSystemAccessRule(New NTAccount("BUILTIN", "Users"), _
             FileSystemRights.Modify, _
             AccessControlType.Allow)
             adirectory.AddAccessRule(rule)
@@ -136,9 +136,8 @@ Partial Public Class GeoCLIMmainForm
             WriteDefaultFTPDataRegionsFile()
             readUserSettings()
             reWriteParamColorTablesFileForNewRegion()
-            ' Exit Sub here skips every startup step below, including readRegions, initializeMaps
+            ' Startup then continues with every step below, including readRegions, initializeMaps
             ' and the dataset check.
-            Exit Sub
         End Try
         ReadSaveSettings()
 
@@ -224,6 +223,9 @@ Partial Public Class GeoCLIMmainForm
         frmaboutGeoCLIM.Controls.Add(pctpiccontainer)
         frmaboutGeoCLIM.Controls.Add(website)
         frmaboutGeoCLIM.ShowDialog()
+        pctpiccontainer.Image.Dispose()
+        frmaboutGeoCLIM.Dispose()
+        font1.Dispose()
 
     End Sub
     Private Sub MenuItem20_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
@@ -232,7 +234,7 @@ Partial Public Class GeoCLIMmainForm
         ' The Windows folder, e.g. C:\Windows\, where hh.exe is looked up.
         environmentpath = System.Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\"
         ' False means help opens without blocking the main window.
-        ret = Shell(environmentpath & "hh.exe " & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm", 1, False)
+        ret = Shell(environmentpath & "hh.exe """ & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm""", 1, False)
     End Sub
     ''' <summary>
     ''' Shows a modal text prompt on the shared frmInput2 and fills it with the shared txtInput and
@@ -271,6 +273,7 @@ Partial Public Class GeoCLIMmainForm
 
         AddHandler cmdInputOK.Click, AddressOf cmdInputOK_Click
         AddHandler cmdInputCancel.Click, AddressOf cmdInputCancel_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2TextClosing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2TextClosing_Click
         frmInput2.Update()
         frmInput2.ShowDialog()
@@ -338,6 +341,7 @@ Partial Public Class GeoCLIMmainForm
         ' Double-clicking an item acts the same as pressing OK.
         AddHandler alistbox.DoubleClick, AddressOf cmdSelectListOK_Click
         AddHandler cmdInputCancel.Click, AddressOf cmdSelectListCancel_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         frmInput2.Update()
         frmInput2.ShowDialog()
@@ -387,6 +391,7 @@ Partial Public Class GeoCLIMmainForm
         AddHandler cmdInputOK.Click, AddressOf cmdSelectListOK3_Click
         AddHandler alistbox.DoubleClick, AddressOf cmdSelectListOK3_Click
         AddHandler cmdInputCancel.Click, AddressOf cmdSelectListCancel3_Click
+        RemoveHandler frmInput3.FormClosing, AddressOf frmInput3Closing_Click
         AddHandler frmInput3.FormClosing, AddressOf frmInput3Closing_Click
         frmInput3.Update()
         frmInput3.ShowDialog()
@@ -445,6 +450,7 @@ Partial Public Class GeoCLIMmainForm
         AddHandler cmdSelectListSave.Click, AddressOf cmdSelectListSaveAs_Click
         AddHandler cmdInputOK.Click, AddressOf cmdSelectListSave_Click
         AddHandler cmdSelectListExport.Click, AddressOf cmdSelectListExport_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         frmInput2.Update()
         ShowDataTable = frmInput2.ShowDialog()
@@ -528,6 +534,7 @@ Partial Public Class GeoCLIMmainForm
         AddHandler cmdSelectListSave.Click, AddressOf cmdSelectListSaveAs_Click
         AddHandler cmdInputCancel.Click, AddressOf cmdSelectListSave_Click
         AddHandler cmdSelectListExport.Click, AddressOf cmdSelectListExport_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         frmInput2.Update()
         ShowMapDataTable = frmInput2.ShowDialog()
