@@ -79,6 +79,7 @@ Partial Public Class GeoCLIMmainForm
                 For col = 2 To ArrayToDisplay.GetUpperBound(0)
                     litem.SubItems.Add(ArrayToDisplay(col, thisrow))
                 Next col
+            End If
                 listviewbox1.Items.Add(litem)
                 ' Highlighting is off when HiLiteColumn is -1 or HiLiteValue is empty. Any
                 ' comparer other than "=" or "<>" also leaves rows unhighlighted.
@@ -100,7 +101,6 @@ Partial Public Class GeoCLIMmainForm
                         End If
                     End If
                 End If
-            End If
         Next thisrow
         'end of listview item processing
         listviewbox1.EndUpdate()
@@ -133,6 +133,7 @@ Partial Public Class GeoCLIMmainForm
         'add handlers for the OK button press and the form closing
 
         AddHandler cmdOK.Click, AddressOf cmdListViewOK_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
 
         'refresh frmInput2 before showing it
