@@ -574,11 +574,13 @@ Partial Public Class GeoCLIMmainForm
 
         Next
 
-        ' The end of the range comes from the last row of DataArray. The PET pass reuses this same
-        ' end.
-        LastDataValue.Year = CInt(DataArray(1, DataArray.GetUpperBound(1)))
-        LastDataValue.Month = CInt(DataArray(2, DataArray.GetUpperBound(1)))
-        LastDataValue.Dekad = CInt(DataArray(3, DataArray.GetUpperBound(1)))
+        ' The end of the range comes from the last PPT file, read before any blanking. The PET
+        ' pass reuses this same end.
+        If DataArray(1, DataArray.GetUpperBound(1)) <> "" Then
+            LastDataValue.Year = CInt(DataArray(1, DataArray.GetUpperBound(1)))
+            LastDataValue.Month = CInt(DataArray(2, DataArray.GetUpperBound(1)))
+            LastDataValue.Dekad = CInt(DataArray(3, DataArray.GetUpperBound(1)))
+        End If
 
         Dim numberofmissingdates As Integer = Subtract2Dekads(LastDataValue, FirstDataValue)
 
@@ -586,7 +588,7 @@ Partial Public Class GeoCLIMmainForm
 
         ' Each pass advances FirstDataValue before testing it. The start dekad itself is never
         ' tested; the tested dekads begin one after it.
-        For ikount = 0 To numberofmissingdates
+        For ikount = 0 To numberofmissingdates - 1
             FirstDataValue = AddDekads(FirstDataValue, 1)
             Dim nevyear, nevmonth, nevdekad As String
             nevyear = CStr(FirstDataValue.Year)
@@ -669,7 +671,7 @@ Partial Public Class GeoCLIMmainForm
 
         numberofmissingdates = Subtract2Dekads(LastDataValue, FirstDataValue)
 
-        For ikount = 0 To numberofmissingdates
+        For ikount = 0 To numberofmissingdates - 1
             FirstDataValue = AddDekads(FirstDataValue, 1)
             Dim nevyear, nevmonth, nevdekad As String
             nevyear = CStr(FirstDataValue.Year)
