@@ -305,13 +305,19 @@ Partial Public Class GeoCLIMmainForm
         ClearTempFiles()
     End Sub
     ''' <summary>
-    ''' Recursive Delete throws if the temp folder is missing or a file in it is locked. The folder
+    ''' A missing temp folder is skipped and a locked file is reported rather than thrown. The folder
     ''' is recreated empty so later writes still find it.
     ''' </summary>
     Private Sub ClearTempFiles()
         If MsgBox("This will delete all files in the GeoCLIM temp folder. Are you sure you want to continue?", MsgBoxStyle.YesNo, "GeoCLIM - Confirm Delete") = MsgBoxResult.Yes Then
             Dim botDir As String = WRSI.ProgramApplicationDataDirectory & "Temp"
-            System.IO.Directory.Delete(botDir, True)
+            Try
+                If System.IO.Directory.Exists(botDir) Then System.IO.Directory.Delete(botDir, True)
+            Catch ex As IOException
+                MsgBox("Some temp files could not be deleted: " & ex.Message, MsgBoxStyle.Exclamation, "GeoCLIM - Clear Temp Files")
+            Catch ex As UnauthorizedAccessException
+                MsgBox("Some temp files could not be deleted: " & ex.Message, MsgBoxStyle.Exclamation, "GeoCLIM - Clear Temp Files")
+            End Try
             System.IO.Directory.CreateDirectory(botDir)
         End If
     End Sub
