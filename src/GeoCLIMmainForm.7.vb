@@ -304,13 +304,13 @@ Partial Public Class GeoCLIMmainForm
         End If
     End Sub
 
-    Private Sub ToolStripMapTools_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ToolStripMapTools.DragDrop
+    Private Sub ToolStripMapTools_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ToolStripMapTools.DragEnter
         If (e.Data.GetDataPresent(DataFormats.FileDrop)) Then
             e.Effect = DragDropEffects.All
         End If
     End Sub
 
-    Private Sub ToolStripMapTools_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ToolStripMapTools.DragEnter
+    Private Sub ToolStripMapTools_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ToolStripMapTools.DragDrop
         Dim filesDropped, filesplit, FileExtension As String
         If (e.Data.GetDataPresent(DataFormats.FileDrop)) Then
             Dim filesDroppedArray() As String = e.Data.GetData(DataFormats.FileDrop)
@@ -419,9 +419,11 @@ Partial Public Class GeoCLIMmainForm
                         PrecipDailyArray(k).VarShortArray(k1) = -1
                     Next k1
                 Next k
+                Try
                 While Not FileReader.EndOfStream
 
                     currentline = FileReader.ReadLine()
+                    If currentline.Trim() = "" Then Continue While
 
                     ' Each line is fixed width: columns 1 to 8 hold the longitude and 9 to 16 the
                     ' latitude, then twelve 8-character monthly values follow from column 17
@@ -441,7 +443,12 @@ Partial Public Class GeoCLIMmainForm
                         PrecipDailyArray(o).VarShortArray(currentoffset) = CSng(Mid(currentline, ((o - 1) * 8 + 1 + 16), 8))
                     Next o
                 End While
-                FileReader.Close()
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.OkOnly, "GeoCLIM")
+                    Exit Sub
+                Finally
+                    FileReader.Close()
+                End Try
 
                 ' One raster is written per month, built from d and the number read from the file
                 ' extension.
