@@ -77,6 +77,7 @@ Public Class GeoLocatePhoto
         Dim filenum As Integer = FreeFile()
         
         FileOpen(filenum, filename, OpenMode.Input)
+        Try
         line = LineInput(filenum)
         For ind = 1 To numlines
             line = LineInput(filenum)
@@ -103,7 +104,9 @@ Public Class GeoLocatePhoto
         ' Trims the arrays to the rows actually stored.
         ReDim Preserve longlatalt(3, NumPointsUsed)
         ReDim Preserve secondticks(NumPointsUsed)
+        Finally
         FileClose(filenum)
+        End Try
     End Function
 
     ''' <summary>
@@ -195,7 +198,7 @@ Public Class GeoLocatePhoto
         If CoordinatesFound Then
             ' It is enough for either end of the interval to be within the limit.
             If photodatetime - secondticks(subscriptinterval) <= secondstimelimit Or secondticks(subscriptinterval + 1) - photodatetime <= secondstimelimit Then
-                If interpolate Then
+                If interpolate And secondticks(subscriptinterval + 1) > secondticks(subscriptinterval) Then
                     x0 = secondticks(subscriptinterval)
                     x1 = secondticks(subscriptinterval + 1)
                     x = photodatetime
@@ -254,6 +257,7 @@ Public Class GeoLocatePhoto
 
         filenum = FreeFile()
         FileOpen(filenum, outfilename, OpenMode.Output)
+        Try
 
         PrintLine(filenum, "Longitude, Latitude, Date, Picture, FullPicturePath, ")
 
@@ -369,13 +373,19 @@ Public Class GeoLocatePhoto
                             ' Plain concatenation, so outphotosdir must end with a path separator.
                             newfilename = outphotosdir & Path.GetFileName(PhotoFiles(fileindex))
                             newbm.Save(newfilename, Imaging.ImageFormat.Jpeg)
+                            gr.Dispose()
+                            newbm.Dispose()
+                            g.Dispose()
+                            f.Dispose()
                         End If
+                        picbox.Image = Nothing
+                        pic.Dispose()
                     End If
                 End If
             Else
                 System.Console.WriteLine("No coordinates found for " & PhotoFiles(fileindex))
             End If
-            ' Every 50 photos a collection is forced to reclaim the bitmaps created for each
+            ' Every 50 photos a collection is forced to reclaim memory left over from each
             ' photo.
             If photofilecount = 50 Then
                 System.GC.Collect()
@@ -384,7 +394,9 @@ Public Class GeoLocatePhoto
             End If
             NumberOfPhotosProcessed = fileindex + 1
         Next
+        Finally
         FileClose(filenum)
+        End Try
 
         ' After the loop the counter is reset to the number of photos that were located, not the
         ' number that were read.
