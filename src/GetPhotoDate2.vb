@@ -39,9 +39,10 @@ Class GetPhotoDate2
     Set(value As DateTime)
       Try
         ' Written in the EXIF date layout. Failures, such as an image with no property items, are
-        ' swallowed.
+        ' passed on to the caller.
         SetPropertyString(TagNames.ExifDTOrig, value.ToString("yyyy\:MM\:dd HH\:mm\:ss"))
       Catch ex As Exception
+        Throw
       End Try
     End Set
   End Property
