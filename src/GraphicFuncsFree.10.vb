@@ -99,8 +99,10 @@ Partial Module GraphicFuncsFree
                 Case ImageDataType.Long
                     TempValues.aLong = gisfunctions.ProgrammingUtilities.Convert2DArrayTo1DArray_CR(aRasterMapSet.LongArray)
                     UniqueLong = GetUniqueArrayValues(TempValues.aLong)
+                    UniqueValues = Array.ConvertAll(Of Long, Integer)(UniqueLong, Function(v As Long) CInt(v))
+                    ClassBreaksI = UniqueValues
             End Select
-            numclasses = UniqueValues.GetUpperBound(0)
+            If UniqueValues IsNot Nothing Then numclasses = UniqueValues.GetUpperBound(0)
         End If
         If ColorRampType <> 4 Then
             Select Case aRasterMapSet.RasterDataType
@@ -154,7 +156,7 @@ Partial Module GraphicFuncsFree
             Else
                 IsValue = 0
                 mymaxVSize = myValues.GetUpperBound(0)
-                For k = 0 To mymaxVSize
+                For k = 1 To mymaxVSize
                     If anImage(ARow) = myValues(k) Then
                         IsValue = -1
                         Exit For
@@ -235,7 +237,7 @@ Partial Module GraphicFuncsFree
             Else
                 IsValue = 0
                 mymaxVSize = myValues.GetUpperBound(0)
-                For k = 0 To mymaxVSize
+                For k = 1 To mymaxVSize
                     If anImage(ARow) = myValues(k) Then
                         IsValue = -1
                         Exit For
@@ -273,7 +275,7 @@ Partial Module GraphicFuncsFree
             Else
                 IsValue = 0
                 mymaxVSize = myValues.GetUpperBound(0)
-                For k = 0 To mymaxVSize
+                For k = 1 To mymaxVSize
                     If anImage(ARow) = myValues(k) Then
                         IsValue = -1
                         Exit For
@@ -312,7 +314,7 @@ Partial Module GraphicFuncsFree
             Else
                 IsValue = 0
                 mymaxVSize = myValues.GetUpperBound(0)
-                For k = 0 To mymaxVSize
+                For k = 1 To mymaxVSize
                     If anImage(ARow) = myValues(k) Then
                         IsValue = -1
                         Exit For
