@@ -222,10 +222,10 @@ Partial Module GraphicFuncsFree
 
 
             With fromForm
-                .ZoomParameters.ZoomXulGeo = GeoXfree(ZoomRect1.X, fromForm)
-                .ZoomParameters.ZoomYulGeo = GeoYfree(ZoomRect1.Y, fromForm)
-                .ZoomParameters.ZoomXlrGeo = GeoXfree(ZoomRect2.X, fromForm)
-                .ZoomParameters.ZoomYlrGeo = GeoYfree(ZoomRect2.Y, fromForm)
+                .ZoomParameters.ZoomXulGeo = GeoXfree(Math.Min(ZoomRect1.X, ZoomRect2.X), fromForm)
+                .ZoomParameters.ZoomYulGeo = GeoYfree(Math.Min(ZoomRect1.Y, ZoomRect2.Y), fromForm)
+                .ZoomParameters.ZoomXlrGeo = GeoXfree(Math.Max(ZoomRect1.X, ZoomRect2.X), fromForm)
+                .ZoomParameters.ZoomYlrGeo = GeoYfree(Math.Max(ZoomRect1.Y, ZoomRect2.Y), fromForm)
 
                 'calculate inter-dependencies between geographic X and Y coordinates to keep mask (and map) aspect ratio
 
