@@ -7,9 +7,10 @@ Partial Module GraphicFuncsFree
     ''' </summary>
     Public Function ReadSymbolTableToCatGraphics(ByVal fname As String) As CategoryGraphics()
         'for reading single band info tables
-        Dim fs As New IO.FileStream(fname, IO.FileMode.Open)
+        Dim fs As New IO.FileStream(fname, IO.FileMode.Open, IO.FileAccess.Read)
         Dim line As String
         Dim sr1 As IO.StreamReader = New IO.StreamReader(fs)
+        Try
         ' The first line is a header and is skipped.
         line = sr1.ReadLine
         Dim lineitems() As String
@@ -41,9 +42,11 @@ Partial Module GraphicFuncsFree
             ' becomes "7".
             catGraphics(catptr).CategoryLabel = CStr(CInt(lineitems(13)))
         Loop
-        ' Closing the reader also closes the underlying FileStream.
-        sr1.Close()
         Return catGraphics
+        Finally
+            ' Closing the reader also closes the underlying FileStream.
+            sr1.Close()
+        End Try
     End Function
 
     ''' <summary>
@@ -71,6 +74,7 @@ Partial Module GraphicFuncsFree
         ' FileClose released the file number, so the same number can open the file again for the
         ' second pass.
         FileOpen(ff, fname, OpenMode.Input)
+        Try
         line = LineInput(ff)
         For x = 1 To ColorTableNumVals
             line = LineInput(ff)
@@ -82,7 +86,9 @@ Partial Module GraphicFuncsFree
                 ColorTableLabels(x) = CStr(lineitems(5))
             Next
         Next
-        FileClose(ff)
+        Finally
+            FileClose(ff)
+        End Try
 
         Return True
     End Function
