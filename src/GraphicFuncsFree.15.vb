@@ -58,6 +58,8 @@ Partial Module GraphicFuncsFree
         Dim LabelColor As SolidBrush = New SolidBrush(System.Drawing.Color.Azure)
 
         If aMapSet.LabelGraphicsInfo.ShowLabel Then
+            LabelFont.Dispose()
+            LabelColor.Dispose()
             LabelFont = New System.Drawing.Font(aMapSet.LabelGraphicsInfo.FontType, aMapSet.LabelGraphicsInfo.FontSize, aMapSet.LabelGraphicsInfo.FontStyle)
             LabelColor = New System.Drawing.SolidBrush(aMapSet.LabelGraphicsInfo.FontColor)
         End If
@@ -276,6 +278,7 @@ Partial Module GraphicFuncsFree
                             Next k
                             path.AddPolygon(SubFeatPoints(SubFeatIdx).arr)
                             SubFeatRegion(SubFeatIdx) = New Region(path)
+                            path.Dispose()
                             ' The test point for each part is its second stored vertex, not a
                             ' computed centre, so a part counts as a hole only if that vertex lies
                             ' inside another part.
@@ -305,6 +308,7 @@ Partial Module GraphicFuncsFree
                             If Not SubFeatHoles(SubFeatIdx) Then
                                 g1.FillRegion(CurrFillColor, SubFeatRegion(SubFeatIdx))
                             End If
+                            SubFeatRegion(SubFeatIdx).Dispose()
                         Next SubFeatIdx
 
                         ' Every part's outline is drawn, including holes, so hole boundaries stay
@@ -330,6 +334,9 @@ Partial Module GraphicFuncsFree
             End Select
 
         Next i
+
+        LabelFont.Dispose()
+        LabelColor.Dispose()
 
     End Sub
 
