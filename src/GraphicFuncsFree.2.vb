@@ -207,6 +207,8 @@ Partial Module GraphicFuncsFree
             ColorTable.ColorTableBrushes(i) = CType(shitpenbrush.Clone, SolidBrush)
             ColorTable.ColorTableBrushes(i).Color = Color.FromArgb(ColorTable.ColorTableDoubleNums(i, 3), ColorTable.ColorTableDoubleNums(i, 4), ColorTable.ColorTableDoubleNums(i, 5))
         Next i
+        shitpen.Dispose()
+        shitpenbrush.Dispose()
 
         Return ColorTable
     End Function
@@ -282,6 +284,8 @@ Partial Module GraphicFuncsFree
             ColorTable.ColorTableBrushes(i) = CType(shitpenbrush.Clone, SolidBrush)
             ColorTable.ColorTableBrushes(i).Color = Color.FromArgb(ColorTable.ColorTableDoubleNums(i, 3), ColorTable.ColorTableDoubleNums(i, 4), ColorTable.ColorTableDoubleNums(i, 5))
         Next i
+        shitpen.Dispose()
+        shitpenbrush.Dispose()
 
         Return ColorTable
     End Function
@@ -348,6 +352,8 @@ Partial Module GraphicFuncsFree
             ColorTable.ColorTableBrushes(i) = CType(shitpenbrush.Clone, SolidBrush)
             ColorTable.ColorTableBrushes(i).Color = Color.FromArgb(ColorTable.ColorTableDoubleNums(i, 3), ColorTable.ColorTableDoubleNums(i, 4), ColorTable.ColorTableDoubleNums(i, 5))
         Next i
+        shitpen.Dispose()
+        shitpenbrush.Dispose()
 
         Return ColorTable
     End Function
@@ -446,6 +452,8 @@ Partial Module GraphicFuncsFree
             ColorTable.ColorTableBrushes(i) = CType(shitpenbrush.Clone, SolidBrush)
             ColorTable.ColorTableBrushes(i).Color = Color.FromArgb(ColorTable.ColorTableDoubleNums(i, 3), ColorTable.ColorTableDoubleNums(i, 4), ColorTable.ColorTableDoubleNums(i, 5))
         Next i
+        shitpen.Dispose()
+        shitpenbrush.Dispose()
 
         Return ColorTable
     End Function
@@ -538,6 +546,8 @@ Partial Module GraphicFuncsFree
             ColorTable.ColorTableBrushes(i) = CType(shitpenbrush.Clone, SolidBrush)
             ColorTable.ColorTableBrushes(i).Color = Color.FromArgb(ColorTable.ColorTableDoubleNums(i, 3), ColorTable.ColorTableDoubleNums(i, 4), ColorTable.ColorTableDoubleNums(i, 5))
         Next i
+        shitpen.Dispose()
+        shitpenbrush.Dispose()
 
         Return ColorTable
     End Function
