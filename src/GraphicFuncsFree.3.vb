@@ -67,6 +67,7 @@ Partial Module GraphicFuncsFree
         '    is class breaks, thus, it starts with its values == to the minimum and maximum
         Dim FirstPercentile(), LastPercentileIndx() As Double
         Dim CBreaks() As ArraySet
+        ReDim FirstPercentile(NumClasses), LastPercentileIndx(NumClasses)
         FirstPercentile(1) = ValueStart
         LastPercentileIndx(NumClasses) = ValueEnd
         'calculate every percentile
@@ -140,10 +141,10 @@ Partial Module GraphicFuncsFree
             ' PSize is the value count per class rounded with banker's rounding. For example, 10
             ' values and 3 classes give PSize 3 and breaks at indices 2 and 5, while 10 values and
             ' 4 classes give 2.5, rounded to 2. With more classes than values PSize can become 0,
-            ' and index -1 throws IndexOutOfRangeException. FirstPercentile holds break values,
-            ' LastPercentileIndx the matching sorted indices.
-            FirstPercentile(indx) = ValuesArray(PSize * indx - 1)
-            LastPercentileIndx(indx) = PSize * indx - 1
+            ' and a rounded-up PSize can pass the end, so the index is held within 0..MaxIndex.
+            ' FirstPercentile holds break values, LastPercentileIndx the matching sorted indices.
+            LastPercentileIndx(indx) = Math.Min(Math.Max(PSize * indx - 1, 0), MaxIndex)
+            FirstPercentile(indx) = ValuesArray(LastPercentileIndx(indx))
         Next
         ' redefine class breaks - same min-max, if same percentile claulated 
         '     multiple times
@@ -203,6 +204,7 @@ Partial Module GraphicFuncsFree
         ' Starting at 1 and stopping at NumClasses - 1 keeps indx - 1 and indx + 1 inside
         ' ClassWith0's 0..NumClasses bounds.
         For indx = 1 To NumClasses - 1    'calculate positions
+            dV = FirstPercentile(indx)
             If ClassWith0(indx) And Not ClassWith0(indx + 1) Then   'max
                 For indx2 = 0 To LastIndx
                     If ValuesArray(indx2) > dV Then
@@ -228,7 +230,7 @@ Partial Module GraphicFuncsFree
         For indx = 1 To NClassIndx.GetUpperBound(0)
             ' For each run, this adds the index distance from just past the break before the run
             ' to the break that follows it.
-            PartSum = PartSum + (LastPercentileIndx(MoreClassesIndx(indx) + NClassIndx(indx)) - (LastPercentileIndx(MoreClassesIndx(indx) - 1) + 1))
+            If MoreClassesIndx(indx) <> 0 Then PartSum = PartSum + (LastPercentileIndx(MoreClassesIndx(indx) + NClassIndx(indx)) - (LastPercentileIndx(MoreClassesIndx(indx) - 1) + 1))
         Next
         ' MeanC spreads that total over the classes left after NIndx; e.g. PartSum 60 with
         ' NumClasses 5 and NIndx 2 gives 20. When NumClasses equals NIndx the division is by zero
@@ -237,11 +239,14 @@ Partial Module GraphicFuncsFree
 
         'recalculate
         For indx = 1 To POfC.GetUpperBound(0) - 1
-            BreakIndx(POfC(indx)) = PartStart(indx)
+            If (Count1 > 0 And indx > Count1) Or MoreClassesIndx(indx) = 0 Then Exit For
+            BreakIndx(POfC(indx)) = PartStart(POfC(indx))
             PStart = POfC(indx) + 1
+            PEnd = POfC(indx + 1) - 1
+            If POfC(indx + 1) = 0 Then PEnd = NumClasses
             ' POfC(NIndx + 1) was set to NumClasses + 1, so for the last stretch this inner loop
             ' stops at class NumClasses.
-            For indx2 = POfC(indx) + 1 To POfC(indx + 1) - 1
+            For indx2 = POfC(indx) + 1 To PEnd
                 ' Breaks after the first of a stretch are placed MeanC indices apart, counted from
                 ' the break just before run number indx: base 19 and MeanC 20 give 39, then 59.
                 BreakIndx(indx2) = LastPercentileIndx(MoreClassesIndx(indx) - 1) + MeanC * (indx2 - PStart + 1)
@@ -260,8 +265,8 @@ Partial Module GraphicFuncsFree
     End Function
     ''' <summary>
     ''' Same steps as the Byte overload, except NumClasses is first capped at MaxValue - MinValue;
-    ''' e.g. values 10..14 allow at most 4 classes. If every value is equal the cap is 0, and the
-    ''' PSize division then makes CInt throw OverflowException.
+    ''' e.g. values 10..14 allow at most 4 classes. If every value is equal, only the minimum and
+    ''' maximum are returned, as a single class.
     ''' </summary>
     Function CalculatePercentiles(ByVal ValuesArray() As Short, ByVal NumClasses As Integer) As Integer()
         'confirm array bounds
@@ -296,6 +301,7 @@ Partial Module GraphicFuncsFree
 
         'initialize variables - a number of classes > range of values - NClasses <= CInt(MaxValue - MinValue)
         If NumClasses > MaxValue - MinValue Then NumClasses = CInt(MaxValue - MinValue)
+        If MaxValue = MinValue Then Return New Integer() {CInt(MinValue), CInt(MaxValue)}
 
         ' The cap above may have lowered NumClasses, so the returned array can have fewer than the
         ' requested NumClasses + 1 entries.
@@ -317,10 +323,9 @@ Partial Module GraphicFuncsFree
         LastPercentileIndx(NumClasses) = MaxIndex
         'calculate every percentile
         For indx = 1 To NumClasses - 1
-            ' Same PSize rule as the Byte overload: more classes than values can drive this index
-            ' to -1 or past the end.
-            FirstPercentile(indx) = ValuesArray(PSize * indx - 1)
-            LastPercentileIndx(indx) = PSize * indx - 1
+            ' Same PSize rule as the Byte overload, with the index held within 0..MaxIndex.
+            LastPercentileIndx(indx) = Math.Min(Math.Max(PSize * indx - 1, 0), MaxIndex)
+            FirstPercentile(indx) = ValuesArray(LastPercentileIndx(indx))
         Next
         ' redefine class breaks - same min-max, if same percentile claulated 
         '     multiple times
@@ -367,6 +372,7 @@ Partial Module GraphicFuncsFree
         POfC(NIndx + 1) = NumClasses + 1
         LastIndx = ValuesArray.GetUpperBound(0)
         For indx = 1 To NumClasses - 1    'calculate positions
+            dV = FirstPercentile(indx)
             If ClassWith0(indx) And Not ClassWith0(indx + 1) Then   'max
                 For indx2 = 0 To LastIndx
                     If ValuesArray(indx2) > dV Then
@@ -390,15 +396,18 @@ Partial Module GraphicFuncsFree
         'calculate number of classes necessary
         PartSum = 0
         For indx = 1 To NClassIndx.GetUpperBound(0)
-            PartSum = PartSum + (LastPercentileIndx(MoreClassesIndx(indx) + NClassIndx(indx)) - (LastPercentileIndx(MoreClassesIndx(indx) - 1) + 1))
+            If MoreClassesIndx(indx) <> 0 Then PartSum = PartSum + (LastPercentileIndx(MoreClassesIndx(indx) + NClassIndx(indx)) - (LastPercentileIndx(MoreClassesIndx(indx) - 1) + 1))
         Next
         MeanC = CInt(PartSum / (NumClasses - NIndx))
 
         'recalculate
         For indx = 1 To POfC.GetUpperBound(0) - 1
-            BreakIndx(POfC(indx)) = PartStart(indx)
+            If (Count1 > 0 And indx > Count1) Or MoreClassesIndx(indx) = 0 Then Exit For
+            BreakIndx(POfC(indx)) = PartStart(POfC(indx))
             PStart = POfC(indx) + 1
-            For indx2 = POfC(indx) + 1 To POfC(indx + 1) - 1
+            PEnd = POfC(indx + 1) - 1
+            If POfC(indx + 1) = 0 Then PEnd = NumClasses
+            For indx2 = POfC(indx) + 1 To PEnd
                 BreakIndx(indx2) = LastPercentileIndx(MoreClassesIndx(indx) - 1) + MeanC * (indx2 - PStart + 1)
             Next
         Next
@@ -466,10 +475,9 @@ Partial Module GraphicFuncsFree
         LastPercentileIndx(NumClasses) = MaxIndex
         'calculate every percentile
         For indx = 1 To NumClasses - 1
-            ' Same PSize rule as the Byte overload: more classes than values can drive this index
-            ' to -1 or past the end.
-            FirstPercentile(indx) = ValuesArray(PSize * indx - 1)
-            LastPercentileIndx(indx) = PSize * indx - 1
+            ' Same PSize rule as the Byte overload, with the index held within 0..MaxIndex.
+            LastPercentileIndx(indx) = Math.Min(Math.Max(PSize * indx - 1, 0), MaxIndex)
+            FirstPercentile(indx) = ValuesArray(LastPercentileIndx(indx))
         Next
         ' redefine class breaks - same min-max, if same percentile claulated 
         '     multiple times
@@ -516,6 +524,7 @@ Partial Module GraphicFuncsFree
         POfC(NIndx + 1) = NumClasses + 1
         LastIndx = ValuesArray.GetUpperBound(0)
         For indx = 1 To NumClasses - 1    'calculate positions
+            dV = FirstPercentile(indx)
             If ClassWith0(indx) And Not ClassWith0(indx + 1) Then   'max
                 For indx2 = 0 To LastIndx
                     If ValuesArray(indx2) > dV Then
@@ -539,15 +548,18 @@ Partial Module GraphicFuncsFree
         'calculate number of classes necessary
         PartSum = 0
         For indx = 1 To NClassIndx.GetUpperBound(0)
-            PartSum = PartSum + (LastPercentileIndx(MoreClassesIndx(indx) + NClassIndx(indx)) - (LastPercentileIndx(MoreClassesIndx(indx) - 1) + 1))
+            If MoreClassesIndx(indx) <> 0 Then PartSum = PartSum + (LastPercentileIndx(MoreClassesIndx(indx) + NClassIndx(indx)) - (LastPercentileIndx(MoreClassesIndx(indx) - 1) + 1))
         Next
         MeanC = CInt(PartSum / (NumClasses - NIndx))
 
         'recalculate
         For indx = 1 To POfC.GetUpperBound(0) - 1
-            BreakIndx(POfC(indx)) = PartStart(indx)
+            If (Count1 > 0 And indx > Count1) Or MoreClassesIndx(indx) = 0 Then Exit For
+            BreakIndx(POfC(indx)) = PartStart(POfC(indx))
             PStart = POfC(indx) + 1
-            For indx2 = POfC(indx) + 1 To POfC(indx + 1) - 1
+            PEnd = POfC(indx + 1) - 1
+            If POfC(indx + 1) = 0 Then PEnd = NumClasses
+            For indx2 = POfC(indx) + 1 To PEnd
                 BreakIndx(indx2) = LastPercentileIndx(MoreClassesIndx(indx) - 1) + MeanC * (indx2 - PStart + 1)
             Next
         Next
@@ -621,8 +633,8 @@ Partial Module GraphicFuncsFree
         For indx = 1 To NumClasses - 1
             ' CInt throws OverflowException for values outside the Integer range; the same holds
             ' for the minimum and maximum above and the final breaks below.
-            FirstPercentile(indx) = CInt(ValuesArray(PSize * indx - 1))
-            LastPercentileIndx(indx) = PSize * indx - 1
+            LastPercentileIndx(indx) = Math.Min(Math.Max(PSize * indx - 1, 0), MaxIndex)
+            FirstPercentile(indx) = CInt(ValuesArray(LastPercentileIndx(indx)))
         Next
         ' redefine class breaks - same min-max, if same percentile claulated 
         '     multiple times
@@ -669,6 +681,7 @@ Partial Module GraphicFuncsFree
         POfC(NIndx + 1) = NumClasses + 1
         LastIndx = ValuesArray.GetUpperBound(0)
         For indx = 1 To NumClasses - 1    'calculate positions
+            dV = FirstPercentile(indx)
             If ClassWith0(indx) And Not ClassWith0(indx + 1) Then   'max
                 For indx2 = 0 To LastIndx
                     If ValuesArray(indx2) > dV Then
@@ -692,15 +705,18 @@ Partial Module GraphicFuncsFree
         'calculate number of classes necessary
         PartSum = 0
         For indx = 1 To NClassIndx.GetUpperBound(0)
-            PartSum = PartSum + (LastPercentileIndx(MoreClassesIndx(indx) + NClassIndx(indx)) - (LastPercentileIndx(MoreClassesIndx(indx) - 1) + 1))
+            If MoreClassesIndx(indx) <> 0 Then PartSum = PartSum + (LastPercentileIndx(MoreClassesIndx(indx) + NClassIndx(indx)) - (LastPercentileIndx(MoreClassesIndx(indx) - 1) + 1))
         Next
         MeanC = CInt(PartSum / (NumClasses - NIndx))
 
         'recalculate
         For indx = 1 To POfC.GetUpperBound(0) - 1
-            BreakIndx(POfC(indx)) = PartStart(indx)
+            If (Count1 > 0 And indx > Count1) Or MoreClassesIndx(indx) = 0 Then Exit For
+            BreakIndx(POfC(indx)) = PartStart(POfC(indx))
             PStart = POfC(indx) + 1
-            For indx2 = POfC(indx) + 1 To POfC(indx + 1) - 1
+            PEnd = POfC(indx + 1) - 1
+            If POfC(indx + 1) = 0 Then PEnd = NumClasses
+            For indx2 = POfC(indx) + 1 To PEnd
                 BreakIndx(indx2) = LastPercentileIndx(MoreClassesIndx(indx) - 1) + MeanC * (indx2 - PStart + 1)
             Next
         Next
