@@ -53,7 +53,7 @@ Partial Module GraphicFuncsFree
 
         ' Integer assignment rounds the Double quotient half to even. For example, 11 values in 3
         ' classes gives 3.67 → 4, and 10 values gives 3.33 → 3. With at most half as many values
-        ' as classes the quotient is 0, so the index below becomes -1 and throws. NumClasses of 0
+        ' as classes the quotient is 0, so the index below is held within 0..ArrayUpper. NumClasses of 0
         ' gives an infinite quotient that cannot convert to Integer.
         Quotient = (ValuesArray.GetUpperBound(0) + 1) / NumClasses
         ClassLimits(0) = LowerVal
@@ -65,8 +65,8 @@ Partial Module GraphicFuncsFree
             ' Tentative limits sit at the last index of each block of Quotient values; for
             ' example, 100 values in 4 classes gives indices 24, 49 and 74. These positions are
             ' replaced later through NewIndex.
-            ClassLimits(icol) = ValuesArray(Quotient * icol - 1)
-            TempIndex(icol) = Quotient * icol - 1
+            TempIndex(icol) = Math.Min(Math.Max(Quotient * icol - 1, 0), ArrayUpper)
+            ClassLimits(icol) = ValuesArray(TempIndex(icol))
         Next
         NumTiedValues = 0
         TotalNumTiedValues = 0
@@ -122,6 +122,7 @@ Partial Module GraphicFuncsFree
         TiedBlockStarts(TiedBlockCount + 1) = NumClasses + 1
 
         For icol = 1 To NumClasses - 1
+            ipercent = ClassLimits(icol)
             If IsClassLimit(icol) And Not IsClassLimit(icol + 1) Then
                 For fcol = 0 To ArrayUpper
                     If ValuesArray(fcol) > ipercent Then
@@ -145,7 +146,7 @@ Partial Module GraphicFuncsFree
         For i = 1 To TiedValues.GetUpperBound(0)
             ' Adds the index span covered by each run of non-repeated limits, measured from just
             ' after the limit before the run to the limit at its end.
-            RunningSum += TempIndex(TiedValIndices(i) + TiedValues(i)) - (TempIndex(TiedValIndices(i) - 1) + 1)
+            If TiedValIndices(i) <> 0 Then RunningSum += TempIndex(TiedValIndices(i) + TiedValues(i)) - (TempIndex(TiedValIndices(i) - 1) + 1)
         Next
         ' The summed span is shared evenly over the classes not counted as blocks, and Math.Round
         ' rounds half to even. If TiedBlockCount equals NumClasses the divisor is 0, and the
@@ -156,9 +157,12 @@ Partial Module GraphicFuncsFree
         ' to 3. Its span is 99 - 1 = 98, AdjustedQuotient is Round(98 / 3) = 33, and the interior
         ' limits are taken at sorted indices 33, 66 and 99.
         For i = 1 To TiedBlockStarts.GetUpperBound(0) - 1
-            NewIndex(TiedBlockStarts(i)) = ValDownArray(i)
+            If (TiedBlockNum > 0 And i > TiedBlockNum) Or TiedValIndices(i) = 0 Then Exit For
+            NewIndex(TiedBlockStarts(i)) = ValDownArray(TiedBlockStarts(i))
             Dim FirstIndex As Integer = TiedBlockStarts(i) + 1
-            For j = TiedBlockStarts(i) + 1 To TiedBlockStarts(i + 1) - 1
+            Dim LastIndex As Integer = TiedBlockStarts(i + 1) - 1
+            If TiedBlockStarts(i + 1) = 0 Then LastIndex = NumClasses
+            For j = TiedBlockStarts(i) + 1 To LastIndex
                 ' Limits after a block start are placed at equal steps of AdjustedQuotient,
                 ' counted from the tentative index of the limit just before slot i's run.
                 NewIndex(j) = TempIndex(TiedValIndices(i) - 1) + AdjustedQuotient * (j - FirstIndex + 1)
@@ -175,7 +179,7 @@ Partial Module GraphicFuncsFree
     End Function
     ''' <summary>
     ''' Same steps as the Single overload, and it also sorts the caller's array in place. The two
-    ''' are kept line for line alike so they give equal limits for equal data.
+    ''' are laid out line for line alike.
     ''' </summary>
     Public Function CalculatePercentiles(ByVal ValuesArray() As Double, ByVal NumClasses As Integer) As Double()
         ' This function extracts percentile values from a one-dimensional array of double-precision real values. 
@@ -225,8 +229,8 @@ Partial Module GraphicFuncsFree
         TempIndex(NumClasses) = ArrayUpper
         ' Calculate the tentative indices of eache class limit
         For icol = 1 To NumClasses - 1
-            ClassLimits(icol) = ValuesArray(Quotient * icol - 1)
-            TempIndex(icol) = Quotient * icol - 1
+            TempIndex(icol) = Math.Min(Math.Max(Quotient * icol - 1, 0), ArrayUpper)
+            ClassLimits(icol) = ValuesArray(TempIndex(icol))
         Next
         NumTiedValues = 0
         TotalNumTiedValues = 0
@@ -268,6 +272,7 @@ Partial Module GraphicFuncsFree
         TiedBlockStarts(TiedBlockCount + 1) = NumClasses + 1
 
         For icol = 1 To NumClasses - 1
+            ipercent = ClassLimits(icol)
             If IsClassLimit(icol) And Not IsClassLimit(icol + 1) Then
                 For fcol = 0 To ArrayUpper
                     If ValuesArray(fcol) > ipercent Then
@@ -289,14 +294,17 @@ Partial Module GraphicFuncsFree
 
         RunningSum = 0
         For i = 1 To TiedValues.GetUpperBound(0)
-            RunningSum += TempIndex(TiedValIndices(i) + TiedValues(i)) - (TempIndex(TiedValIndices(i) - 1) + 1)
+            If TiedValIndices(i) <> 0 Then RunningSum += TempIndex(TiedValIndices(i) + TiedValues(i)) - (TempIndex(TiedValIndices(i) - 1) + 1)
         Next
         AdjustedQuotient = Math.Round(RunningSum / (NumClasses - TiedBlockCount))
 
         For i = 1 To TiedBlockStarts.GetUpperBound(0) - 1
-            NewIndex(TiedBlockStarts(i)) = ValDownArray(i)
+            If (TiedBlockNum > 0 And i > TiedBlockNum) Or TiedValIndices(i) = 0 Then Exit For
+            NewIndex(TiedBlockStarts(i)) = ValDownArray(TiedBlockStarts(i))
             Dim FirstIndex As Integer = TiedBlockStarts(i) + 1
-            For j = TiedBlockStarts(i) + 1 To TiedBlockStarts(i + 1) - 1
+            Dim LastIndex As Integer = TiedBlockStarts(i + 1) - 1
+            If TiedBlockStarts(i + 1) = 0 Then LastIndex = NumClasses
+            For j = TiedBlockStarts(i) + 1 To LastIndex
                 NewIndex(j) = TempIndex(TiedValIndices(i) - 1) + AdjustedQuotient * (j - FirstIndex + 1)
             Next
         Next
@@ -464,6 +472,8 @@ Partial Module GraphicFuncsFree
             aclrtable.ColorTableBrushes(stepnum) = BaseBrush.Clone
             aclrtable.ColorTableBrushes(stepnum).Color = System.Drawing.Color.FromArgb(aclrtable.ColorTableDoubleNums(stepnum, 3), aclrtable.ColorTableDoubleNums(stepnum, 4), aclrtable.ColorTableDoubleNums(stepnum, 5))
         Next stepnum
+        BasePen.Dispose()
+        BaseBrush.Dispose()
         Return aclrtable
     End Function
 
@@ -564,11 +574,12 @@ Partial Module GraphicFuncsFree
 
         ' ShowDialog is modal, so this call returns only after the viewer closes.
         intmp.ShowDialog()
+        intmp.Dispose()
     End Sub
 
     ''' <summary>
     ''' Keeps the upper-left corner, and takes the lower-right corner from GeoXfree and GeoYfree at
-    ''' AvailableWidth and AvailableHeight. The zoom factor is multiplied by zoomby, and one axis is
+    ''' AvailableWidth and AvailableHeight. The zoom factor is multiplied by zoomby, and both axes are
     ''' then recomputed from it.
     ''' </summary>
     Public Sub GetFreeNewDragZoom(ByVal zoomby As Double, ByVal fromForm As frmSpatialDataViewer)
@@ -600,7 +611,7 @@ Partial Module GraphicFuncsFree
                 ' This means, that the width is at maximum on the zoom window. Values of top(upper border) and
                 ' bottom(lower border) image coordinates are redefined
                 .ZoomParameters.WindowZoomULyGeo = .ZoomParameters.ZoomYulGeo
-                .ZoomParameters.WindowZoomLRyGeo = .ZoomParameters.ZoomYlrGeo
+                .ZoomParameters.WindowZoomLRyGeo = .ZoomParameters.ZoomYulGeo - .ZoomParameters.AvailableHeight / (.ZoomParameters.ZoomFactor * zoomby)
                 ' then zoom factor is recalculated
                 .ZoomParameters.ZoomFactor = .ZoomParameters.ZoomFactor * zoomby
                 ' values of left and right border image coorinates are recalculated using the new zoom factor
@@ -612,7 +623,7 @@ Partial Module GraphicFuncsFree
                 ' Here, the height is at maximum of the zoom window. That's why we adjust the boundary values
                 ' of X coordinate and recalculate the zoom factor
                 .ZoomParameters.WindowZoomULxGeo = .ZoomParameters.ZoomXulGeo
-                .ZoomParameters.WindowZoomLRxGeo = .ZoomParameters.ZoomXlrGeo
+                .ZoomParameters.WindowZoomLRxGeo = .ZoomParameters.ZoomXulGeo + .ZoomParameters.AvailableWidth / (.ZoomParameters.ZoomFactor * zoomby)
                 .ZoomParameters.ZoomFactor = .ZoomParameters.ZoomFactor * zoomby
                 ' the analogue calculation for Y coordinate
                 .ZoomParameters.WindowZoomULyGeo = .ZoomParameters.ZoomYulGeo
