@@ -49,6 +49,7 @@ Partial Module GraphicFuncsFree
             Else
                 mapIndex1 = graphics.VisibleClipBounds.Size.Width
             End If
+            graphics.Dispose()
             ' Lines are taken from index 1 upward, so element 0 of the wrapped array never reaches
             ' the title.
             Dim myMapTitleArray As String() = GetWordWrappedArrayFree(g, fromForm.MapTitle, fromForm.MapTitleFont, mapIndex1)
@@ -138,6 +139,8 @@ Partial Module GraphicFuncsFree
                         g.DrawRectangle(pen, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(counterForMapIndex).UL_Y + 20 + (j - 1) * 18, 23, 16)
                         g.DrawString(fromForm.RasterMaps(mapIndex1).MapGraphics(j).CategoryLabel, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 28, fromForm.Legend(counterForMapIndex).UL_Y + 20 + (j - 1) * 18)
                         fromForm.Legend(counterForMapIndex).Height += 18
+                        brushLessTransparent.Dispose()
+                        pen.Dispose()
                     Next
                     ' The next block starts 30 pixels below this one. With 3 categories, Height is
                     ' 18 + 3 * 18 = 72, so the next UL_Y is 102 further down.
@@ -157,6 +160,8 @@ Partial Module GraphicFuncsFree
                         g.DrawRectangle(pen, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(counterForMapIndex).UL_Y + 20 + (j - 1) * 18, 23, 16)
                         g.DrawString(fromForm.VectorMaps(mapIndex1).MapGraphics(j).CategoryLabel, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 28, fromForm.Legend(counterForMapIndex).UL_Y + 20 + (j - 1) * 18)
                         fromForm.Legend(counterForMapIndex).Height += 18
+                        brushLessTransparent.Dispose()
+                        pen.Dispose()
 
                     Next
                     totalLegendHeight += fromForm.Legend(counterForMapIndex).Height + 30
@@ -227,6 +232,10 @@ Partial Module GraphicFuncsFree
         ' 36.5 gives 36 and 37.5 gives 38.
         Dim h As Integer = sz.Height
 
+        graphics.Dispose()
+        g.Dispose()
+        bitmap.Dispose()
+
         Return h
     End Function
 
@@ -284,12 +293,14 @@ Partial Module GraphicFuncsFree
         g.Clear(Color.White)
 
         For counterForMapIndex = fromForm.TotalNumberOfMaps To 1 Step -1
+            If Not fromForm.MapIsHidden(counterForMapIndex) Then
             'Retrieve the correct index
             mapIndex = fromForm.MapDisplayIndex(counterForMapIndex)
             If fromForm.MapDisplayDataType(counterForMapIndex) = 1 Then
                 draw_free_rastermap(g, fromForm.RasterMaps(mapIndex), fromForm, mapIndex)
             ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = 2 Then
                 draw_free_vectormap(g, fromForm.VectorMaps(mapIndex), fromForm, mapIndex)
+            End If
             End If
 
         Next
@@ -303,10 +314,10 @@ Partial Module GraphicFuncsFree
 
         If fromForm.ShowLegend = True Then
 
-            ' The strip's position and height are taken from the viewer's PictureBox1, not from
-            ' aPictureBox.
-            PaintRectForLegendTitle = New Rectangle(fromForm.PictureBox1.Width - fromForm.LegendWidth, 0, fromForm.LegendWidth, _
-                               fromForm.PictureBox1.Height)
+            ' The strip's position and height are taken from aPictureBox, not from the viewer's
+            ' PictureBox1.
+            PaintRectForLegendTitle = New Rectangle(aPictureBox.Width - fromForm.LegendWidth, 0, fromForm.LegendWidth, _
+                               aPictureBox.Height)
             g.FillRectangle(Brushes.White, PaintRectForLegendTitle)
 
             totalLegendHeight = 0
@@ -332,6 +343,8 @@ Partial Module GraphicFuncsFree
                         g.DrawRectangle(pen, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(counterForMapIndex).UL_Y + 20 + (j - 1) * 18, 23, 16)
                         g.DrawString(fromForm.RasterMaps(mapIndex1).MapGraphics(j).CategoryLabel, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 28, fromForm.Legend(counterForMapIndex).UL_Y + 20 + (j - 1) * 18)
                         fromForm.Legend(counterForMapIndex).Height += 18
+                        brushLessTransparent.Dispose()
+                        pen.Dispose()
                     Next
 
                     totalLegendHeight += fromForm.Legend(counterForMapIndex).Height + 30
@@ -349,6 +362,8 @@ Partial Module GraphicFuncsFree
                         g.DrawRectangle(pen, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(counterForMapIndex).UL_Y + 20 + (j - 1) * 18, 23, 16)
                         g.DrawString(fromForm.VectorMaps(mapIndex1).MapGraphics(j).CategoryLabel, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 28, fromForm.Legend(counterForMapIndex).UL_Y + 20 + (j - 1) * 18)
                         fromForm.Legend(counterForMapIndex).Height += 18
+                        brushLessTransparent.Dispose()
+                        pen.Dispose()
                     Next
 
                     totalLegendHeight += fromForm.Legend(counterForMapIndex).Height + 30
