@@ -72,7 +72,7 @@ Partial Module GraphicFuncsFree
             ElseIf fromForm.MapDisplayDataType(k) = 2 Then
                 ' The call that takes a feature index is used only while a vector map is marked as
                 ' being edited (not -99999) and vertex editing is switched on.
-                If Not fromForm.VectorMapIndexBeingEdited = -99999 AndAlso k = fromForm.MapDisplayIndex(fromForm.VectorMapIndexBeingEdited) And fromForm.ToolStripButtonEditVertex.Checked = True Then
+                If Not fromForm.VectorMapIndexBeingEdited = -99999 AndAlso mapIndex = fromForm.VectorMapIndexBeingEdited And fromForm.ToolStripButtonEditVertex.Checked = True Then
                     draw_free_vectormap(g, fromForm.VectorMaps(mapIndex), fromForm, mapIndex, fromForm.FeatureIndexBeingEdited)
                 Else
                     draw_free_vectormap(g, fromForm.VectorMaps(mapIndex), fromForm, mapIndex)
@@ -121,6 +121,8 @@ Partial Module GraphicFuncsFree
                                             (fromForm.Legend(MapID).UL_Y + 20) + (j - 1) * 18, 23, 16)
                             g.DrawRectangle(objPen, fromForm.ZoomParameters.AvailableWidth + 3, _
                                             (fromForm.Legend(MapID).UL_Y + 20) + (j - 1) * 18, 23, 16)
+                            objSolidBrush.Dispose()
+                            objPen.Dispose()
                             g.DrawString(.CategoryLabel, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 28, (fromForm.Legend(MapID).UL_Y + 20) + (j - 1) * 18)
                             fromForm.Legend(MapID).Height += 18
                         End With
@@ -140,6 +142,8 @@ Partial Module GraphicFuncsFree
                                             (fromForm.Legend(MapID).UL_Y + 20) + (j - 1) * 18, 23, 16)
                             g.DrawRectangle(objPen_v, fromForm.ZoomParameters.AvailableWidth + 3, _
                                             (fromForm.Legend(MapID).UL_Y + 20) + (j - 1) * 18, 23, 16)
+                            objSolidBrush_v.Dispose()
+                            objPen_v.Dispose()
                             g.DrawString(.CategoryLabel, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 28, (fromForm.Legend(MapID).UL_Y + 20) + (j - 1) * 18)
                             fromForm.Legend(MapID).Height += 18
                         End With
@@ -193,13 +197,13 @@ Partial Module GraphicFuncsFree
                 ' Greedy wrap. When adding a word overflows, the text before it is emitted as a
                 ' line and the word starts the next line. A single word wider than the limit is
                 ' never split and takes a line to itself.
-                If templen > availablelength_in_pix Then
+                If templen > availablelength_in_pix AndAlso LastCompletedStr <> "" Then
                     numberoflines += 1
                     ReDim Preserve TitleArray(numberoflines)
                     TitleArray(numberoflines) = LastCompletedStr
-                    TempStr = Txt(k)
+                    TempStr = Txt(k) & " "
                 End If
-                LastCompletedStr = TempStr & " "
+                LastCompletedStr = TempStr
                 TempStr = LastCompletedStr
             Next
             numberoflines += 1
