@@ -47,10 +47,11 @@ Public Class HTTPClient
         'disable keep alive
         http.KeepAlive = False
 
-        details = GetDirectoryDetails(http)
-        ' Index 1 is the first listed line, because index 0 is never filled. An empty last line
-        ' leaves Size at 0.
-        Length = details(1).Size ' Get the file size
+        'disable proxy
+        http.Proxy = Nothing
+
+        ' The body of the requested file is downloaded and measured.
+        Length = GetFileSize(http) ' Get the file size
 
         Return Length
 
@@ -100,11 +101,12 @@ Public Class HTTPClient
         'disable proxy
         http.Proxy = Nothing
 
-        Dim resp As Net.HttpWebResponse = http.GetResponse
+        Using resp As Net.HttpWebResponse = http.GetResponse
 
-        ' ContentLength is -1 when the server sends no Content-Length header, and that -1 is
-        ' returned unchanged. No credentials are set on this request.
-        Return resp.ContentLength
+            ' ContentLength is -1 when the server sends no Content-Length header, and that -1 is
+            ' returned unchanged. No credentials are set on this request.
+            Return resp.ContentLength
+        End Using
 
     End Function
 
@@ -140,6 +142,7 @@ Public Class HTTPClient
         ' to Integer, so files over 2 GB overflow.
         Dim fs As New IO.FileStream(localfile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
         FileLength = fs.Length ' lenght of file
+        fs.Close()
 
         Return FileLength
 
@@ -171,6 +174,7 @@ Public Class HTTPClient
         GetResponseInFile(localfile, requestArray(requestcount))
         Dim fs As New IO.FileStream(localfile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
         FileLength = fs.Length ' lenght of file
+        fs.Close()
 
         Return FileLength
 
@@ -211,9 +215,8 @@ Public Class HTTPClient
                         read = stream.Read(buf, 0, buf.Length)
                         fs.Write(buf, 0, read)
                         ' totalread is ByRef and only ever added to, so the caller's starting
-                        ' value carries over. Each pass adds one past the last non-zero byte
-                        ' anywhere in buf, and buf is never cleared between reads.
-                        totalread += Array.FindLastIndex(buf, AddressOf NotEqualNothing) + 1  ' updating last byte in file being read in       
+                        ' value carries over. Each pass adds the number of bytes actually read.
+                        totalread += read  ' updating last byte in file being read in       
                     Loop While read <> 0
                     stream.Close()
                     fs.Flush()
