@@ -30,7 +30,7 @@ Module InternetFunctions
     ''' </summary>
     Public Sub DownloadDatasets(ByVal downloadinginfo As DownloadOptions, Optional silently As Boolean = False)
         ' Created up front but only shown when at least one job is queued.
-        Dim formviewer As New ConsoleWindow
+        Using formviewer As New ConsoleWindow
         Dim ftpfiles() As ftpDataInfo
         Dim decompressioninfos() As compressionDataInfo
         Dim recordcount As Integer
@@ -692,6 +692,7 @@ Module InternetFunctions
 
             End If
         End If
+        End Using
     End Sub
 
 End Module
