@@ -67,6 +67,7 @@ Public Class PhotoModule
             FileOpen(Index, InputTrackFile, OpenMode.Input)
             Dim MyLine As String
             MyLine = LineInput(Index)
+            FileClose(Index)
             CmdArgs = MyLine.Split(" ")
         End If
 
@@ -133,11 +134,11 @@ Public Class PhotoModule
             InterpolatePhoto = CmdArgs(6)
             ' Lower-cased so the track file type matches regardless of how it was typed.
             TrackFileType = LCase(CmdArgs(7))
-            TrackfileDefFile = CmdArgs(8)
-            ShowPhotoInfo = CmdArgs(9)
-            GPXTrackFile = CmdArgs(10)
-            VerboseSwitch = CmdArgs(11)
-            ProcessSubDirectories = CmdArgs(12)
+            If UBound(CmdArgs) >= 8 Then TrackfileDefFile = CmdArgs(8)
+            If UBound(CmdArgs) >= 9 Then ShowPhotoInfo = CmdArgs(9)
+            If UBound(CmdArgs) >= 10 Then GPXTrackFile = CmdArgs(10)
+            If UBound(CmdArgs) >= 11 Then VerboseSwitch = CmdArgs(11)
+            If UBound(CmdArgs) >= 12 Then ProcessSubDirectories = CmdArgs(12)
 
 
             GeoLocatePhoto.GeoLocatePhotosInDirectory(PhotoDirectory, OutputFile, InputTrackFile, CamGPSTimeDiffSec, MyHours, MaxSecondsDiff, InterpolatePhoto, _
