@@ -134,7 +134,7 @@ Module ProgrammingUtilities
             End If
 
             quotestringholder(i) = aholder.Substring(quotepairs(1, i), quotepairs(2, i) - quotepairs(1, i))
-            aholder = aholder.Replace(quotestringholder(i), "CodeQuotationStringReplacement15521_" & CStr(i))
+            aholder = aholder.Remove(quotepairs(1, i), quotepairs(2, i) - quotepairs(1, i)).Insert(quotepairs(1, i), "CodeQuotationStringReplacement15521_" & CStr(i))
         End While
 
         ' check for multiple spaces, or just spaces
@@ -212,7 +212,7 @@ Module ProgrammingUtilities
 
             quotestringholder(i) = aholder.Substring(quotepairs(1, i), quotepairs(2, i) - quotepairs(1, i))
             ' The quoted text becomes a space-free placeholder so the split below cannot break it.
-            aholder = aholder.Replace(quotestringholder(i), "CodeQuotationStringReplacement15521_" & CStr(i))
+            aholder = aholder.Remove(quotepairs(1, i), quotepairs(2, i) - quotepairs(1, i)).Insert(quotepairs(1, i), "CodeQuotationStringReplacement15521_" & CStr(i))
         End While
 
         ' check for multiple spaces, or just spaces
@@ -340,7 +340,7 @@ Module ProgrammingUtilities
             End If
             If Not IO.File.Exists(foldername) Then
                 folderNameFromPath = IO.Path.GetDirectoryName(foldername)
-                If IO.Directory.Exists(folderNameFromPath) Then
+                If (folderNameFromPath IsNot Nothing AndAlso folderNameFromPath.Length = 0) OrElse IO.Directory.Exists(folderNameFromPath) Then
                     Return True
                 Else
                     Try
