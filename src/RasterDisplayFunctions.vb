@@ -319,6 +319,7 @@ Module RasterDisplayFunctions:Public bytPadding As Byte
                                 fromForm.PictureBox1.Width, fromForm.PictureBox1.Height)
                 erect = New System.Windows.Forms.PaintEventArgs( _
                     fromForm.PictureBox1.CreateGraphics(), arect)
+                erect.Graphics.Dispose()
                 ' At 32 bits a pixel is four bytes, so every row is already a multiple of 4 bytes
                 ' and needs no padding.
                 nbits = 32
@@ -373,11 +374,11 @@ Module RasterDisplayFunctions:Public bytPadding As Byte
                     aByteArray = FormatByteImageTo2DByteArrayFor32bitBitmap(fromForm.MaskMapset.ByteArray, aColorTableInfo, aHeader.nrows, aHeader.ncols)
 
                 ElseIf aHeader.nbits = 16 Then
-                    aByteArray = FormatByteImageTo2DByteArrayForClrTbl0(fromForm.MaskMapset.ShortArray, aColorTableInfo, aHeader.nrows, aHeader.ncols)
+                    aByteArray = ExpandClrTblIndicesTo32bit(FormatByteImageTo2DByteArrayForClrTbl0(fromForm.MaskMapset.ShortArray, aColorTableInfo, aHeader.nrows, aHeader.ncols), aColorTableInfo, aHeader.nrows, aHeader.ncols)
                 ElseIf aHeader.nbits = 32 Then
-                    aByteArray = FormatByteImageTo2DByteArrayForClrTbl0(fromForm.MaskMapset.IntegerArray, aColorTableInfo, aHeader.nrows, aHeader.ncols)
+                    aByteArray = ExpandClrTblIndicesTo32bit(FormatByteImageTo2DByteArrayForClrTbl0(fromForm.MaskMapset.IntegerArray, aColorTableInfo, aHeader.nrows, aHeader.ncols), aColorTableInfo, aHeader.nrows, aHeader.ncols)
                 ElseIf aHeader.nbits = 33 Then
-                    aByteArray = FormatByteImageTo2DByteArrayForClrTbl0(fromForm.MaskMapset.SingleArray, aColorTableInfo, aHeader.nrows, aHeader.ncols)
+                    aByteArray = ExpandClrTblIndicesTo32bit(FormatByteImageTo2DByteArrayForClrTbl0(fromForm.MaskMapset.SingleArray, aColorTableInfo, aHeader.nrows, aHeader.ncols), aColorTableInfo, aHeader.nrows, aHeader.ncols)
                 End If
                 If bytPadding > 0 Then
                     ReDim Preserve aByteArray(aHeader.nrows - 1, aHeader.ncols - 1 + bytPadding)
@@ -1104,6 +1105,29 @@ Module RasterDisplayFunctions:Public bytPadding As Byte
     End Function
 
     ''' <summary>
+    ''' Expands colour table row numbers, indexed (row, column), into 32-bit pixels taken from
+    ''' columns 3 to 6 of each row. Index 0 keeps four zero bytes.
+    ''' </summary>
+    Private Function ExpandClrTblIndicesTo32bit(ByVal anIdxArray(,) As Byte, ByVal aclrinfo As ColorTableInfo, ByVal imgnumrows As Integer, ByVal imgnumcols As Integer) As Byte(,)
+        Dim aImgArray(imgnumrows - 1, imgnumcols * 4 - 1) As Byte
+        Dim i As Integer
+        Dim j As Integer
+        Dim k As Integer
+        For i = 0 To imgnumrows - 1
+            For j = 0 To imgnumcols - 1
+                k = anIdxArray(i, j)
+                If k > 0 Then
+                    aImgArray(i, j * 4) = CByte(aclrinfo.ColorTableDoubleNums(k, 3))
+                    aImgArray(i, j * 4 + 1) = CByte(aclrinfo.ColorTableDoubleNums(k, 4))
+                    aImgArray(i, j * 4 + 2) = CByte(aclrinfo.ColorTableDoubleNums(k, 5))
+                    aImgArray(i, j * 4 + 3) = CByte(aclrinfo.ColorTableDoubleNums(k, 6))
+                End If
+            Next
+        Next
+        Return aImgArray
+    End Function
+
+    ''' <summary>
     ''' Turns a byte grid into 32-bit pixels. Each cell becomes four bytes from columns 3 to 6 of
     ''' the first colour table row whose range (columns 1 to 2) holds it. The table must have at
     ''' least one row and a column 6.
@@ -1557,6 +1581,7 @@ Module RasterDisplayFunctions:Public bytPadding As Byte
         FileOpen(fnum, fname, OpenMode.Input)
         'readline
         sline = LineInput(fnum)
+        Try
         For i = 1 To clrinfo.ColorTableNumVals
             sline = LineInput(fnum)
             ' Each line needs at least six tab fields. Fields 1 to 5 go to columns 1 to 5,
@@ -1568,7 +1593,9 @@ Module RasterDisplayFunctions:Public bytPadding As Byte
                 clrinfo.ColorTableLabels(i) = darray(5)
             Next
         Next
+        Finally
         FileClose(fnum)
+        End Try
 
         Return clrinfo
 
@@ -1676,16 +1703,16 @@ Module RasterDisplayFunctions:Public bytPadding As Byte
         End If
 
         ' Below 1, the size is the grid times ZoomF: the example above gives 100 rows by 400
-        ' columns. At 1 or more, the grid is divided by ZoomF: a 200-column, 100-row grid in an
-        ' 800 by 600 box gives ZoomF 4, and so 25 rows by 50 columns. Results are rounded to whole
+        ' columns. At 1 or more, the grid is also multiplied by ZoomF: a 200-column, 100-row grid in an
+        ' 800 by 600 box gives ZoomF 4, and so 400 rows by 800 columns. Results are rounded to whole
         ' pixels on assignment.
         If ZoomF < 1 Then
             scalef = 1 / ZoomF
             picheight = nrows4disp / scalef
             picwidth = ncols4disp / scalef
         Else
-            picheight = nrows4disp / ZoomF
-            picwidth = ncols4disp / ZoomF
+            picheight = nrows4disp * ZoomF
+            picwidth = ncols4disp * ZoomF
         End If
 
     End Sub
