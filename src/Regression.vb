@@ -57,8 +57,7 @@ Module Regression
         ' from the models table
         _dataSet = New DataSet()
 
-        ' If Fill fails, the error is dropped and _dataTable keeps whatever an earlier open left
-        ' in it.
+        ' If Fill fails, the error is passed on to the caller.
         Try
             ' Fill the DataSet with the data extracted from the 
             ' models table using the DataAdapter
@@ -66,7 +65,7 @@ Module Regression
             _dataTable = _dataSet.Tables(0)
 
         Catch e As Exception
-            'For now, just ignore
+            Throw
         End Try
 
 
@@ -144,6 +143,11 @@ Module Regression
                                                     "WHERE FeatureID = @FeatureID"
         End If
         AddParms(_dataAdaptor.UpdateCommand, cols)
+        If useCropName Then
+            AddParms(_dataAdaptor.UpdateCommand, {"FeatureID", "CropName_"})
+        Else
+            AddParms(_dataAdaptor.UpdateCommand, {"FeatureID"})
+        End If
 
         _dataAdaptor.DeleteCommand = cn.CreateCommand
         If useCropName Then
@@ -226,7 +230,7 @@ Module Regression
             aRow("Var" & v - 1 & "t") = asoln.SolnCoeffs(3, v)
             aRow("Var" & v - 1 & "PrGTt") = asoln.SolnCoeffs(4, v)
         Next v
-        If asoln.VariableNames.GetUpperBound(0) < 10 Then
+        If asoln.VariableNames.GetUpperBound(0) < 11 Then
             'for 10 var, NumVar = Var + constant
             For v = asoln.VariableNames.GetUpperBound(0) + 1 To 11
                 aRow("Var" & v - 1 & "Name") = DBNull.Value
@@ -253,7 +257,7 @@ Module Regression
                 If tbl.HasErrors Then
                     errRows = tbl.GetErrors
                     For Each rw As DataRow In errRows
-                        rejMsg = rejMsg + rw(asoln.FeatureName)
+                        rejMsg = rejMsg & " " & rw.RowError
                     Next
                 End If
             Next
@@ -273,9 +277,11 @@ Module Regression
 
                 Try
                     _dataAdaptor.Update(_dataSet, tname)
+                    _dataSet.AcceptChanges()
                 Catch e As Exception
+                    _dataSet.RejectChanges()
+                    MsgBox(e.Message)
                 End Try
-                _dataSet.AcceptChanges()
 
             Else
                 _dataSet.RejectChanges()
@@ -324,6 +330,7 @@ Module Regression
 
             End If
         Catch e As Exception
+            MsgBox(e.Message)
 
 
         End Try
