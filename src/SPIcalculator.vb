@@ -124,6 +124,10 @@ Class SPIcalculator
                     End If
                 Next
 
+            Else
+                For i As Integer = 0 To RainfallQty.GetUpperBound(0)
+                    RainfallQty(i) = -9999
+                Next
             End If
 
             If System.IO.File.Exists(alphafilename) = True And System.IO.File.Exists(betafilename) = True Then
@@ -173,14 +177,14 @@ Class SPIcalculator
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
     Private Sub PercentileToSPIvalue(ByVal spigridfile As String)
 
         Dim zsfilename As String = ProgramApplicationDataDirectory & "data\static\PercentileToZScoreTable.csv"
-        Dim zsreader As New StreamReader(zsfilename)
+        Using zsreader As New StreamReader(zsfilename)
         Dim pctReader As String
         ' Skips the header row.
         zsreader.ReadLine()
@@ -214,6 +218,7 @@ Class SPIcalculator
 
             End If
         Next j
+        End Using
 
     End Sub
 #End Region
