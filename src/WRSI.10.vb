@@ -163,6 +163,7 @@ Partial Module WRSI
                             End If
                         End If
                     Else 'doesnt use rain threshold, calcs SOS using other method
+                        foundRestart = False
                         If UserModelSettings.SOScalcSet.calcsUseSWIthreshold = True Or UserModelSettings.SOScalcSet.calcsUseTop15cmSoilMoisturethreshold = True Then 'SOS calc by SWI/top15
 
                             'check if past pentads are annual
@@ -193,9 +194,9 @@ Partial Module WRSI
                                 If soilMoistureThresholdMet = True Then
                                     'use other threshold filters
                                     If UserModelSettings.SOScalcSet.UseDesiredPlantingDekadOnly_IfValid = True Then
-                                        ' Only the pentad whose number equals DesiredPlantingDekad
+                                        ' Only the pentad whose number equals DesiredPlantingPentad
                                         ' qualifies; any other pentad clears foundRestart.
-                                        If pentadcount = UserModelSettings.SOScalcSet.DesiredPlantingDekad Then
+                                        If pentadcount = UserModelSettings.SOScalcSet.DesiredPlantingPentad Then
                                             foundRestart = True
                                         Else : foundRestart = False
                                         End If
@@ -294,6 +295,7 @@ Partial Module WRSI
                     ' the window at the start of the search.
                     If awbset.sosclim_grid(k) = 160 Or awbset.sosclim_grid(k) = 0 Then '0 or 160 meaning: we don't know what climatological SOS is
                         SOSfromClimForOneYearanom = 1
+                        sosStartingPentad = Nothing
                     Else
                         tmp001 = year
                         ' When the search start pentad lies after the final pentad, the season
@@ -461,9 +463,9 @@ Partial Module WRSI
             ' The presence of a "ShowAllMenus" file in the settings folder turns on saving and
             ' display of the calculated SOS.
             If File.Exists(ProgramSettingsFilesDirectory & "ShowAllMenus") Then
-                CalcSOS(year, awbset, True, "", "")
+                Return CalcSOS(year, awbset, True, "", "")
             Else
-                CalcSOS(year, awbset, False, "", "")
+                Return CalcSOS(year, awbset, False, "", "")
             End If
         Else
             Return ReadSOS(UserModelSettings.UseSOStype, awbset, True, anErrorMessage)
@@ -473,7 +475,7 @@ Partial Module WRSI
     Public Function ReadOrCalcSOS_Pentad(ByVal year As Integer, ByRef awbset As WaterBalanceGridDataSet, Optional ByRef anErrorMessage As String = "") As Boolean
         If UserModelSettings.UseSOStype = SOStype.Calculated Then
 
-            CalcSOS_Pentad(year, awbset, False, "", "")
+            Return CalcSOS_Pentad(year, awbset, False, "", "")
         ElseIf UserModelSettings.UseSOStype = SOStype.Climatological Then
 
             ReadOrCalcSOS_Pentad = ReadClimSOS(True, awbset, awbset.aRegionSet.sosClimName, "")
