@@ -188,9 +188,9 @@ Partial Module WRSI
                 Dim verylonglocal As Double = (verylongvariety / 10.0# + oneQtrLgpdek)
 
 
-                ' CByte rounds half to even and throws OverflowException outside 0..255 before the
-                ' clamps run. The short variety falls below that range only under about -2075 m.
-                lgpShortArr(i) = CByte(shortlocal)
+                ' CByte rounds half to even. Each local length is first held within minlgp..maxlgp
+                ' so that no-data elevations cannot push it outside 0..255.
+                lgpShortArr(i) = CByte(Math.Min(Math.Max(shortlocal, minlgp), maxlgp))
                 ' Clamping after rounding keeps every result within minlgp..maxlgp dekads (9..18
                 ' by default). With the defaults, the very long variety already reaches the cap at
                 ' 1800 m.
@@ -198,15 +198,15 @@ Partial Module WRSI
                 If lgpShortArr(i) < minlgp Then lgpShortArr(i) = minlgp
 
 
-                lgpMediumArr(i) = CByte(midlocal)
+                lgpMediumArr(i) = CByte(Math.Min(Math.Max(midlocal, minlgp), maxlgp))
                 If lgpMediumArr(i) > maxlgp Then lgpMediumArr(i) = maxlgp
                 If lgpMediumArr(i) < minlgp Then lgpMediumArr(i) = minlgp
 
-                lgpLongArr(i) = CByte(longlocal)
+                lgpLongArr(i) = CByte(Math.Min(Math.Max(longlocal, minlgp), maxlgp))
                 If lgpLongArr(i) > maxlgp Then lgpLongArr(i) = maxlgp
                 If lgpLongArr(i) < minlgp Then lgpLongArr(i) = minlgp
 
-                lgpVeryLongArr(i) = CByte(verylonglocal)
+                lgpVeryLongArr(i) = CByte(Math.Min(Math.Max(verylonglocal, minlgp), maxlgp))
                 If lgpVeryLongArr(i) > maxlgp Then lgpVeryLongArr(i) = maxlgp
                 If lgpVeryLongArr(i) < minlgp Then lgpVeryLongArr(i) = minlgp
 
@@ -451,7 +451,7 @@ Partial Module WRSI
                 If percentileArray(onelgp, readpix) <= 100 Then
                     ' ">=" lets a later LGP win a tie, so equal WRSI values resolve to the longer
                     ' LGP.
-                    If percentileArray(onelgp, readpix) >= optimumwrsi(readpix) Then
+                    If percentileArray(onelgp, readpix) >= optimumwrsi(readpix) Or optimumwrsi(readpix) = 255 Then
                         optimumwrsi(readpix) = percentileArray(onelgp, readpix)
                         optimumlgp(readpix) = CByte(onelgp)
                     End If
