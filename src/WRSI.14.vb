@@ -79,11 +79,11 @@ TestWithNewRegion:
         Dim NumValidRegions As Integer = 0
         For i = 0 To numFiles - 1
             aRegionName = Path.GetFileNameWithoutExtension(RegionFiles(i))
-            CheckRegionSetForDataErrors(aRegionName)
+            datErrUser = CheckRegionSetForDataErrors(aRegionName)
             If IsNothing(datErrUser) Then
-                NumValidRegions = NumValidRegions + 1
                 ReDim Preserve Result(NumValidRegions)
                 Result(NumValidRegions) = aRegionName
+                NumValidRegions = NumValidRegions + 1
             End If
         Next
 
@@ -148,6 +148,7 @@ TestWithNewRegion:
 
         sw.Close()
         fs.Close()
+        Return True
 
     End Function
 
@@ -190,7 +191,7 @@ TestWithNewRegion:
             aString = sr.ReadLine     'read the line
             ' Only the first line is checked, case-insensitively; a missing file leaves the answer
             ' False.
-            If aString.ToLower = "true" Then IsYes = True
+            If aString IsNot Nothing AndAlso aString.ToLower = "true" Then IsYes = True
 
             sr.Close()
         Else
