@@ -15,6 +15,7 @@ Partial Module WRSI
         ' FileMode.Create empties any existing .des file before writing.
         Dim fs As New System.IO.FileStream(Sfilename, IO.FileMode.Create, IO.FileAccess.ReadWrite)
         Dim sw As New System.IO.StreamWriter(fs)
+        Try
 
         sw.WriteLine("CropType " & Chr(34) & UserModelSettings.CropType & Chr(34))
         sw.WriteLine("TimeInterval " & Chr(34) & UserModelSettings.TimeInterval.ToString & Chr(34))
@@ -146,7 +147,9 @@ Partial Module WRSI
         sw.WriteLine("ClimatologicalWRSI " & UserModelSettings.UserRegionSet.wrsiClimName)
 
         ' Closing the StreamWriter also closes the underlying FileStream.
-        sw.Close()
+        Finally
+            sw.Close()
+        End Try
 
     End Sub
 
@@ -225,6 +228,7 @@ Partial Module WRSI
 
         freelun = FreeFile()
         FileOpen(freelun, aFn, OpenMode.Input)
+        Try
         Do Until EOF(freelun)
             aLine = LineInput(freelun)
             ' Only the first two comma-separated fields are used, except for defaultmapfile. Each
@@ -291,7 +295,9 @@ Partial Module WRSI
 
             End Select
         Loop
-        FileClose(freelun)
+        Finally
+            FileClose(freelun)
+        End Try
     End Function
 
     Public Function CheckRegionSetForDataErrors(ByVal aRegionName As String) As String()
@@ -390,6 +396,8 @@ Partial Module WRSI
         If System.IO.File.Exists(mapset_fname) = False Then
             fn = FreeFile()
             FileOpen(fn, mapset_fname, OpenMode.Output)
+            Try
+            If UserModelSettings.UserRegionSet.defaultMapFile IsNot Nothing Then
             For i As Integer = 1 To UserModelSettings.UserRegionSet.defaultMapFile.GetUpperBound(0)
                 ' Each line is written as "name, thickness,red, green, blue, " with a trailing
                 ' comma, so splitting on commas gives six fields and matches the six-field case in
@@ -397,7 +405,10 @@ Partial Module WRSI
                 ' 0, 0 and an empty last one.
                 Print(fn, UserModelSettings.UserRegionSet.defaultMapFile(i).MapFileName & ", " & UserModelSettings.UserRegionSet.defaultMapFile(i).MapGraphics(1).LineThickness & "," & UserModelSettings.UserRegionSet.defaultMapFile(i).MapGraphics(1).LineRed & ", " & UserModelSettings.UserRegionSet.defaultMapFile(i).MapGraphics(1).LineGreen & ", " & UserModelSettings.UserRegionSet.defaultMapFile(i).MapGraphics(1).LineBlue & ", " & vbCrLf)
             Next
-            FileClose(fn)
+            End If
+            Finally
+                FileClose(fn)
+            End Try
         End If
 
     End Sub
