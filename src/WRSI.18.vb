@@ -42,6 +42,7 @@ Partial Module WRSI
                     LineArguments = FixLineArguments(lineIN, True)
 
                     If ErrorMessage <> "" Then
+                        inf.Close()
                         MsgBox(ErrorMessage, MsgBoxStyle.Critical)
                         Exit Function
                     End If
@@ -94,6 +95,7 @@ Partial Module WRSI
                     End If
                 End While
 
+                inf.Close()
                 Return ErrorMessage
             Catch ex As Exception
                 ' The reader is closed before the defaults are written over the same file.
@@ -107,7 +109,7 @@ Partial Module WRSI
                 WriteDefaultUploadSettingsFile()
                 ' The file is read again after the defaults are written, so UpldSet is filled from
                 ' the reset file.
-                Call readUploadSettings(settingsFilename)
+                Call readUploadSettings()
             End Try
             inf.Close()
         Else
@@ -116,7 +118,7 @@ Partial Module WRSI
             WriteDefaultUploadSettingsFile()
             ' A missing file is treated like a first run: defaults are written, then read through
             ' this same routine.
-            Call readUploadSettings(settingsFilename)
+            Call readUploadSettings()
         End If
 
     End Function
