@@ -410,8 +410,6 @@ Partial Module WRSI
                         aeti2 = SoilWaterUpperLimit / SoilWaterLowerLimit * _pet * KcTemp
                         If aeti2 > SoilWaterUpperLimit Then
                             aeti2 = SoilWaterUpperLimit
-                        Else
-                            aeti2 = 0
                         End If
                     Else
                         aeti2 = 0
@@ -495,7 +493,7 @@ Partial Module WRSI
             Else
                 currentYear = startDekad.Year
             End If
-            Dim sosdekad As DekDate = DateFunctions.EK2YMK(PercentSeason, currentYear)
+            Dim sosdekad As DekDate = DateFunctions.EK2YMK(wbset.sos_grid(k), currentYear)
             diff = DateFunctions.Subtract2Dekads(adekad, sosdekad)
             ' A pixel still at 255 whose SOS dekad comes after adekad is coded 254.
             If diff < 0 Then
