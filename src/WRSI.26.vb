@@ -297,6 +297,7 @@ Partial Module WRSI
                     Exit Function
                 End If
             End If
+            If Not (System.IO.File.Exists(infile)) Then Exit Function 'no definitions file to read
         End If
 
 
@@ -304,6 +305,7 @@ Partial Module WRSI
         fs = New FileStream(infile, FileMode.Open, FileAccess.Read, FileShare.Read)
 
         sr = New StreamReader(fs)
+        Try
 
         While Not (sr.EndOfStream)
             inputArray = ProgrammingUtilities.GetSplitInputArray(sr) : inputArrayLowered = ProgrammingUtilities.GetLoweredInputArray(inputArray)
@@ -361,7 +363,9 @@ Partial Module WRSI
 
             End If
         End While
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
         ' If the file holds no "begin dataset" line, the array is never dimensioned and Nothing is
         ' returned.
