@@ -62,7 +62,7 @@ Partial Module WRSI
                 impt.IsNDVI = True
             ElseIf adstr = "file" Then
                 ' The token after "file" is taken as the import file name.
-                impt.ImportFileName = args(d + 1)
+                If d < args.GetUpperBound(0) Then impt.ImportFileName = args(d + 1)
             End If
         Next
         ' The target folder comes from the user's current analysis region. Any region named on the
@@ -95,6 +95,7 @@ Partial Module WRSI
     ''' Writes one DOWNLOAD block to autodownload.gbl. FileMode.Create replaces any existing file.
     ''' </summary>
     Public Function WriteDefaultAutoDownLoadBatchFile(Optional ByVal ftpregionname As String = "", Optional ByVal adataduration As DataDuration = DataDuration.Dekad, Optional ByVal overwrite As Boolean = False)
+        Static retrying As Boolean
         Try
             Dim autodownfilename As String = ProgramSettingsFilesDirectory & "autodownload.gbl"
             Dim d As Integer
@@ -147,16 +148,25 @@ Partial Module WRSI
             usefulstr &= "  DATADURATION " & adataduration.ToString & vbNewLine
             usefulstr &= "  OVERWRITE " & overwrite & vbNewLine
             usefulstr &= "END DOWNLOAD" & vbNewLine
-            Dim fst As New FileStream(autodownfilename, FileMode.Create, FileAccess.ReadWrite)
-            Dim sr As New StreamWriter(fst)
-            sr.Write(usefulstr)
-            sr.Close()
+            Using fst As New FileStream(autodownfilename, FileMode.Create, FileAccess.ReadWrite)
+                Using sr As New StreamWriter(fst)
+                    sr.Write(usefulstr)
+                    sr.Close()
+                End Using
+            End Using
         Catch ex As Exception
-            ' On any failure, the regions file is rewritten with defaults and the batch file is
-            ' rebuilt with default arguments. The requested region, duration and overwrite values
+            ' On a failure, the regions file is rewritten with defaults and the batch file is
+            ' rebuilt once with default arguments. The requested region, duration and overwrite values
             ' are dropped.
-            WRSI.WriteDefaultFTPDataRegionsFile()
-            WriteDefaultAutoDownLoadBatchFile()
+            If Not retrying Then
+                retrying = True
+                Try
+                    WRSI.WriteDefaultFTPDataRegionsFile()
+                    WriteDefaultAutoDownLoadBatchFile()
+                Finally
+                    retrying = False
+                End Try
+            End If
         End Try
     End Function
     ''' <summary>
