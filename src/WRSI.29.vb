@@ -85,7 +85,7 @@ Partial Module WRSI
                 Value = ProgrammingUtilities.GetParamValue("rfedateformat", lowSplit, "ire")
                 If Value = "yyyymmk" Or Value = "yyyyek" Or Value = "yymmk" Or Value = "yyek" Or Value = "yyyymm" Or Value = "yyyym" Or Value = "yymm" _
 Or Value = "yym" Or Value = "yyyymmp" Or Value = "yyyypt" Or Value = "yymmp" Or Value = "yypt" Or Value = "mmp" Or Value = "pt" _
-Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" Then
+Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or Value = "n/a" Then
                     anIREstr.RFEDATEFORMAT = Value
                 Else
                     ErrorMessage &= "rfedateformat Error" & vbCrLf
@@ -134,7 +134,7 @@ Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" 
                 Value = ProgrammingUtilities.GetParamValue("outputdateformat", lowSplit, "ire")
                 If Value = "yyyymmk" Or Value = "yyyyek" Or Value = "yymmk" Or Value = "yyek" Or Value = "yyyymm" Or Value = "yyyym" Or Value = "yymm" _
 Or Value = "yym" Or Value = "yyyymmp" Or Value = "yyyypt" Or Value = "yymmp" Or Value = "yypt" Or Value = "mmp" Or Value = "pt" _
-Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" Then
+Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or Value = "n/a" Then
                     anIREstr.OUTPUTDATEFORMAT = Value
                 Else
                     ErrorMessage &= "outputdateformat Error" & vbCrLf
@@ -254,7 +254,7 @@ Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" 
                 Value = ProgrammingUtilities.GetParamValue("rainclimdateformat", lowSplit, "ire")
                 If Value = "yyyymmk" Or Value = "yyyyek" Or Value = "yymmk" Or Value = "yyek" Or Value = "yyyymm" Or Value = "yyyym" Or Value = "yymm" _
 Or Value = "yym" Or Value = "yyyymmp" Or Value = "yyyypt" Or Value = "yymmp" Or Value = "yypt" Or Value = "mmp" Or Value = "pt" _
-Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" Then
+Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or Value = "n/a" Then
                     anIREstr.RAINCLIMDATEFORMAT = Value
                 Else
                     ErrorMessage &= "rainclimdateformat Error" & vbCrLf
@@ -297,7 +297,7 @@ Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" 
                 Value = ProgrammingUtilities.GetParamValue("rfeavgdateformat", lowSplit, "ire")
                 If Value = "yyyymmk" Or Value = "yyyyek" Or Value = "yymmk" Or Value = "yyek" Or Value = "yyyymm" Or Value = "yyyym" Or Value = "yymm" _
 Or Value = "yym" Or Value = "yyyymmp" Or Value = "yyyypt" Or Value = "yymmp" Or Value = "yypt" Or Value = "mmp" Or Value = "pt" _
-Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" Then
+Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or Value = "n/a" Then
                     anIREstr.RFEAVGDATEFORMAT = Value
                 Else
                     ErrorMessage &= "rfeavgdateformat Error" & vbCrLf
@@ -382,11 +382,11 @@ Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" 
                             IREstruct.ULY = CDbl(Value2)
                         Else
                             ErrorMessage &= "upperleft_xy value Error" & vbCrLf
-                            ErrorMessage &= "The upperleft_xy value is not valid & vbCrLf"
+                            ErrorMessage &= "The upperleft_xy value is not valid" & vbCrLf
                         End If
                     Catch ex As Exception
                         ErrorMessage &= "upperleft_xy value Error" & vbCrLf
-                        ErrorMessage &= "The upperleft_xy value is not valid & vbCrLf"
+                        ErrorMessage &= "The upperleft_xy value is not valid" & vbCrLf
                     End Try
                 End If
 
@@ -401,11 +401,11 @@ Or Value = "p" Or Value = "mmk" Or Value = "ek" Or Value = "k" Or aLine = "n/a" 
                             IREstruct.LRY = CDbl(Value2)
                         Else
                             ErrorMessage &= "lowerright_xy value Error" & vbCrLf
-                            ErrorMessage &= "The lowerright_xy value is not valid & vbCrLf"
+                            ErrorMessage &= "The lowerright_xy value is not valid" & vbCrLf
                         End If
                     Catch ex As Exception
                         ErrorMessage &= "lowerright_xy value Error" & vbCrLf
-                        ErrorMessage &= "The lowerright_xy value is not valid & vbCrLf"
+                        ErrorMessage &= "The lowerright_xy value is not valid" & vbCrLf
                     End Try
                 End If
 
