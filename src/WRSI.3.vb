@@ -220,7 +220,7 @@ Partial Module WRSI
 
             Dim SosDate As PentadDate
 
-            SosDate = DateFunctions.PT2YMP(Sos_ek, thisYear)
+            SosDate = DateFunctions.PT2YMP(CInt(wbset.sos_grid(k)), thisYear)
 
             Dim plantingNOW As Integer = DateFunctions.Subtract2Pentads(apentad, SosDate)
             If plantingNOW < 0 Then
@@ -677,6 +677,13 @@ Partial Module WRSI
                 End If
 
             ElseIf (wbset.wrsi_grid(k) = 255 Or wbset.wrsi_grid(k) = 0) Then
+
+                ' A season start earlier than the region's initial dekad falls in the next calendar year.
+                If wbset.sos_grid(k) < wbset.aRegionSet.initialDekad Then
+                    thisYear = startDekad.Year + 1
+                Else
+                    thisYear = startDekad.Year
+                End If
 
                 Dim SosDate As DekDate
                 SosDate = DateFunctions.EK2YMK(wbset.sos_grid(k), thisYear)
