@@ -29,6 +29,7 @@ Partial Module WRSI
         ' in the command branch. No command key matches it, and the loop then exits.
         Do While CurrL.ToLower.Trim.Equals("end gridalgebra") = False
             CurrL = Algebra_SR.ReadLine
+            If CurrL Is Nothing Then Exit Do
             ' Any line containing "=" is treated as an expression, even if it begins with a
             ' command word.
             If CurrL.Contains("=") Then
@@ -111,9 +112,10 @@ Partial Module WRSI
 
                     Try
                         If VarName <> vbNullString Then
-                            ' The file's folder must be given and must already exist. Only the
-                            ' directory is checked, not the file itself.
-                            If Directory.Exists(Path.GetDirectoryName(VarPath)) Then
+                            ' A file name without a folder is saved in the output folder; any
+                            ' folder given must already exist. Only the directory is checked, not
+                            ' the file itself.
+                            If Path.GetDirectoryName(VarPath) = "" OrElse Directory.Exists(Path.GetDirectoryName(VarPath)) Then
                                 br.SetVarFileName(VarName, VarPath)
                             Else
                                 ErrorMessage += "setfilename Error" & vbCrLf
