@@ -31,17 +31,17 @@ Partial Module WRSI
       Dim srOut As StreamWriter
       Dim delim As String
       Dim i As Integer, j As Integer
-      If delimiter.ToLower = "space" Then delim = " " Else If delimiter.ToLower = "comma" Then delim = ","
+      If delimiter.ToLower = "space" Then delim = " " Else If delimiter.ToLower = "comma" Then delim = "," Else If delimiter.ToLower = "semicolon" Then delim = ";" Else If delimiter.ToLower = "tab" Then delim = vbTab Else delim = delimiter
 
       'convert order/index values to index values
-      If filedetails.Altitude_Column > 0 Then filedetails.Altitude_Column -= 1
-      ' A column given as 0 stays 0 and is later treated as absent.
-      If filedetails.Latitude_Column > 0 Then filedetails.Latitude_Column -= 1
-      If filedetails.Longitude_Column > 0 Then filedetails.Longitude_Column -= 1
+      If filedetails.Altitude_Column > 0 Then filedetails.Altitude_Column -= 1 Else filedetails.Altitude_Column = -1
+      ' A column given as 0 becomes -1 and is later treated as absent.
+      If filedetails.Latitude_Column > 0 Then filedetails.Latitude_Column -= 1 Else filedetails.Latitude_Column = -1
+      If filedetails.Longitude_Column > 0 Then filedetails.Longitude_Column -= 1 Else filedetails.Longitude_Column = -1
       If filedetails.StationID_Column > 0 Then filedetails.StationID_Column -= 1
       If filedetails.Year_Column > 0 Then filedetails.Year_Column -= 1
       For i = 1 To 36
-         If filedetails.Dekad_Column(i) > 0 Then filedetails.Dekad_Column(i) -= 1
+         If filedetails.Dekad_Column(i) > 0 Then filedetails.Dekad_Column(i) -= 1 Else filedetails.Dekad_Column(i) = -1
       Next
 
       Dim outfile As String
@@ -69,7 +69,7 @@ Partial Module WRSI
       End Try
 
       ' The trailing backslash lets the file name be appended directly to outDir.
-      If Not Right(outDir, 1) = "\" Then outDir &= "\"
+      If outDir <> "" AndAlso Not Right(outDir, 1) = "\" Then outDir &= "\"
 
       firstYear = startDekad.Year
       lastYear = endDekad.Year
@@ -100,14 +100,14 @@ Partial Module WRSI
             Next
             stnLabels(L) = fieldArr(filedetails.StationID_Column)
             For i = 1 To 36
-               If filedetails.Dekad_Column(i) > 0 Then stnDekadData(i, L) = fieldArr(filedetails.Dekad_Column(i))
+               If filedetails.Dekad_Column(i) >= 0 Then stnDekadData(i, L) = fieldArr(filedetails.Dekad_Column(i))
             Next
             stnYears(L) = fieldArr(filedetails.Year_Column)
-            ' For an integer, Nothing compares as 0, so a coordinate column at index 0 leaves the
+            ' A coordinate column of -1 is absent and leaves the
             ' coordinate at 0.
-            If Not filedetails.Longitude_Column = Nothing Then stnXYs(1, L) = fieldArr(filedetails.Longitude_Column)
-            If Not filedetails.Latitude_Column = Nothing Then stnXYs(2, L) = fieldArr(filedetails.Latitude_Column)
-            If Not filedetails.Altitude_Column = Nothing Then stnXYs(3, L) = fieldArr(filedetails.Altitude_Column)
+            If filedetails.Longitude_Column >= 0 Then stnXYs(1, L) = fieldArr(filedetails.Longitude_Column)
+            If filedetails.Latitude_Column >= 0 Then stnXYs(2, L) = fieldArr(filedetails.Latitude_Column)
+            If filedetails.Altitude_Column >= 0 Then stnXYs(3, L) = fieldArr(filedetails.Altitude_Column)
          Loop
       Catch ex As Exception
       End Try
@@ -163,14 +163,14 @@ Partial Module WRSI
                   tempdekadfilesN += 1
                   ReDim Preserve tempdekadfiles(tempdekadfilesN)
                   tempdekadfiles(tempdekadfilesN) = tempdekadfilename
-                  For j = 2 To dekStnData.Length - 1
+                  For j = 1 To dekStnData.Length - 2
                      srOut.WriteLine(dekStnData(j))
                   Next
                   srOut.Close()
                End If
             Else
-               ReDim Preserve tempstrings(firstIndex + dekStnData.Length)
-               For j = firstIndex + 1 To firstIndex + dekStnData.GetUpperBound(0)
+               ReDim Preserve tempstrings(firstIndex + dekStnData.GetUpperBound(0))
+               For j = firstIndex To firstIndex + dekStnData.GetUpperBound(0)
                   tempstrings(j) = dekStnData(j - firstIndex)
                Next
             End If
