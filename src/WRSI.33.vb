@@ -50,14 +50,15 @@ Partial Module WRSI
             End If
 
             ' Column numbers in the settings count from 1; they are turned into indexes into the
-            ' split fields. A column set to 0 stays 0, and the later "> 0" tests skip it.
-            If MultiStnDets.Altitude_Column > 0 Then MultiStnDets.Altitude_Column = MultiStnDets.Altitude_Column - 1
-            If MultiStnDets.Latitude_Column > 0 Then MultiStnDets.Latitude_Column = MultiStnDets.Latitude_Column - 1
-            If MultiStnDets.Longitude_Column > 0 Then MultiStnDets.Longitude_Column = MultiStnDets.Longitude_Column - 1
+            ' split fields. A coordinate or dekad column set to 0 becomes -1, and the later ">= 0"
+            ' tests skip it.
+            If MultiStnDets.Altitude_Column > 0 Then MultiStnDets.Altitude_Column = MultiStnDets.Altitude_Column - 1 Else MultiStnDets.Altitude_Column = -1
+            If MultiStnDets.Latitude_Column > 0 Then MultiStnDets.Latitude_Column = MultiStnDets.Latitude_Column - 1 Else MultiStnDets.Latitude_Column = -1
+            If MultiStnDets.Longitude_Column > 0 Then MultiStnDets.Longitude_Column = MultiStnDets.Longitude_Column - 1 Else MultiStnDets.Longitude_Column = -1
             If MultiStnDets.StationID_Column > 0 Then MultiStnDets.StationID_Column = MultiStnDets.StationID_Column - 1
             If MultiStnDets.Year_Column > 0 Then MultiStnDets.Year_Column = MultiStnDets.Year_Column - 1
             For i = 1 To 36
-                If MultiStnDets.Dekad_Column(i) > 0 Then MultiStnDets.Dekad_Column(i) = MultiStnDets.Dekad_Column(i) - 1
+                If MultiStnDets.Dekad_Column(i) > 0 Then MultiStnDets.Dekad_Column(i) = MultiStnDets.Dekad_Column(i) - 1 Else MultiStnDets.Dekad_Column(i) = -1
             Next
             Try
                 uptodatestring = mainsourcedatafile
@@ -68,7 +69,7 @@ Partial Module WRSI
             End Try
             ' Folders and file names are joined by plain concatenation, so a trailing backslash is
             ' required.
-            If Right(outDir, 1) <> "\" Then outDir = outDir & "\"
+            If outDir <> "" And Right(outDir, 1) <> "\" Then outDir = outDir & "\"
 
             Dim yr As Integer
             Dim datefrom_yr As Integer = datefrom.Year
@@ -89,8 +90,8 @@ Partial Module WRSI
                     rowtext = astream.ReadLine
                 Next
             End If
-            Try
-                Do Until astream.EndOfStream
+            Do Until astream.EndOfStream
+                Try
                     rowtext = astream.ReadLine
                     ' The fields are split using the setting as given, not DelimitWith.
                     parts = ProgrammingUtilities.FixLineArguments(rowtext, Delimit)
@@ -108,7 +109,7 @@ Partial Module WRSI
                     Next
                     stationnames(numstations) = parts(MultiStnDets.StationID_Column)
                     For j = 1 To 36
-                        If MultiStnDets.Dekad_Column(j) > 0 Then
+                        If MultiStnDets.Dekad_Column(j) >= 0 Then
                             If parts(MultiStnDets.Dekad_Column(j)) = "" Then parts(MultiStnDets.Dekad_Column(j)) = missval
                             Try
                                 DekRainFromTxtfile(j, numstations) = CSng(parts(MultiStnDets.Dekad_Column(j)))
@@ -123,23 +124,27 @@ Partial Module WRSI
                         ' stops the whole run, sets ErrorMessage and returns Nothing.
                         If stationyears(numstations) < 1900 Or stationyears(numstations) > Now.Year Then
                             ErrorMessage = "The rainfall data has bad year value of '" & stationyears(numstations) & "'. Please check the year data in station data file or the year assignment in the batch file."
+                            astream.Close()
                             Exit Function
                         End If
                     Catch ex As Exception
                         ErrorMessage = "The rainfall data has bad year value of '" & stationyears(numstations) & "'. Please check the year data in station data file or the year assignment in the batch file."
+                        astream.Close()
                         Exit Function
                     End Try
-                    If MultiStnDets.Longitude_Column > 0 Then Coordinates(1, numstations) = CSng(parts(MultiStnDets.Longitude_Column))
-                    If MultiStnDets.Latitude_Column > 0 Then Coordinates(2, numstations) = CSng(parts(MultiStnDets.Latitude_Column))
-                    If MultiStnDets.Altitude_Column > 0 Then Coordinates(3, numstations) = CSng(parts(MultiStnDets.Altitude_Column))
-                Loop
-            Catch ex As Exception
-            End Try
+                    If MultiStnDets.Longitude_Column >= 0 Then Coordinates(1, numstations) = CSng(parts(MultiStnDets.Longitude_Column))
+                    If MultiStnDets.Latitude_Column >= 0 Then Coordinates(2, numstations) = CSng(parts(MultiStnDets.Latitude_Column))
+                    If MultiStnDets.Altitude_Column >= 0 Then Coordinates(3, numstations) = CSng(parts(MultiStnDets.Altitude_Column))
+                Catch ex As Exception
+                    ' A row that cannot be read is skipped; its slot is reused by the next row.
+                    numstations = numstations - 1
+                End Try
+            Loop
             astream.Close()
             ' Used as the last offset from datefrom, so both datefrom and dateto are included.
             k5days = DateFunctions.Subtract2Dekads(dateto, datefrom)
             tempdekcntr = 0
-            If Directory.Exists(outDir) = False Then
+            If outDir <> "" And Directory.Exists(outDir) = False Then
                 Try
                     Directory.CreateDirectory(outDir)
                 Catch ex As Exception
@@ -204,7 +209,7 @@ Partial Module WRSI
                             End If
                         Else
                             ReDim Preserve DekRainStnTsNamesArray(0 To numlines + outputtextarray.Length)
-                            For i = numlines + 1 To numlines + outputtextarray.GetUpperBound(0)
+                            For i = numlines To numlines + outputtextarray.GetUpperBound(0)
                                 DekRainStnTsNamesArray(i) = outputtextarray(i - numlines)
                             Next
                         End If
@@ -276,6 +281,8 @@ Partial Module WRSI
                                 Next
                             End If
                         End If
+                    Else
+                        Exit Do
                     End If
                 Loop
             End If
