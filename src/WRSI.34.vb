@@ -96,15 +96,17 @@ Partial Module WRSI
             Dim tempmonthnumberMonthDate As MonthDate
             ReDim StationNames(numcolnfields)
             For k = 1 To rs.NumHdrLines
+                line = sr.ReadLine
+                rainDataMiniArray = FixLineArguments(line, delimiter)
                 If k = rs.HeaderRow Then
                     For j = rs.StationDataFirst_Column To rs.StationDataLast_Column
-                        StationNames(j) = rainDataMiniArray(j - 1)
+                        StationNames(j - rs.StationDataFirst_Column + 1) = rainDataMiniArray(j - 1)
                     Next
                 End If
             Next
             While Not sr.EndOfStream
                 line = sr.ReadLine
-                rainDataMiniArray = line.Split(CChar(line))
+                rainDataMiniArray = FixLineArguments(line, delimiter)
                 rainfall_numstations += 1
                 ReDim Preserve rainfall_data(numcolnfields, rainfall_numstations)
                 ReDim Preserve dayofmonth_array(rainfall_numstations)
@@ -115,10 +117,10 @@ Partial Module WRSI
                     julday = rainDataMiniArray(rs.JulianDay_Column - 1)
                     dek1start = JDaytoDMY(julday, IsLeapYear(yearval), 0)
                 ElseIf rs.ComboDMYdate_Column <> 0 Then
-                    If rainDataMiniArray(rs.ComboDMYdate_Column).Contains("-") Then
-                        pre_chararray = rainDataMiniArray(rs.ComboDMYdate_Column).Split("-"c)
-                    ElseIf rainDataMiniArray(rs.ComboDMYdate_Column).Contains("/") Then
-                        pre_chararray = rainDataMiniArray(rs.ComboDMYdate_Column).Split("/"c)
+                    If rainDataMiniArray(rs.ComboDMYdate_Column - 1).Contains("-") Then
+                        pre_chararray = rainDataMiniArray(rs.ComboDMYdate_Column - 1).Split("-"c)
+                    ElseIf rainDataMiniArray(rs.ComboDMYdate_Column - 1).Contains("/") Then
+                        pre_chararray = rainDataMiniArray(rs.ComboDMYdate_Column - 1).Split("/"c)
                     End If
                     'Create date fields
                     If rainfall_numstations = 1 Then
@@ -144,12 +146,13 @@ Partial Module WRSI
                         dek1start.Year = pre_chararray(2)
                     Else
                         dek1start.Year = pre_chararray(2)
-                        If dek1start.Year < (Today.Year + 2) Then
+                        If dek1start.Year + 2000 < (Today.Year + 2) Then
                             dek1start.Year = dek1start.Year + 2000
                         Else
                             dek1start.Year = dek1start.Year + 1900
                         End If
                     End If
+                    yearval = dek1start.Year
                 End If
                 dayofmonth_array(rainfall_numstations) = dek1start.Day
                 rawmonth_array(rainfall_numstations) = dek1start.Month
@@ -171,8 +174,8 @@ Partial Module WRSI
             rawmaxdek = rasml_monthnumdate.Year * 12 + rasml_monthnumdate.Month
             For i = 1 To rainfall_numstations
                 rawmial = curmonth.Year * 12 + curmonth.Month
-                curmonth.Month = rawmonth_array(rainfall_numstations)
-                curmonth.Year = rawyear_array(rainfall_numstations)
+                curmonth.Month = rawmonth_array(i)
+                curmonth.Year = rawyear_array(i)
                 rawmial = curmonth.Year * 12 + curmonth.Month
                 If rawmial > rawmaxdek Then
                     rasml_monthnumdate.Year = curmonth.Year
@@ -217,7 +220,7 @@ Partial Module WRSI
                         ' The row after the last match is tried first. If it does not fit, all
                         ' rows are scanned, and k moves to the row that matched so the next day
                         ' can try the fast path again.
-                        If dayofmonth_array(k + 1) = d And rawmonth_array(k + 1) = tempmonthnumberMonthDate.Month And rawyear_array(k + 1) = tempmonthnumberMonthDate.Year Then
+                        If k < rainfall_numstations AndAlso (dayofmonth_array(k + 1) = d And rawmonth_array(k + 1) = tempmonthnumberMonthDate.Month And rawyear_array(k + 1) = tempmonthnumberMonthDate.Year) Then
                             rainydataarray(d, chardatelength) = rainfall_data(ifld, k + 1)
                             k = k + 1
                         Else
@@ -288,6 +291,8 @@ Partial Module WRSI
                         End If
                     Catch ex As Exception
                         filestream2.Close()
+                        sr.Close()
+                        ErrorMessage = "The station location file has a bad line: '" & line & "'. Please check the station location file."
                         Exit Function
                     End Try
                 End While
@@ -304,23 +309,23 @@ Partial Module WRSI
                 delim_char = vbTab
             End If
             'make indices 0 based.
-            If rs.Altitude_Column > 0 Then rs.Altitude_Column = rs.Altitude_Column - 1
-            If rs.Latitude_Column > 0 Then rs.Latitude_Column = rs.Latitude_Column - 1
-            If rs.Longitude_Column > 0 Then rs.Longitude_Column = rs.Longitude_Column - 1
+            If rs.Altitude_Column > 0 Then rs.Altitude_Column = rs.Altitude_Column - 1 Else rs.Altitude_Column = -1
+            If rs.Latitude_Column > 0 Then rs.Latitude_Column = rs.Latitude_Column - 1 Else rs.Latitude_Column = -1
+            If rs.Longitude_Column > 0 Then rs.Longitude_Column = rs.Longitude_Column - 1 Else rs.Longitude_Column = -1
             If rs.StationID_Column > 0 Then rs.StationID_Column = rs.StationID_Column - 1
             If rs.Year_Column > 0 Then rs.Year_Column = rs.Year_Column - 1
             If rs.Month_Column > 0 Then rs.Month_Column = rs.Month_Column - 1
             For i = 1 To 72
-                If rs.Pentad_Columns(i) > 0 Then rs.Pentad_Columns(i) = rs.Pentad_Columns(i) - 1
+                If rs.Pentad_Columns(i) > 0 Then rs.Pentad_Columns(i) = rs.Pentad_Columns(i) - 1 Else rs.Pentad_Columns(i) = -1
             Next
             For i = 1 To 36
-                If rs.Dekad_Column(i) > 0 Then rs.Dekad_Column(i) = rs.Dekad_Column(i) - 1
+                If rs.Dekad_Column(i) > 0 Then rs.Dekad_Column(i) = rs.Dekad_Column(i) - 1 Else rs.Dekad_Column(i) = -1
             Next
             For i = 1 To 31
-                If rs.Day_Columns(i) > 0 Then rs.Day_Columns(i) = rs.Day_Columns(i) - 1
+                If rs.Day_Columns(i) > 0 Then rs.Day_Columns(i) = rs.Day_Columns(i) - 1 Else rs.Day_Columns(i) = -1
             Next
             For i = 1 To 12
-                If rs.Month_Columns(i) > 0 Then rs.Month_Columns(i) = rs.Month_Columns(i) - 1
+                If rs.Month_Columns(i) > 0 Then rs.Month_Columns(i) = rs.Month_Columns(i) - 1 Else rs.Month_Columns(i) = -1
             Next
             ' The trailing backslash lets output file names be appended directly to outDir.
             If Not Right(outDir, 1) = "\" Then
@@ -337,6 +342,7 @@ Partial Module WRSI
             Try
                 While Not sr.EndOfStream
                     line = sr.ReadLine()
+                    If line.Trim = "" Then Continue While
                     fieldarray = FixLineArguments(line, delimiter)
                     ' Each data row is one station and one year, or one station-month in daily
                     ' mode. The second index of every array below is this row number.
@@ -355,7 +361,7 @@ Partial Module WRSI
                     stationid_array(lenrainydataarray) = fieldarray(rs.StationID_Column)
                     If anIREstructure.IRE_DAY Then 'daily
                         For d = 1 To 31
-                            If rs.Day_Columns(d) > 0 Then
+                            If rs.Day_Columns(d) >= 0 Then
                                 ' An empty cell becomes missing, and a value that cannot be
                                 ' converted to a number is caught and also stored as missing.
                                 If fieldarray(rs.Day_Columns(d)) = "" Then fieldarray(rs.Day_Columns(d)) = missval
@@ -371,7 +377,7 @@ Partial Module WRSI
                         month_array(lenrainydataarray) = fieldarray(rs.Month_Column)
                     ElseIf anIREstructure.IRE_DEKAD Then
                         For d = 1 To 36
-                            If rs.Dekad_Column(d) > 0 Then
+                            If rs.Dekad_Column(d) >= 0 Then
                                 If fieldarray(rs.Dekad_Column(d)) = "" Then fieldarray(rs.Dekad_Column(d)) = missval
                                 Try
                                     rainydataarray(d, lenrainydataarray) = fieldarray(rs.Dekad_Column(d))
@@ -382,7 +388,7 @@ Partial Module WRSI
                         Next
                     ElseIf anIREstructure.IRE_PENTAD Then
                         For d = 1 To 72
-                            If rs.Pentad_Columns(d) > 0 Then
+                            If rs.Pentad_Columns(d) >= 0 Then
                                 If fieldarray(rs.Pentad_Columns(d)) = "" Then fieldarray(rs.Pentad_Columns(d)) = missval
                                 Try
                                     rainydataarray(d, lenrainydataarray) = fieldarray(rs.Pentad_Columns(d))
@@ -394,7 +400,7 @@ Partial Module WRSI
                     ElseIf anIREstructure.IRE_MONTH Or anIREstructure.IRE_MONTHTODEKAD Then
                         ' MONTH
                         For d = 1 To 12
-                            If rs.Month_Columns(d) > 0 Then
+                            If rs.Month_Columns(d) >= 0 Then
                                 If fieldarray(rs.Month_Columns(d)) = "" Then fieldarray(rs.Month_Columns(d)) = missval
                                 Try
                                     rainydataarray(d, lenrainydataarray) = fieldarray(rs.Month_Columns(d))
@@ -411,19 +417,21 @@ Partial Module WRSI
                         ' converted takes the same path.
                         If year_array(lenrainydataarray) < 1900 Or (year_array(lenrainydataarray) > Now.Year) Then
                             ErrorMessage = "The rainfall data has bad year value of '" & year_array(lenrainydataarray) & "'. Please check the year data in station data file or the year assignment in the batch file."
+                            sr.Close()
                             Exit Function
                         End If
                     Catch ex As Exception
                         ErrorMessage = "The rainfall data has bad year value of '" & year_array(lenrainydataarray) & "'. Please check the year data in station data file or the year assignment in the batch file."
+                        sr.Close()
                         Exit Function
                     End Try
                     ' Without a location file, coordinates come from the row's own columns. With
                     ' one, they are looked up by station ID, ignoring case when IgnoreCase is set.
                     ' A station not found there keeps coordinates 0 and is still written.
                     If Not IO.File.Exists(rs.StationLocationFile) Then
-                        If rs.Longitude_Column > 0 Then field20array(1, lenrainydataarray) = fieldarray(rs.Longitude_Column)
-                        If rs.Latitude_Column > 0 Then field20array(2, lenrainydataarray) = fieldarray(rs.Latitude_Column)
-                        If rs.Altitude_Column > 0 Then field20array(3, lenrainydataarray) = fieldarray(rs.Altitude_Column)
+                        If rs.Longitude_Column >= 0 Then field20array(1, lenrainydataarray) = fieldarray(rs.Longitude_Column)
+                        If rs.Latitude_Column >= 0 Then field20array(2, lenrainydataarray) = fieldarray(rs.Latitude_Column)
+                        If rs.Altitude_Column >= 0 Then field20array(3, lenrainydataarray) = fieldarray(rs.Altitude_Column)
                     Else
                         IS_station_stheadline_belongsto = False
                         For i = 1 To numcolnfields
@@ -449,9 +457,13 @@ Partial Module WRSI
                     End If
                 End While
             Catch ex As Exception
+                ErrorMessage = "The rainfall data could not be read at data line " & lenrainydataarray & ". Please check the station data file."
+                sr.Close()
+                Exit Function
             End Try
             sr.Close()
         End If
+        sr.Close()
         'Date bracket
         Dim daysinbracket As Integer
         dtct = 0
@@ -704,6 +716,8 @@ Partial Module WRSI
                             Next
                         End If
                     End If
+                Else
+                    k = k + 3
                 End If
             End While
         End If
