@@ -109,7 +109,7 @@ Partial Module WRSI
                     eta_5 = eta_5 - etm
                     If eta_5 > 0.0 Then
                         eta = (eta_5 / nminsdepletion) * eto * kfactor
-                        If eta > eta_5 Then eta = eta_5 Else eta = 0
+                        If eta > eta_5 Then eta = eta_5
                     Else
                         eta = 0
                     End If
@@ -843,6 +843,7 @@ Partial Module WRSI
         FileClose(i)
         Exit Sub
 fileErr:
+        If i > 0 Then FileClose(i)
         If elementSize = 2 Then
             arr(0, 0, 2) = -123
         Else
@@ -871,6 +872,7 @@ fileErr:
         ' Any existing .des file is overwritten with this single line.
         ano34_des.WriteLine("TimeInterval " & aTimeInterval.ToString)
         ano34_des.Close()
+        Return True
 
     End Function
 
@@ -883,7 +885,7 @@ fileErr:
         'Accessed File Reads: *.des
         '*********************************************************
 
-        Dim aTimeInterval_String As String
+        Dim aTimeInterval_String As String = ""
         Dim aTimeInterval As TimeInterval
         Dim desname As String = Path.GetDirectoryName(afname) & "\" & Path.GetFileNameWithoutExtension(afname) & ".des"
         If File.Exists(desname) Then
@@ -905,7 +907,7 @@ fileErr:
                 ' ErrorMessage is module state. Any non-empty value aborts the read after showing
                 ' it.
                 If ErrorMessage <> "" Then
-                    MsgBox(ErrorMessage, MsgBoxStyle.Critical) : Exit Function
+                    str.Close() : MsgBox(ErrorMessage, MsgBoxStyle.Critical) : Exit Function
                 End If
                 ' A line needs at least two fields. The key match ignores case, and the last
                 ' TimeInterval line read wins.
@@ -921,6 +923,7 @@ fileErr:
 
                 End If
             Loop
+            str.Close()
 
             Select Case aTimeInterval_String.ToLower
                 Case "day" : aTimeInterval = TimeInterval.Day
