@@ -177,9 +177,10 @@ Partial Module WRSI
             ReDim awbset.lgp_grid(aheader.ncols * aheader.nrows - 1)
             For iA = 0 To awbset.mask_grid.GetUpperBound(0)
                 If awbset.mask_grid(iA) > 0 Then
-                    ' The constant is stored as given, without the dekad-to-pentad doubling
-                    ' applied to file sources.
+                    ' The constant is given in dekads, so a pentad model doubles it as for file
+                    ' sources.
                     awbset.lgp_grid(iA) = aUserSetting.LGPnumdekads
+                    If UserSetting.TimeInterval = gisfunctions.gisTypes.TimeInterval.Pentad Then awbset.lgp_grid(iA) *= 2
                 End If
             Next iA
             Return True
@@ -277,7 +278,7 @@ Partial Module WRSI
             ''              Adjustment For Model Time Interval            ''
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             Dim asosclim_value As Integer
-            If UserSetting.TimeInterval = gisfunctions.gisTypes.TimeInterval.Pentad And SOStimeinterval = gisfunctions.gisTypes.TimeInterval.Dekad Then
+            If UserSetting.TimeInterval = gisfunctions.gisTypes.TimeInterval.Pentad And SOStimeinterval = gisfunctions.gisTypes.TimeInterval.Dekad AndAlso Not IsNothing(awbset.sosclim_grid) Then
                 'Convert from dekadal to pentadal
                 For iA = 0 To awbset.sosclim_grid.GetUpperBound(0)
                     ' The conversion reads the original cell value before it is overwritten, so
@@ -291,7 +292,7 @@ Partial Module WRSI
                     If awbset.sosclim_grid(iA) = 50 Then asosclim_value = 150
                     awbset.sosclim_grid(iA) = asosclim_value
                 Next
-            ElseIf UserSetting.TimeInterval = gisfunctions.gisTypes.TimeInterval.Dekad And SOStimeinterval = gisfunctions.gisTypes.TimeInterval.Pentad Then
+            ElseIf UserSetting.TimeInterval = gisfunctions.gisTypes.TimeInterval.Dekad And SOStimeinterval = gisfunctions.gisTypes.TimeInterval.Pentad AndAlso Not IsNothing(awbset.sosclim_grid) Then
                 'Convert from pentadal to dekadal
                 For iA = 0 To awbset.sosclim_grid.GetUpperBound(0)
                     ' Dividing gives a Double, which is rounded half-to-even on assignment to
