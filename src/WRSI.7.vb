@@ -91,7 +91,7 @@ Partial Module WRSI
                             awbset.lastCurrentPPT_year = 0
                         End If
                     End If
-                    If altern_current_petIsLast Then
+                    If altern_current_petIsLast AndAlso Not AbortWhenDataMissing Then
                         altern_current_pptIsLast = False
                         ' we don't have a set of data for the current year so use the data for the other season
                         InfoMessage6 = "Altern PPT"
@@ -243,7 +243,7 @@ Partial Module WRSI
                             awbset.lastCurrentPET_year = 0
                         End If
                     End If
-                    If altern_current_pptIsLast Then
+                    If altern_current_pptIsLast AndAlso Not AbortWhenDataMissing Then
                         altern_current_petIsLast = False
                         ' we don't have a set of Pet for the current year so use the Pet for the other season
                         ' Now get Pet for the other year
