@@ -203,8 +203,8 @@ Partial Module WRSI
                             If i >= firstdektoloopfrom Then
                                 ' While a spell runs, the first layer that fails the test ends it,
                                 ' and Exit For ends the pass, so one pass never yields two spells.
-                                ' The season bounds are checked only when a spell starts, so a
-                                ' running spell may extend past EOSgrid.
+                                ' The SOS bound is checked only when a spell starts, and a
+                                ' running spell ends at the cell's nonzero EOSgrid value.
                                 If inspell = True Then
                                     'check for minimum severity
                                     If spelltype.ToLower = "dryspell" Then
@@ -215,6 +215,10 @@ Partial Module WRSI
                                         If floatarrays(i).arr(ic) <= threshold Then boolcheck = True Else boolcheck = False
                                     ElseIf spelltype.ToLower = "wetspell" Then
                                         If floatarrays(i).arr(ic) >= threshold Then boolcheck = True Else boolcheck = False
+                                    End If
+
+                                    If EOSgridprovided = True Then
+                                        If EOSgrid(ic) <> 0 And i > EOSgrid(ic) Then boolcheck = False
                                     End If
 
                                     If boolcheck = True Then
