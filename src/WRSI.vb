@@ -265,6 +265,7 @@ Partial Module WRSI
                     IO.File.Delete(apath)
                 Next
                 MsgBox("The workspace apppears to have been moved or deleted. GeoCLIM will now close")
+                Exit Sub
             End If
             Dim fullmapsetting As String
             Using streader As New IO.StreamReader(ProgramSettingsFilesDirectory & "geoclim_mapsettings.txt")
@@ -286,11 +287,12 @@ Partial Module WRSI
                 ReinstallError = True
                 If MsgBox("A previous GeoCLIM installation left some settings files in the program folder. Do you want to clean up these files for a clean install?" & vbCrLf & vbCrLf & "Note: Data files will not be deleted, only settings files", MsgBoxStyle.YesNo, "Clean up Old Settings Files?") = MsgBoxResult.Yes Then
                     Dim deleteAllFilesInProgramApplicationDataDirectory() As String
-                    ' Every top-level file in the application data folder is deleted, whatever its
-                    ' extension. Files in subfolders are not touched.
+                    ' Only top-level settings files (.txt or .fhead) in the application data folder
+                    ' are deleted. Files in subfolders are not touched.
                     deleteAllFilesInProgramApplicationDataDirectory = IO.Directory.GetFiles(ProgramApplicationDataDirectory)
                     For Each afile In deleteAllFilesInProgramApplicationDataDirectory
-                        IO.File.Delete(afile)
+                        Dim afileExt As String = IO.Path.GetExtension(afile).ToLower()
+                        If afileExt = ".txt" OrElse afileExt = ".fhead" Then IO.File.Delete(afile)
                     Next
 
                 Else  ' don't delete the settings files, but we still want this program to show in the 'userhasrun' case.
@@ -496,6 +498,7 @@ Partial Module WRSI
 
         Dim stream As New IO.FileStream(readAutoSettingsfile, IO.FileMode.Open)
         Dim sr As New IO.StreamReader(stream)
+        Try
 
         Dim inputline As String
         Dim lineargs() As String
@@ -547,7 +550,7 @@ Partial Module WRSI
                                 Case "end"
                                     If inputarray(1) = "autobatch" Then IsEnd = True
 
-                                Case "title"
+                                Case "title", "processtitle"
 
                                     BatchAutoSettings(indexBatchAutoSettings).Title = lineargs(1)
                                 Case "batchfile"
@@ -567,7 +570,6 @@ Partial Module WRSI
                                     If runTimeArray.GetUpperBound(0) > 1 Then
                                         BatchAutoSettings(indexBatchAutoSettings).RunTime.Second = CDbl(runTimeArray(2))
                                     End If
-                                    BatchAutoSettings(indexBatchAutoSettings).Title = lineargs(1)
                                 Case "frequency"
                                     BatchAutoSettings(indexBatchAutoSettings).Frequency = GetDataDurationFromString(lineargs(1))
                                 Case "frequencyoffset"
@@ -584,7 +586,9 @@ Partial Module WRSI
 
         Loop
 
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
     End Function
 
@@ -698,6 +702,7 @@ Partial Module WRSI
     End Sub
     Public Sub ReadClimateDatasetSettingsFromFile()
         ClimateParamDatasetOptions = ReadClimateDatasetOptionsFile()
+        If IsNothing(ClimateParamDatasetOptions) Then Exit Sub 'no definitions file, or no dataset in it
         ' The loop starts at 1, so entry 0 is never considered. If several entries of one type are
         ' marked default, the last one wins. A type with no default keeps its earlier dataset.
         For i = 1 To ClimateParamDatasetOptions.GetUpperBound(0)
