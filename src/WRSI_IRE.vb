@@ -140,7 +140,7 @@ Partial Module WRSI
         ' Output filename
         If ValueText <> Nothing Then
             ' Check to see if filename directory exists
-            If IO.Directory.Exists(IO.Path.GetDirectoryName(ValueText)) Then
+            If IO.Path.GetDirectoryName(ValueText) = "" OrElse IO.Directory.Exists(IO.Path.GetDirectoryName(ValueText)) Then
                 ' Input to IRE Output file
                 anIREstr.OUTPUT = ValueText
                 IREOutputFileExists = True
