@@ -287,6 +287,7 @@ Partial Module WRSI
                     ' from earlier lines stay applied.
                     If (ErrorMessage <> "") Then
                         MsgBox(ErrorMessage, MsgBoxStyle.Critical)
+                        iReadUserSettings.Close()
                         Exit Function
                     End If
                     ' The lower-case copy is used only to match keys. Values are taken from
@@ -359,6 +360,7 @@ Partial Module WRSI
                         Case Else
                     End Select
                 Loop
+                iReadUserSettings.Close()
                 Return ErrorMessage
             Catch ex As Exception
                 ' The reader is closed before the same file is recreated by
