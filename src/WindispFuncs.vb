@@ -50,6 +50,7 @@ Module WindispFuncs
         Dim hWnd As New IntPtr
         hWnd = form4WD.Handle
         Dim grx As Graphics = Graphics.FromHwnd(hWnd)
+        grx.Dispose()
     End Sub
 
     ''' <summary>
