@@ -307,7 +307,7 @@ Partial Public Class ConsoleWindow
                     Or (Not nextheader.ulxmap = tempheader.ulxmap) _
                     Or (Not nextheader.ulymap = tempheader.ulymap) _
                     Or (Not nextheader.xdim = tempheader.xdim) _
-                    Or (Not nextheader.xdim = tempheader.xdim) Then
+                    Or (Not nextheader.ydim = tempheader.ydim) Then
                         mybar.Value = 45
                         same_header = True
                         mybar.Value = 50
@@ -379,6 +379,7 @@ Partial Public Class ConsoleWindow
                 pp.missingvalue_to = WRSI.anIREstr.MISSINGVALUETO
                 pp.outputstatsfile = WRSI.anIREstr.OUTPUTSTATSFILE
                 pp.delimiter = WRSI.IREstruct.STATIONDELIMITER
+                Dim statsFileStarted As Boolean = False
                 For x As Integer = 1 To numValidDekads
                     pp.stnsfilename = finallist(1, x)
                     pp.bgfile = finallist(2, x)
@@ -421,11 +422,12 @@ Partial Public Class ConsoleWindow
                             ConsoleMessage = ConsoleMessage & "Validating " & GISfuncs.GetFileNameFromPath(pp.bgfile) & " with " & GISfuncs.GetFileNameFromPath(pp.stnsfilename) & vbNewLine
                             ConsoleMessageLog = ConsoleMessage
 
-                            ' Only the first dekad starts a fresh stats file, and every later one
-                            ' appends to it. If dekad 1 is skipped for a missing file or a
-                            ' negative value, no call runs with appending off.
-                            If x = 1 Then
+                            ' Only the first dekad that is validated starts a fresh stats file,
+                            ' and every later one appends to it, even when earlier dekads are
+                            ' skipped for a missing file or a negative value.
+                            If Not statsFileStarted Then
                                 pp.appendtoexistingfile = False
+                                statsFileStarted = True
                             Else
                                 pp.appendtoexistingfile = True
                             End If
