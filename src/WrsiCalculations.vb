@@ -293,7 +293,7 @@ Partial Module WRSI
 
             PublicMessage += "Reading Evapotranspiration Data for season starting " & aYear & vbCrLf
 
-            PptisFound = ReadPET_cube(aYear, awbset, PETdataset, False, True, False, -9999, True)
+            PptisFound = ReadPET_cube(aYear, awbset, PETdataset, False, True, False, -9999, useUserDefinedData)
 
             PublicMessage += "Reading Static Datasets: "
 
@@ -349,7 +349,7 @@ Partial Module WRSI
             InitializeWBset(awbset, aRegionSet) 'initialize
 
             PublicMessage += "Reading Precipitation Data for season starting " & aYear & vbCrLf
-            PptisFound = ReadPPT_pentadCube(aYear, awbset, PPTdataset, False, True, False, -9999, True) 'Read pentadal precipitation
+            PptisFound = ReadPPT_pentadCube(aYear, awbset, PPTdataset, False, True, False, -9999, useUserDefinedData) 'Read pentadal precipitation
             If Not PptisFound Then
                 MsgBox("The required data for this WRSI run was not found. " & _
                         "Please load the required data and try again, or choose a different date.", _
