@@ -55,6 +55,6 @@ Public Class frmBatchAssist1
   Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
     ' The Windows directory, where HH.EXE is looked for.
     Dim localPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Windows) + "\"
-    Shell(localPath & "HH.EXE -mapid 12041 " & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm", AppWinStyle.NormalFocus)
+    Shell(localPath & "HH.EXE -mapid 12041 """ & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm""", AppWinStyle.NormalFocus)
   End Sub
 End Class
