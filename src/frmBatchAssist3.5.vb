@@ -167,7 +167,7 @@ Partial Public Class frmBatchAssist3
 
 		For JCnt = 1 To ArrayToDisplay.GetUpperBound(1)
 			Dim listitem = New System.Windows.Forms.ListViewItem(ArrayToDisplay(1, JCnt))
-			If ArrayToDisplay.GetUpperBound(1) > 1 Then
+			If ArrayToDisplay.GetUpperBound(1) >= 1 Then
 				For ical = 2 To ArrayToDisplay.GetUpperBound(0)
 					listitem.SubItems.Add(ArrayToDisplay(ical, JCnt))
 				Next
@@ -218,17 +218,21 @@ Partial Public Class frmBatchAssist3
 		WRSI.lblInput.Width = 390
 		WRSI.frmInput2.MaximizeBox = False
 		WRSI.frmInput2.MinimizeBox = False
+		BtnOK.DialogResult = Windows.Forms.DialogResult.OK
+		BtnCancel.Location = New Point(BtnOK.Left + 90, 420)
 		WRSI.frmInput2.AcceptButton = BtnOK
 		WRSI.frmInput2.CancelButton = BtnCancel
 
 		WRSI.frmInput2.StartPosition = FormStartPosition.CenterScreen
 
 		WRSI.frmInput2.Controls.Add(BtnOK)
+		WRSI.frmInput2.Controls.Add(BtnCancel)
 		WRSI.frmInput2.Controls.Add(WRSI.lblInput)
 		AddHandler BtnOK.Click, AddressOf cmdListViewOK_Click
 
 		'add the handler so that the controls are properly disposed of upon exit of form. We do this to prevent the form from remembering the selection
 		'of previouly selected item in a listview any time it is reopened
+		RemoveHandler WRSI.frmInput2.FormClosing, AddressOf frmInput2Closing_Click
 		AddHandler WRSI.frmInput2.FormClosing, AddressOf frmInput2Closing_Click
 
 		lblType1.Location = New Point(20, 40)
@@ -249,10 +253,21 @@ Partial Public Class frmBatchAssist3
 		WRSI.frmInput2.Controls.Add(lblType2)
 		WRSI.frmInput2.Update()
 
-		WRSI.frmInput2.ShowDialog()
+		If WRSI.frmInput2.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+			txtBox1.Text = ""
+			txtBox2.Text = ""
+		End If
 
 		Dim nm As Object
 		nm = txtBox1.Text & "," & txtBox2.Text
+		ListView1.Dispose()
+		listbox1.Dispose()
+		BtnOK.Dispose()
+		BtnCancel.Dispose()
+		txtBox1.Dispose()
+		txtBox2.Dispose()
+		lblType1.Dispose()
+		lblType2.Dispose()
 
 		Return nm
 	End Function
