@@ -232,6 +232,7 @@ Partial Public Class frmBatchAssist3
                 txtLRY.Text = Math.Round(gform.ext_LRyGeo, 2)
             End If
         End If
+        gform.Dispose()
     End Sub
 
 
@@ -380,6 +381,7 @@ Partial Public Class frmBatchAssist3
                 st1txtColLong.Text = sform.txtColLong.Text
 
             End If
+            sform.Dispose()
         End If
     End Sub
 
