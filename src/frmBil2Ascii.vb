@@ -70,9 +70,9 @@ Public Class frmBil2Ascii
                     Case Else
                         FileExtension = "txt"
                 End Select
-                ' Replaces the last three characters and keeps the dot, so "C:\data\rain.bil"
+                ' Replaces the file's extension (or adds one if none), so "C:\data\rain.bil"
                 ' becomes "C:\data\rain.csv".
-                OutPutFileName = Microsoft.VisualBasic.Left(BilFileName, Len(BilFileName) - 3) & FileExtension
+                OutPutFileName = System.IO.Path.ChangeExtension(BilFileName, FileExtension)
             End If
             objConvertImgDataTypes.Bil2Ascii(BilFileName, OutPutFileName, Delimiter)
 
