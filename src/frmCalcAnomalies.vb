@@ -166,7 +166,7 @@ Public Class frmCalcAnomalies
         Dim DateFormatInt As Integer
 
 
-        If cmbCurrDateFormat.SelectedIndex <= 2 Then
+        If cmbCurrDateFormat.SelectedIndex <= 3 Then
             cmbDekadFrom.Enabled = True
             cmbDekadTo.Enabled = True
         Else
@@ -408,7 +408,7 @@ Public Class frmCalcAnomalies
                     allparamsfilled = True
                 End If
             Else
-                If Not aryTokens(0).ToUpper = "OUTPUTPREFIX" Then
+                If Not aryTokens(0).ToUpper = "OUTPREFIX" Then
                     allparamsfilled = False
                 Else
                     allparamsfilled = True
@@ -491,6 +491,7 @@ Public Class frmCalcAnomalies
                     ' keeps its current value.
                     If System.IO.Directory.Exists(pathstr) Then
                         txtCurrFolder.Text = pathstr
+                    Else
                         Try
                             ErrorMessage = "Current Folder does not exist"
                         Catch ex As Exception
@@ -557,6 +558,7 @@ Public Class frmCalcAnomalies
                     pathstr = GetParamValue("avgfolder", argnamearr, "avgfolder")
                     If System.IO.Directory.Exists(pathstr) Then
                         txtAvgFolder.Text = pathstr
+                    Else
                         Try
                             ErrorMessage = "Avgent Folder does not exist"
                         Catch ex As Exception
@@ -740,10 +742,14 @@ Public Class frmCalcAnomalies
                     aSR = New StreamReader(aFS)
 
                 End If
+                If aSR.BaseStream Is Nothing Then
+                    Exit Do
+                End If
 
             End If
 
         Loop
+        aSR.Close()
 
 
     End Sub
@@ -761,6 +767,10 @@ Public Class frmCalcAnomalies
         Dim XMLFile As String
         XMLFile = WRSI.ProgramSettingsFilesDirectory
         m_inifilenamestr = XMLFile & "calcanomalies.ini"
+        If cmbCurrDateFormat.SelectedIndex < 0 Or cmbAvgDateFormat.SelectedIndex < 0 Then
+            MsgBox("Select the date formats for the current and average data", vbExclamation, "Error")
+            Exit Sub
+        End If
         Dim afs As New FileStream(m_inifilenamestr, FileMode.Create, FileAccess.Write, FileShare.Read)
         Dim asw As New StreamWriter(afs)
 
@@ -915,6 +925,7 @@ Public Class frmCalcAnomalies
                 SwapDate = SelectedForDate
                 SelectedForDate = SelectedToDate
                 SelectedToDate = SwapDate
+                NumDates = -NumDates
             End If
 
             'Process the Current Date
@@ -949,6 +960,8 @@ Public Class frmCalcAnomalies
                             ' A cell is written as outmiss when either input value lies inside its
                             ' inclusive missing range.
                             If (CurrRec(RecPtr) >= currmissfrom And CurrRec(RecPtr) <= currmissto) Or (AvgRec(RecPtr) >= avgmissfrom And AvgRec(RecPtr) <= avgmissto) Then
+                                OutRec(RecPtr) = CShort(outmiss)
+                            ElseIf AvgRec(RecPtr) = 0 And Not isanomaly Then
                                 OutRec(RecPtr) = CShort(outmiss)
                             Else
                                 If isanomaly Then
@@ -1033,6 +1046,7 @@ Public Class frmCalcAnomalies
                 SwapDate = SelectedForDate
                 SelectedForDate = SelectedToDate
                 SelectedToDate = SwapDate
+                NumDates = -NumDates
             End If
 
             'Process the Current Date
@@ -1055,8 +1069,8 @@ Public Class frmCalcAnomalies
 
                     If isCumulative Then
 
-                        ' The running sums are sized from the grid read at loop index 0.
-                        If i = 0 Then
+                        ' The running sums are sized from the first grid read.
+                        If CumCurrRec Is Nothing Then
                             ReDim CumCurrRec(CurrRec.GetUpperBound(0))
                             ReDim CumAvgRec(CurrRec.GetUpperBound(0))
                             ReDim NumMissNoData(CurrRec.GetUpperBound(0))
@@ -1084,6 +1098,8 @@ Public Class frmCalcAnomalies
                             Else
 
                                 If (CurrRec(RecPtr) >= currmissfrom And CurrRec(RecPtr) <= currmissto) Or (AvgRec(RecPtr) >= avgmissfrom And AvgRec(RecPtr) <= avgmissto) Then
+                                    OutRec(RecPtr) = CShort(outmiss)
+                                ElseIf AvgRec(RecPtr) = 0 And Not isanomaly Then
                                     OutRec(RecPtr) = CShort(outmiss)
                                 Else
                                     If isanomaly Then
@@ -1239,6 +1255,7 @@ Public Class frmCalcAnomalies
         Else
 
             MsgBox("The date formats for the current and average data should be the either both monthly or both dekadal", vbExclamation, "Error - Inconsistent Data Formats")
+            progRainfallAnalysisProgress_Value = 100
 
         End If
 
