@@ -29,9 +29,9 @@ Public Class frmChangeInAverages
 
     ''' <summary>
     ''' This copies control values into plain fields so that Analyze_RainfallSeasonals, which runs
-    ''' on its own thread, reads fields rather than controls. Any exception is swallowed, and fields
+    ''' on its own thread, reads fields rather than controls. Any exception is swallowed, fields
     ''' from the failing step onward keep their earlier values, for example when a year combo is
-    ''' empty.
+    ''' empty, and the year counts are set to zero so that no analysis runs on them.
     ''' </summary>
     Private Sub UpdateThreadControls()
         Try
@@ -84,6 +84,8 @@ Public Class frmChangeInAverages
             txtOutputFolderText = txtOutput.Text
 
         Catch ex As Exception
+            lstYearsSelectedItemsCount1 = 0
+            lstYearsSelectedItemsCount2 = 0
         End Try
     End Sub
 
@@ -99,6 +101,7 @@ Public Class frmChangeInAverages
             datvals2 = CalcTSaverage(lstYears2, totaldatasets:=totaldatasets, missingvaluefrom:=CInt(txtGridMissingValueFromText))
 
             If IsNothing(datvals2) Or IsNothing(datvals1) Then
+                progRainfallAnalysisProgress_Value = 100
                 MsgBox("The output file cannot be created. Most likely you selected non-existent data. Try excluding the last year in the time series if you used a July-to-June sequence, or make sure all the time periods selected have data.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "GeoCLIM Error")
                 Exit Sub
             End If
@@ -121,8 +124,13 @@ Public Class frmChangeInAverages
             ' gap between the range midpoints. For example, 1981-1990 has midpoint 1985.5 and
             ' 2001-2010 has midpoint 2005.5, a gap of 20, so scf is 0.5. Equal midpoints give a
             ' zero divisor, and because / is floating-point no exception is raised and scf becomes
-            ' infinite.
+            ' infinite, so the analysis stops with a message.
             Dim scf As Single = 10 / (((CInt(lstYears2(lstYears2.GetUpperBound(0))) + CInt(lstYears2(0))) / 2) - ((CInt(lstYears1(lstYears1.GetUpperBound(0))) + CInt(lstYears1(0))) / 2))
+            If Single.IsInfinity(scf) Then
+                progRainfallAnalysisProgress_Value = 100
+                MsgBox("The two year ranges have the same midpoint, so no change per decade can be calculated. Please select different years.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "GeoCLIM Error")
+                Exit Sub
+            End If
             Dim datvals3(datvals.GetUpperBound(0)) As Single
             Dim dataNoDataValue As Integer
             dataNoDataValue = -9999
@@ -168,7 +176,7 @@ Public Class frmChangeInAverages
             End Select
 
             ' Timer1_Tick closes the progress form only when it sees exactly 100. The worker sets
-            ' that value only here, after the change grid is written.
+            ' that value here, after the change grid is written, or when it stops early.
             progRainfallAnalysisProgress_Value = 100
 
             Dim mapindex As Integer
@@ -391,6 +399,7 @@ Public Class frmChangeInAverages
 
                 ' Files that exist but are not in the region are collected in lstInputNoDataFiles.
                 ' Files that do not exist are collected in lstInputDataFiles.
+                lstInputFiles = Nothing
                 For j1 = 0 To lstInputFiles0.GetUpperBound(0)
                     If System.IO.File.Exists(lstInputFiles0(j1)) Then
                         curBilHead2 = MapIO.ReadBil_HeaderFile(lstInputFiles0(j1))
@@ -413,7 +422,7 @@ Public Class frmChangeInAverages
 
                 ' A year counts only when every selected period's file exists and lies in the
                 ' region. Otherwise no yearly grid is made and cnt falls short.
-                If lstInputFiles.GetUpperBound(0) = ListBox1SelectedItemsCount - 1 Then
+                If IsNothing(lstInputFiles) = False AndAlso lstInputFiles.GetUpperBound(0) = ListBox1SelectedItemsCount - 1 Then
                     cnt += 1
                     Dim i1 As New ImageAlgebraFunctions
 
@@ -548,6 +557,8 @@ Public Class frmChangeInAverages
                 strmw.Write(sb)
                 strmw.Close()
                 CalcTSaverage = poly
+            Else
+                strmw.Close()
             End If
         End If
     End Function
@@ -657,6 +668,7 @@ Public Class frmChangeInAverages
 
         'Read the regions and fill combobox
         readRegions()
+        cmbRegion.Items.Clear()
         For n As Integer = 1 To regionList.Count
             cmbRegion.Items.Add(regionList.Item(n).Key)
         Next
@@ -887,6 +899,19 @@ Public Class frmChangeInAverages
         Dim datsetdateformat As String
         datsetdateformat = DateFormats(cmbGridDateFormat.SelectedIndex)
 
+        Select Case cmbTimeIntervalForInputs.SelectedIndex
+            Case 0
+                If Not IsDateFormatDaily(datsetdateformat) Then
+                    MsgBox("The daily data is not activated to run the selected the operation at daily intervals. Please select a different time interval")
+                    Exit Sub
+                End If
+            Case 2
+                If Not IsDateFormatDekadal(datsetdateformat) Then
+                    MsgBox("The daily data is not activated to run the selected the operation at daily intervals. Please select a different time interval")
+                    Exit Sub
+                End If
+        End Select
+
 
         ' The snapshot must be taken before thread2 starts, or the worker reads the values from
         ' the last UpdateParameters call.
@@ -905,19 +930,6 @@ Public Class frmChangeInAverages
         ' an STA thread.
         thread2.SetApartmentState(Threading.ApartmentState.STA)
         thread2.Start()
-
-        Select Case cmbTimeIntervalForInputs.SelectedIndex
-            Case 0
-                If Not IsDateFormatDaily(datsetdateformat) Then
-                    MsgBox("The daily data is not activated to run the selected the operation at daily intervals. Please select a different time interval")
-                    Exit Sub
-                End If
-            Case 2
-                If Not IsDateFormatDekadal(datsetdateformat) Then
-                    MsgBox("The daily data is not activated to run the selected the operation at daily intervals. Please select a different time interval")
-                    Exit Sub
-                End If
-        End Select
 
     End Sub
 
