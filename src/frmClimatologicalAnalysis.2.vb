@@ -251,7 +251,8 @@ Partial Public Class frmClimatologicalAnalysis
 
     Private Sub cmbAnalysisParameter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbAnalysisParameter.SelectedIndexChanged
         updateoutputfilename()
-        If (cmbAnalysisMethod.Text = "Average") Or (cmbAnalysisMethod.Text = "Median") Then
+        If (DataType = frmClimatologicalAnalysis.ClimDataType.WaterBalance AndAlso ((cmbAnalysisMethod.Text = "Average") Or (cmbAnalysisMethod.Text = "Median")) AndAlso ((cmbAnalysisParameter.Text = "WRSI") Or (cmbAnalysisParameter.Text = "Start of Season"))) OrElse
+           (DataType = frmClimatologicalAnalysis.ClimDataType.Rainfall AndAlso chkSeasonalTotals.Checked = False AndAlso (cmbAnalysisMethod.Text = "Average") AndAlso (cmbAnalysisParameter.Text = "Evapotranspiration" Or cmbAnalysisParameter.Text = "Rainfall")) Then
             chkUpdateRegion.Visible = True
 
         Else
