@@ -118,6 +118,7 @@ Partial Public Class frmClimatologicalAnalysis
                 Analysis_File = New System.IO.FileStream(Analysis_Path, IO.FileMode.Create)
 
                 Analysis_Writer = New System.IO.StreamWriter(Analysis_File)
+                Try
                 GoodFilesCounterForArray = 0
                 missingfilescounter = 0
                 BadFilesCounter = 0
@@ -288,6 +289,7 @@ Partial Public Class frmClimatologicalAnalysis
                     ' Starting at -1 makes GoodFilesCounter equal the last used index of
                     ' Analysis_Array0 after each increment.
                     GoodFilesCounter = -1
+                    Analysis_Array0 = Nothing
                     RegionBILfileHeader = WRSI.GetHeaderFromRegionSet(NewAnalysisRegion)
 
                     If IsNothing(NewImageList) Then
@@ -343,7 +345,7 @@ Partial Public Class frmClimatologicalAnalysis
                     ' A yearly raster is built only when every selected period file for that
                     ' year exists and lies in the region. That is the case when the last index
                     ' of Analysis_Array0 equals the period count minus one.
-                    If Analysis_Array0.GetUpperBound(0) = ListBox1SelectedItemsCount - 1 Then
+                    If Not IsNothing(Analysis_Array0) AndAlso Analysis_Array0.GetUpperBound(0) = ListBox1SelectedItemsCount - 1 Then
 
                         GoodFilesCounterForArray = GoodFilesCounterForArray + 1
                         ImageAlgebraFunctionForAnalysis = New gisfunctions.ImageAlgebraFunctions
@@ -362,7 +364,7 @@ Partial Public Class frmClimatologicalAnalysis
                             Case ClimateDataType.tav, ClimateDataType.tmn, ClimateDataType.tmx
                                 gisfunctions.ImageAlgebraFunctions.ImageListFunctionsNew(Analysis_Array0, "average",
                                        YearlyOutputArray, NewAnalysisDates(cnt), RegionBil,
-                                    -1, SelectedDataset.DataMissingFrom, SelectedDataset.DataMissingTo, 50, True, False)
+                                    SelectedDataset.DataMissingFrom, SelectedDataset.DataMissingTo, -9999, 50, True, False)
 
                         End Select
 
@@ -563,12 +565,14 @@ Partial Public Class frmClimatologicalAnalysis
 
                                         MsgBox("Please type a valid percentile that you want to estimate", MsgBoxStyle.Exclamation, "Missing Information")
                                         txtPercentile.Focus()
+                                        Exit Sub
                                     End Try
 
                                 Else
 
                                     MsgBox("Please type a valid percentile that you want to estimate", MsgBoxStyle.Exclamation, "Missing Information")
                                     txtPercentile.Focus()
+                                    Exit Sub
 
                                 End If
 
@@ -1132,6 +1136,10 @@ Partial Public Class frmClimatologicalAnalysis
                     , MsgBoxStyle.Information, "GeoCLIM Error")
 
                 End If
+
+                Finally
+                    Analysis_Writer.Close()
+                End Try
 
             End If
 
