@@ -96,6 +96,7 @@ Partial Public Class frmClimatologicalAnalysis
             ' summing, so it exists even if a later year fails.
             Dim infoFileStream As New FileStream(strOutputInfoFile, FileMode.Create)
             Dim infoHeaderWriter As New StreamWriter(infoFileStream)
+            Try
 
             Dim regionHeader As BilHeader
             Dim existsCounter As Integer = 0
@@ -338,7 +339,7 @@ Partial Public Class frmClimatologicalAnalysis
                             objImageAlgebraFunctions.ImageListFunctionsNew(filesList, "average", avgArr, outputFile, regionHeader, -9999, -9999, -9999, 50, False, False)
                             ReDim inParray(0 To stdArr.GetUpperBound(0))
                             For jjjj = 0 To stdArr.GetUpperBound(0)
-                                If stdArr(jjjj) <> -9999 Then
+                                If stdArr(jjjj) <> -9999 AndAlso avgArr(jjjj) <> 0 Then
                                     ' The coefficient of variation is a percentage: a stddev of 30
                                     ' with an average of 120 gives 25. Only the stddev value is
                                     ' tested for -9999.
@@ -377,6 +378,7 @@ Partial Public Class frmClimatologicalAnalysis
                             If txtPercentileText = "" Then
                                 MsgBox("Please type a valid percentile that you want to estimate", MsgBoxStyle.Exclamation, "Missing Information")
                                 txtPercentile.Focus()
+                                Exit Sub
                             Else
                                 Try
                                     ' Non-numeric text makes CDbl throw, and that lands in the
@@ -398,6 +400,7 @@ Partial Public Class frmClimatologicalAnalysis
 
                                     MsgBox("Please type a valid percentile that you want to estimate", MsgBoxStyle.Exclamation, "Missing Information")
                                     txtPercentile.Focus()
+                                    Exit Sub
                                 End Try
                             End If
                     End Select
@@ -692,8 +695,8 @@ Partial Public Class frmClimatologicalAnalysis
 
                 infoHeaderWriter.Write(strMultiYearly)
 
-                ' Closing the writer flushes the summary to disk. This path is the only place the
-                ' writer is closed.
+                ' Closing the writer flushes the summary to disk. The Finally below also closes it
+                ' on every other path.
                 infoHeaderWriter.Close()
 
                 progRainfallAnalysisProgress_Value = 100
@@ -701,6 +704,9 @@ Partial Public Class frmClimatologicalAnalysis
                 MsgBox("Process complete. See log file" + (strOutputInfoFile), MsgBoxStyle.Information, "GeoCLIM: Process complete")
 
             End If
+            Finally
+                infoHeaderWriter.Close()
+            End Try
 
         Else
             ' Only zero selections get a message here. A single selected year fails the outer test
