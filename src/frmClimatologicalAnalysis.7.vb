@@ -56,7 +56,7 @@ Partial Public Class frmClimatologicalAnalysis
                     logFileName &= "1.txt"
                 End If
                 ' FileMode.Create truncates any existing file with the same name. The writer is
-                ' closed only at the end of a completed run.
+                ' closed at the end of the run or before an early exit.
                 Dim LogFileStream As New FileStream(logFileName, FileMode.Create)
                 Dim LogFileWriter As New StreamWriter(LogFileStream)
 
@@ -230,7 +230,7 @@ Partial Public Class frmClimatologicalAnalysis
                     End If
 
                     ' This is the last index, one less than the number of files found.
-                    Dim numberOfDekadsInDataFileSet As Integer = currentYearDataFiles.GetUpperBound(0)
+                    Dim numberOfDekadsInDataFileSet As Integer = If(IsNothing(currentYearDataFiles), -1, currentYearDataFiles.GetUpperBound(0))
                     Dim cursor As Integer = Len(txtOutputPrefixText) + 2
 
                     If IsNothing(currentYearDataFiles) = False AndAlso IsNothing(lstYears.SelectedIndices) = False Then
@@ -302,10 +302,11 @@ Partial Public Class frmClimatologicalAnalysis
                             ImageAlgebraFunctions.ImageListFunctionsNew(currYearDatsDataFiles, "average", avgarray, outputFilename, analysisRegionHeader, selDataset.DataMissingFrom, selDataset.DataMissingTo, -9999, 50, False, False)
                             ReDim rate(stddevarray.GetUpperBound(0))
                             For count = 0 To stddevarray.GetUpperBound(0)
-                                If stddevarray(count) <> -9999 Then
+                                If stddevarray(count) <> -9999 AndAlso avgarray(count) <> 0 Then
                                     ' Coefficient of variation as a percentage. For example, a
                                     ' standard deviation of 12 and an average of 48 give 25. Cells
-                                    ' whose standard deviation is -9999 stay -9999.
+                                    ' whose standard deviation is -9999 or whose average is 0 are
+                                    ' set to -9999.
                                     rate(count) = stddevarray(count) * 100 / avgarray(count)
                                 Else
                                     rate(count) = -9999
@@ -349,10 +350,12 @@ Partial Public Class frmClimatologicalAnalysis
                                     ImageAlgebraFunctions.ImagePercentileToQuantity(currYearDatsDataFiles, percentile, rate, outputFilename, analysisRegionHeader, selDataset.DataMissingFrom, selDataset.DataMissingTo, NoDataValue, 50, False, False)
                                 Catch ex As Exception
                                     MsgBox("Please type a valid percentile that you want to estimate", MsgBoxStyle.Exclamation, "Missing Information")
+                                    LogFileWriter.Close()
                                     Exit Sub
                                 End Try
                             Else
                                 MsgBox("Please type a valid percentile that you want to estimate", MsgBoxStyle.Exclamation, "Missing Information")
+                                LogFileWriter.Close()
                                 Exit Sub
                             End If
                         End If
@@ -609,6 +612,8 @@ Partial Public Class frmClimatologicalAnalysis
 
                     End If
 
+                    ' A period without valid files was not calculated and gets no log entry.
+                    If IsNothing(currentYearDataFiles) = False Then
                     Dim completionStatus As String
                     completionStatus = cmbAnalysisParameterText & " " & cmbAnalysisMethodText & " calculated for " & datasetTimeInterval.ToString & " " & periodLabel & " using years: "
                     ' Lists every found year except the last with a trailing comma, then the last
@@ -625,8 +630,9 @@ Partial Public Class frmClimatologicalAnalysis
                     Else
                         completionStatus &= "Created file: " & vbNewLine & outputFilename & vbNewLine
                     End If
-                    If chkUpdateRegionChecked = True Then completionStatus &= "Updated GeoCLIM archives with average calculated for dekad " & YMK2EK(DataFileDekad) & vbNewLine
+                    If chkUpdateRegionChecked = True And cmbAnalysisMethodText = "Average" And IsNothing(AvgFilename) = False And IsNothing(currentYearDataFiles) = False Then completionStatus &= "Updated GeoCLIM archives with average calculated for " & datasetTimeInterval.ToString.ToLower & " " & If(datasetTimeInterval = TimeInterval.Dekad, CStr(YMK2EK(DataFileDekad)), ListBox1SelectedItems(counter)) & vbNewLine
                     LogFileWriter.Write(completionStatus)
+                    End If
                     ' Progress advances per period. With four periods it reads 25, 50, 75 and 100.
                     ' Frequency sets 100 only after its single pass.
                     If cmbAnalysisMethodText <> "Frequency" Then progRainfallAnalysisProgress_Value = CInt(100 * (counter + 1) / numberOfFilesToBeProcessed)
@@ -662,8 +668,9 @@ Partial Public Class frmClimatologicalAnalysis
                                 numberOfDekads = lstYearsSelectedItems(lstYearsSelectedItems.GetUpperBound(0)) - lstYearsSelectedItems(0) + 1
                             Else
                                 MsgBox("The years selected have to be contiguous for this analysis. Please select contiguous years", MsgBoxStyle.Information, "Error")
-                                ' Non-contiguous years stop the run here, before the log is
+                                ' Non-contiguous years stop the run here, after the log is
                                 ' closed.
+                                LogFileWriter.Close()
                                 Exit Sub
                             End If
                             NoDataValue = -9999
@@ -708,10 +715,12 @@ Partial Public Class frmClimatologicalAnalysis
                             DisplayFreeMapGraphic(FreeMapDisplays(currentmapdisplay), outputFilename, ColorRSqFile, True, False, selectedRegion.defaultMaskName, True, "Events/Decade", -9, 0, 0, 0, 0, -9, -9, -9, False, True, False)
                         Catch ex As Exception
                             MsgBox("Please type a valid data range for which you want to calculate frequency of occurrence", MsgBoxStyle.Exclamation, "Missing Information")
+                            LogFileWriter.Close()
                             Exit Sub
                         End Try
                     Else
                         MsgBox("Please type a valid data range for which you want to calculate frequency of occurrence", MsgBoxStyle.Exclamation, "Missing Information")
+                        LogFileWriter.Close()
                         Exit Sub
                     End If
                 End If
