@@ -86,7 +86,7 @@ Partial Public Class frmClimatologicalAnalysis
                 ' Despite its name, MaxAllowedMissingPerPixel is the minimum number of valid
                 ' values a cell needs. With 50% and 7 files, 50*7/100 = 3.5 rounds away from zero
                 ' to 4.
-                If totclearpixels >= MaxAllowedMissingPerPixel Then
+                If totclearpixels >= MaxAllowedMissingPerPixel AndAlso totclearpixels > 0 Then
                     For i2 = 0 To readvals.GetUpperBound(0)
                         If readvals(i2) >= RangeLowerLimit And readvals(i2) <= RangeUpperLimit Then
 
@@ -190,7 +190,7 @@ Partial Public Class frmClimatologicalAnalysis
                 progRainfallAnalysisProgress_Value = 100 * j / outimage.GetUpperBound(0)
 
                 ' Same minimum-valid-values rule as in the plain count.
-                If totclearpixels >= MaxAllowedMissingPerPixel Then
+                If totclearpixels >= MaxAllowedMissingPerPixel AndAlso totclearpixels > 0 Then
                     For i2 = 0 To readvals.GetUpperBound(0)
                         If readvals(i2) >= RangeLowerLimit And readvals(i2) <= RangeUpperLimit Then
 
