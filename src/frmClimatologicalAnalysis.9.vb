@@ -93,7 +93,7 @@ Partial Public Class frmClimatologicalAnalysis
                 End If
 
                 ' FileMode.Create replaces any file of the same name. The writer stays open across
-                ' all periods and is closed only after the loop.
+                ' all periods and is closed after the loop or when the run stops early.
                 DekadStartSeasonTotalsStreamFile = New FileStream(ArchiveFileMessageFile, FileMode.Create)
                 DekadStartandEndDataSigStream = New StreamWriter(DekadStartSeasonTotalsStreamFile)
 
@@ -134,6 +134,7 @@ Partial Public Class frmClimatologicalAnalysis
                     End If
 
                     '**** Reduce the above list into only files for years that are selected  (boils down number of dates)
+                    FileAllRainPETFiles = Nothing
                     count = 0
                     For sr = 0 To FileAllRain.GetUpperBound(0)
                         YearFound = False
@@ -162,6 +163,7 @@ Partial Public Class frmClimatologicalAnalysis
                     ' any periods not yet processed.
                     If IsNothing(FileAllRainPETFiles) Then
                         MsgBox("No data was specified. The dates you specified may not have any data. Please re-specify.", MsgBoxStyle.Information, "No data")
+                        DekadStartandEndDataSigStream.Close()
                         Exit Sub
                     End If
                     For j = 0 To FileAllRainPETFiles.GetUpperBound(0)
@@ -175,6 +177,11 @@ Partial Public Class frmClimatologicalAnalysis
                         End If
                     Next
 
+                    If YearIndx = -1 Then
+                        MsgBox("No data was specified. The dates you specified may not have any data. Please re-specify.", MsgBoxStyle.Information, "No data")
+                        DekadStartandEndDataSigStream.Close()
+                        Exit Sub
+                    End If
                     ReDim SelectedDecades_forClimatology(FileAllRain_TEMP.GetUpperBound(0))
 
                     For k1 = 0 To FileAllRain_TEMP.GetUpperBound(0)
@@ -313,12 +320,11 @@ Partial Public Class frmClimatologicalAnalysis
 
                                 ReDim ClimatologyToMask(RainStDev.GetUpperBound(0))
                                 For k = 0 To RainStDev.GetUpperBound(0)
-                                    If RainStDev(k) <> -9999 Then
+                                    If RainStDev(k) <> -9999 And RainAvg(k) <> 0 Then
                                         ' The coefficient of variation is a percentage: a standard
-                                        ' deviation of 12 over an average of 40 gives 30. Only the
-                                        ' standard deviation is tested for no-data. An average of
-                                        ' 0 makes Single division yield Infinity or NaN, not
-                                        ' -9999.
+                                        ' deviation of 12 over an average of 40 gives 30. Pixels
+                                        ' with a no-data standard deviation or an average of 0
+                                        ' are set to -9999.
                                         ClimatologyToMask(k) = (RainStDev(k) * 100) / RainAvg(k)
                                     Else
                                         ClimatologyToMask(k) = -9999
@@ -331,11 +337,11 @@ Partial Public Class frmClimatologicalAnalysis
                                 Dim TrendXArray() As Double
 
                                 TrendXArray = Nothing ''values of x on which regression is performed
-                                ReDim TrendXArray(Me.lstYearsSelectedItemsCount)
-                                ' Element 0 stays 0, and the selected years fill elements 1 to n
-                                ' in list order.
-                                For idx = 1 To Me.lstYearsSelectedItemsCount
-                                    TrendXArray(idx) = CInt(lstYearsSelectedItems(idx - 1).ToString)
+                                ReDim TrendXArray(SelectedDecades_forClimatology.Length)
+                                ' Element 0 stays 0, and the years of the files used fill elements
+                                ' 1 to n in file order.
+                                For idx = 1 To SelectedDecades_forClimatology.Length
+                                    TrendXArray(idx) = SelectedDecades_forClimatology(idx - 1)
                                 Next
 
                                 ImgAlgFunc_Regression = New ImageAlgebraFunctions
@@ -379,10 +385,14 @@ Partial Public Class frmClimatologicalAnalysis
                                     Catch ex As Exception
                                         MsgBox("Please type a valid percentile that you want to estimate", MsgBoxStyle.Exclamation, "Missing Information")
                                         Me.txtPercentile.Focus()
+                                        DekadStartandEndDataSigStream.Close()
+                                        Exit Sub
                                     End Try
                                 Else
                                     MsgBox("Please type a valid percentile that you want to estimate", MsgBoxStyle.Exclamation, "Missing Information")
                                     Me.txtPercentile.Focus()
+                                    DekadStartandEndDataSigStream.Close()
+                                    Exit Sub
                                 End If
                         End Select
                         If Me.cmbAnalysisMethodText = "Trend" Then
@@ -567,7 +577,7 @@ Partial Public Class frmClimatologicalAnalysis
                             End If
                         End If
                     End If
-                    strMessage = cmbAnalysisMethodText & " calculated for dekad " & DateFunctions.YMK2EK(SelectedDekDate) & " using years: "
+                    strMessage = cmbAnalysisMethodText & " calculated for " & Me.cmbTimeIntervalText.ToLower & " " & CInt(DekPnts) & " using years: "
                     ' Years are joined with ", ", and the last one ends the line, e.g. "1998,
                     ' 1999, 2000".
                     For y = 0 To SelectedDecades_forClimatology.GetUpperBound(0) - 1
@@ -586,7 +596,7 @@ Partial Public Class frmClimatologicalAnalysis
                     End If
 
                     If chkUpdateRegionChecked = True Then  'Activated by default datasets
-                        strMessage = strMessage & "Updated GeoCLIM archives with average " & "calculated for dekad " & DateFunctions.YMK2EK(SelectedDekDate) & vbNewLine
+                        strMessage = strMessage & "Updated GeoCLIM archives with average " & "calculated for " & Me.cmbTimeIntervalText.ToLower & " " & CInt(DekPnts) & vbNewLine
                     End If
 
                     DekadStartandEndDataSigStream.Write(strMessage)
