@@ -61,12 +61,13 @@ Public Class frmColorTableEditor
     Public Sub LoadFile(ByVal aclrfile As String)
         ListView1.BeginUpdate()
         ListView1.Items.Clear()
-        Dim aTableFileStream As New IO.FileStream(aclrfile, IO.FileMode.Open)
+        Dim aTableFileStream As New IO.FileStream(aclrfile, IO.FileMode.Open, IO.FileAccess.Read)
         Dim values() As String, aString As String
         Dim aTableStreamReader As New IO.StreamReader(aTableFileStream)
         ReDim listarray(6, 0)
         Dim i As Integer, j As Integer = 0
         Dim temp As Integer
+        Try
         Do While aTableStreamReader.EndOfStream = False
             aString = aTableStreamReader.ReadLine
             values = aString.Split(vbTab)
@@ -112,9 +113,11 @@ Public Class frmColorTableEditor
             ListView1.Items(i).SubItems(6).BackColor = Color.FromArgb(255, r, g, b)
         Next i
         filename = aclrfile
+        Finally
         ListView1.EndUpdate()
         ' Closing the reader also closes aTableFileStream.
         aTableStreamReader.Close()
+        End Try
     End Sub
     Public Sub LoadCategoryGraphics(ByVal categorygraphics() As CategoryGraphics)
         ListView1.BeginUpdate()
@@ -293,7 +296,7 @@ Public Class frmColorTableEditor
             If itemIndex >= ListView1.Items.Count - 1 Then
                 itemIndex = ListView1.Items.Count - 1
             End If
-            If itemIndex > 0 Then
+            If itemIndex >= 0 Then
                 ListView1.Items(itemIndex).Selected = True
             End If
 
@@ -393,6 +396,8 @@ Public Class frmColorTableEditor
             aColorTable.ColorTablePens(i) = pen.Clone
             aColorTable.ColorTablePens(i).Color = Color.FromArgb(255, red, green, blue)
         Next i
+        pen.Dispose()
+        brush.Dispose()
         Return aColorTable
     End Function
 
@@ -423,6 +428,8 @@ Public Class frmColorTableEditor
             aCatGraphic(i).LineGreen = 0
             aCatGraphic(i).LineBlue = 0
         Next i
+        pen.Dispose()
+        brush.Dispose()
         Return aCatGraphic
     End Function
     Private Sub cmdListItemUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdListItemUp.Click
@@ -487,6 +494,7 @@ Public Class frmColorTableEditor
     End Sub
 
     Private Sub btnClassifyRange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClassifyRange.Click
+        If Not chkFromImage.Checked AndAlso ListView1.Items.Count = 0 Then Exit Sub
         ListView1.BeginUpdate()
         Dim SelectedIntervals() As Double, i As Integer, num As Integer
         Dim lowval As Double, highval As Double
