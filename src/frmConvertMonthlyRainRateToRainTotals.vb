@@ -31,7 +31,7 @@ Public Class frmConvertMonthlyRainRateToRainTotals
     End Sub
 
     Private Sub cmdBrowseOutputFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowseOutputFolder.Click
-        FolderBrowserDialog1.SelectedPath = txtGridFolder.Text
+        FolderBrowserDialog1.SelectedPath = txtOutputFolder.Text
         FolderBrowserDialog1.ShowNewFolderButton = True
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtOutputFolder.Text = FolderBrowserDialog1.SelectedPath
