@@ -3,9 +3,7 @@ Public Class frmDataText_SpecifyOtherDelimiter
     Public Delimiter As String
 
     Private Sub txtDelimiter_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtDelimiter.TextChanged
-        If txtDelimiter.Text <> "" Then
-            btnOK.Enabled = True
-        End If
+        btnOK.Enabled = (txtDelimiter.Text <> "")
         ' Keeps only the last character typed. Setting Text raises this event again, which stops
         ' here because the length is then 1.
         If txtDelimiter.Text.Length > 1 Then
