@@ -302,8 +302,8 @@ Public Class frmDaysToDekads
                                 ' missing. Such a day still moves currstn but adds nothing to dw.
                                 If indata(i, stnCol) <> "" AndAlso indata(i, stnCol) <> CStr(missingval) Then
                                     dw += 1
-                                    ' CSng throws on text that is not numeric.
-                                    td += CSng(indata(i, stnCol))
+                                    ' Single.Parse throws on text that is not numeric.
+                                    td += Single.Parse(indata(i, stnCol), System.Globalization.CultureInfo.InvariantCulture)
                                 End If
                                 Exit For
                             End If
@@ -339,7 +339,7 @@ Public Class frmDaysToDekads
             For i As Integer = 1 To stncount
                 linestring = stationname(i) + "," & DaysOfYearAcrossInt(j)
                 For k As Integer = 1 To 36                    
-                    linestring += "," & G_DaysPerDekad(j, k, i)
+                    linestring += "," & G_DaysPerDekad(j, k, i).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 Next
                 sw.WriteLine(linestring)
             Next i
