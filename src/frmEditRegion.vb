@@ -41,6 +41,13 @@ Public Class frmEditRegion
                     txtDefaultMask.Text <> "" And _
                     txtDataDirectory.Text <> "" And _
                    System.IO.File.Exists(tempRegionSet.defaultMapFile(1).MapFileName) Then
+                If Not (IsNumeric(txtMinLatitude.Text) And IsNumeric(txtMaxLatitude.Text) And _
+                        IsNumeric(txtMinLongitude.Text) And IsNumeric(txtMaxLongitude.Text) And _
+                        IsNumeric(txtPixelHeight.Text) And IsNumeric(txtPixelWidth.Text) And _
+                        IsNumeric(txtSeasonInitDekad.Text) And IsNumeric(txtSeasonEndDekad.Text)) Then
+                    MsgBox("Latitude, longitude, pixel size and dekad values must be numbers.", MsgBoxStyle.Exclamation, "Error")
+                    Exit Sub
+                End If
                 With tempRegionSet
                     .RegionName = txtRegionName.Text
                     .RegionDescription = txtRegionDescription.Text
@@ -189,7 +196,7 @@ Public Class frmEditRegion
             txtSeasonInitDekad.Text <> "" And _
             txtSeasonEndDekad.Text <> "" And _
             txtDefaultMask.Text <> "" And _
-           System.IO.File.Exists(tempRegionSet.defaultMapFile(1).MapFileName)) Then
+           Not IsNothing(tempRegionSet.defaultMapFile) AndAlso System.IO.File.Exists(tempRegionSet.defaultMapFile(1).MapFileName)) Then
             MsgBox("Please specify all the required parameters before proceeding, or click 'Cancel'", MsgBoxStyle.Exclamation, "Missing Parameters")
             Exit Sub
         Else
@@ -215,7 +222,15 @@ Public Class frmEditRegion
             txtSeasonInitDekad.Text <> "" And _
             txtSeasonEndDekad.Text <> "" And _
             txtDefaultMask.Text <> "" And _
+            txtDataDirectory.Text <> "" And _
            System.IO.File.Exists(tempRegionSet.defaultMapFile(1).MapFileName)) Then
+                    If Not (IsNumeric(txtMinLatitude.Text) And IsNumeric(txtMaxLatitude.Text) And _
+                            IsNumeric(txtMinLongitude.Text) And IsNumeric(txtMaxLongitude.Text) And _
+                            IsNumeric(txtPixelHeight.Text) And IsNumeric(txtPixelWidth.Text) And _
+                            IsNumeric(txtSeasonInitDekad.Text) And IsNumeric(txtSeasonEndDekad.Text)) Then
+                        MsgBox("Latitude, longitude, pixel size and dekad values must be numbers.", MsgBoxStyle.Exclamation, "Error")
+                        Exit Sub
+                    End If
                     With tempRegionSet
                         ' The region name comes from the file name without its extension. For
                         ' example, "C:\x\North.region" gives the name "North".
@@ -235,7 +250,7 @@ Public Class frmEditRegion
                     End With
                     'Error Checking entries
                     With tempRegionSet
-                        If (.minLat - .maxLat = 0) Or (.minLon - .maxLon = 0) Or (.minLat > .maxLat) Or (.minLon > .maxLon) Or (.PixelLat <= 0) Or (.PixelLon <= 0) Or (.finalDekad = 0) Or (.initialDekad = 0) Then
+                        If (.minLat - .maxLat = 0) Or (.minLon - .maxLon = 0) Or (.minLat > .maxLat) Or (.minLon > .maxLon) Or (.PixelLat <= 0) Or (.PixelLon <= 0) Or (.finalDekad <= 0) Or (.initialDekad <= 0) Then
                             Dim msgtxt As String
                             msgtxt = "Errors: " & vbCrLf
                             If .minLat - .maxLat = 0 Then
@@ -333,6 +348,8 @@ Public Class frmEditRegion
                 tempRegionSet.defaultMapFile = .VectorMaps
             End If
         End With
+        manageMaps.Dispose()
+        priorManageMaps.Dispose()
     End Sub
 
     Private Sub btnGetMapExtent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetMapExtent.Click
