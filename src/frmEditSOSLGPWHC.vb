@@ -53,10 +53,18 @@ Public Class frmEditSOSLGPWHC
                     ' cancelled.
                     UserSetting.TimeInterval = selectedTimeInterval
                     rasterImage = WRSI.CalculateSOSForGivenYearToModify(CInt(cmbYear.Text), UserSettingsCopy, "", fileName, selectedTimeInterval, False)
+                Else
+                    MsgBox("Please select a year.", MsgBoxStyle.Exclamation, "Calculating SOS for editing")
+                    Exit Sub
                 End If
             ElseIf radioSOSdekad.Checked Then
                 n = bh.nrows * bh.ncols
                 ReDim rasterImage(0 To n - 1)
+                Dim sosValue As Double
+                If Not Double.TryParse(txtSOSdekad.Text, sosValue) OrElse Math.Round(sosValue) < 0 OrElse Math.Round(sosValue) > 255 Then
+                    MsgBox("Please enter a whole number from 0 to 255.", MsgBoxStyle.Exclamation, "Invalid value")
+                    Exit Sub
+                End If
                 ' Example: region R1 with value 12 gives "R1_SOSdek12_Modified.bil".
                 fileName = directoryName & region.RegionName & "_" & "SOSdek" & txtSOSdekad.Text & "_Modified.bil"
                 For i = 0 To n - 1
@@ -66,8 +74,8 @@ Public Class frmEditSOSLGPWHC
                     If modelDataSet.mask_grid(i) = 1 Then
                         ' rasterImage holds bytes, so the typed value must be a whole number from
                         ' 0 to 255; text that is not numeric, or a value outside that range,
-                        ' throws here. A decimal such as 3.6 is rounded to 4.
-                        rasterImage(i) = CInt(txtSOSdekad.Text)
+                        ' is refused before the loop. A decimal such as 3.6 is rounded to 4.
+                        rasterImage(i) = CInt(sosValue)
                     Else
                         rasterImage(i) = 0
                     End If
@@ -145,10 +153,15 @@ Public Class frmEditSOSLGPWHC
                 MapIO.writeArrayToBilFile(fileName, rasterImage, bh)
             ElseIf radioSOSdekad.Checked Then
                 l = bh.nrows * bh.ncols
+                Dim lgpValue As Double
+                If Not Double.TryParse(txtSOSdekad.Text, lgpValue) OrElse Math.Round(lgpValue) < 0 OrElse Math.Round(lgpValue) > 255 Then
+                    MsgBox("Please enter a whole number from 0 to 255.", MsgBoxStyle.Exclamation, "Invalid value")
+                    Exit Sub
+                End If
                 fileName = directoryName & region.RegionName & "_" & "LGPnumdeks" & txtSOSdekad.Text & "_Modified.bil"
                 ReDim rasterImage(0 To l - 1)
                 For i = 0 To l - 1
-                    rasterImage(i) = CInt(txtSOSdekad.Text)
+                    rasterImage(i) = CInt(lgpValue)
                     If modelDataSet.mask_grid(i) = 0 Then
                         rasterImage(i) = 0
                     End If
@@ -200,12 +213,17 @@ Public Class frmEditSOSLGPWHC
             ElseIf radioSOSdekad.Checked Then
                 s = bh.nrows * bh.ncols
                 ReDim rasterImage(0 To s - 1)
+                Dim whcValue As Double
+                If Not Double.TryParse(txtSOSdekad.Text, whcValue) OrElse Math.Round(whcValue) < 0 OrElse Math.Round(whcValue) > 255 Then
+                    MsgBox("Please enter a whole number from 0 to 255.", MsgBoxStyle.Exclamation, "Invalid value")
+                    Exit Sub
+                End If
                 ' Unlike the other outputs, this name has no region prefix (e.g.
                 ' "WHCmm100_Modified.bil"), so the same constant gives the same path for every
                 ' region.
                 fileName = directoryName & "WHCmm" & txtSOSdekad.Text & "_Modified.bil"
                 For i = 0 To s - 1
-                    rasterImage(i) = CInt(txtSOSdekad.Text)
+                    rasterImage(i) = CInt(whcValue)
                     If modelDataSet.mask_grid(i) = 0 Then
                         rasterImage(i) = 0
                     End If
