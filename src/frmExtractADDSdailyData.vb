@@ -120,11 +120,11 @@ Public Class frmExtractADDSdailyData
                         UnCompressionInfo(i).FinalDataDirectory = WRSI.UserModelSettings.UserRegionSet.WRSIDataFolder & "\Daily\PET\"
                         ' Same shared extraction folder as the rainfall branch below.
                         UnCompressionInfo(i).UncompressedDatadirectory = WRSI.WRSITempDir & "xw7301_19_" & "\"
-                        ' The extension match is case-sensitive; ".ZIP", or any file picked under
-                        ' "All files", leaves CompressionFormat unset.
-                        If Path.GetExtension(UnCompressionInfo(i).CompressedFileName) = ".zip" Then
+                        ' The extension match ignores case; any other extension, such as a file picked
+                        ' under "All files", leaves CompressionFormat unset.
+                        If Path.GetExtension(UnCompressionInfo(i).CompressedFileName).ToLowerInvariant() = ".zip" Then
                             UnCompressionInfo(i).CompressionFormat = "zip"
-                        ElseIf Path.GetExtension(UnCompressionInfo(i).CompressedFileName) = ".gz" Then
+                        ElseIf Path.GetExtension(UnCompressionInfo(i).CompressedFileName).ToLowerInvariant() = ".gz" Then
                             ' GetExtension returns only the last part, so "rain.tar.gz" gives
                             ' ".gz" and is tagged "gztar".
                             UnCompressionInfo(i).CompressionFormat = "gztar"
@@ -141,9 +141,9 @@ Public Class frmExtractADDSdailyData
                         ' Every entry gets the same extraction folder, so each pass empties and
                         ' recreates it; the console always starts with one empty folder.
                         UnCompressionInfo(i).UncompressedDatadirectory = WRSI.WRSITempDir & "xw7301_19_" & "\"
-                        If Path.GetExtension(UnCompressionInfo(i).CompressedFileName) = ".zip" Then
+                        If Path.GetExtension(UnCompressionInfo(i).CompressedFileName).ToLowerInvariant() = ".zip" Then
                             UnCompressionInfo(i).CompressionFormat = "zip"
-                        ElseIf Path.GetExtension(UnCompressionInfo(i).CompressedFileName) = ".gz" Then
+                        ElseIf Path.GetExtension(UnCompressionInfo(i).CompressedFileName).ToLowerInvariant() = ".gz" Then
                             UnCompressionInfo(i).CompressionFormat = "gztar"
                         End If
                         UnCompressionInfo(i).FinalDataIsDay = True
@@ -155,8 +155,8 @@ Public Class frmExtractADDSdailyData
                     Dim FilesInfolder() As String
                     Dim NextFolder As String
                     Dim NextFileName As String
-                    ' Only files and one level of subfolders are removed; Directory.Delete is not
-                    ' recursive, so a deeper nested folder makes it throw.
+                    ' Files and subfolders are removed; each subfolder is deleted with all its
+                    ' contents.
                     If Directory.Exists(UnCompressionInfo(i).UncompressedDatadirectory) = True Then
                         FilesInfolder = Directory.GetFiles(UnCompressionInfo(i).UncompressedDatadirectory)
                         For Each NextFileName In FilesInfolder
@@ -169,7 +169,7 @@ Public Class frmExtractADDSdailyData
                             For Each NextFileName In FilesInfolder
                                 File.Delete(NextFileName)
                             Next
-                            Directory.Delete(NextFolder)
+                            Directory.Delete(NextFolder, True)
                         Next
                         Directory.Delete(UnCompressionInfo(i).UncompressedDatadirectory)
                     End If
@@ -184,6 +184,7 @@ Public Class frmExtractADDSdailyData
                 ' The whole array is passed, including the unused slot 0.
                 ConsoleMods.alldecompressioninfo = UnCompressionInfo
                 ConsoleMods.ShowDialog()
+                ConsoleMods.Dispose()
             End If
         End If
     End Sub
