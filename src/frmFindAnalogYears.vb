@@ -57,6 +57,7 @@ Public Class frmFindAnalogYears
                 ' backslash.
                 If Not Me.txtDataFolder.Text.EndsWith("\") Then Me.txtDataFolder.Text &= "\"
             End If
+            sr.Close()
         End If
     End Sub
 
@@ -208,6 +209,7 @@ Public Class frmFindAnalogYears
                     ' FileMode.Create replaces the file from any earlier run.
                     fs = New System.IO.FileStream("c:\test\analogyear_rquareds.txt", IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Read)
                     OutFile = New System.IO.StreamWriter(fs)
+                    Try
 
                     OutFile.Write("Year, Zone " & CStr(selectedregion) & ", ")
                     Dim frmProvince As New frmFindAnalogYears2
@@ -316,7 +318,11 @@ Public Class frmFindAnalogYears
                         frmProvince.CurrYear = CompPredictor.Year
 
                         frmProvince.ShowDialog()
+                        frmProvince.Dispose()
                     End If
+                    Finally
+                        OutFile.Close()
+                    End Try
                 End If
             End If
         End If
