@@ -357,7 +357,7 @@ Partial Class frmFindPredictorRegions
         '
         'frmFindPredictorRegions
         '
-        Me.AcceptButton = Me.btnBrowsePredictantList
+        Me.AcceptButton = Me.btnFindRegions
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(455, 420)
