@@ -419,7 +419,7 @@ Public Class frmFindPredictorRegions_Part2
         PredictorsDatatable = MapIO.ReadDataTables.ReadRowColArrayToDataTable(RowColArray, rowcolcolheader, False)
         PredictorsDatatable.TableName = "PredictorsDataTable"
         PredictantsDataTable = MapIO.ReadDataTables.ReadRowColArrayToDataTable(PredictantArrayValues, PredictantArrayColHeader, False)
-        PredictorsDatatable.TableName = "PredictantsDataTable"
+        PredictantsDataTable.TableName = "PredictantsDataTable"
 
 
         ' Each (zone, year) predictant row receives the predictor region values for the same year
