@@ -84,7 +84,9 @@ Public Class frmIdentify
             tempTable.Columns.Add(fieldCol)
             For r As Integer = 0 To ActiveMapSet.MapDataTable.Rows.Count - 1
                 Dim rowTemp As DataRow = tempTable.NewRow()
-                rowTemp(ActiveColumnName) = CStr(ActiveMapSet.MapDataTable.Rows(r).Item(ActiveColumnName))
+                If Not IsDBNull(ActiveMapSet.MapDataTable.Rows(r).Item(ActiveColumnName)) Then
+                    rowTemp(ActiveColumnName) = CStr(ActiveMapSet.MapDataTable.Rows(r).Item(ActiveColumnName))
+                End If
                 tempTable.Rows.Add(rowTemp)
             Next
 
