@@ -91,4 +91,22 @@ Public Class BatchBlockTests
         Assert.Equal({stats}, Directory.GetFiles(Output))
     End Sub
 
+    <Fact>
+    Public Sub BatchIreDekadThenMonthToDekadThenDekad_RunsAllThreeBlocks()
+        Dim grid As New BilHeader With {.ncols = 2, .nrows = 2, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 1.5}
+        MapIO.writeArrayToBilFile(Dir & "rain202002.bil", {20S, 40S, 30S, 50S}, grid)
+        MapIO.writeArrayToBilFile(Dir & "rain202003.bil", {20S, 40S, 30S, 50S}, grid)
+        Dim monthToDekad As String() = IreBlock("IRE", "FROM 2020/01/1 TO 2020/01/1", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX m2d", "  OUTPUTDATEFORMAT YYYYEK", "  OUTPUTSUFFIX .bil")
+        ' Monthly station files onto dekadal grids.
+        monthToDekad(3) = "  STATIONDATEFORMAT YYYYMM"
+        File.WriteAllLines(Dir & "three.gbl", IreBlock("IRE", "FROM 2020/01/1 TO 2020/01/1", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX first", "  OUTPUTDATEFORMAT YYYYEK", "  OUTPUTSUFFIX .bil").Concat(
+                           monthToDekad).Concat(IreBlock("IRE", "FROM 2020/01/1 TO 2020/01/1", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX last", "  OUTPUTDATEFORMAT YYYYEK", "  OUTPUTSUFFIX .bil")))
+
+        BatchPathCaseTests.RunBatch(Dir & "three.gbl")
+
+        Assert.Equal(4, ReadGrid(Output & "first202001.bil").Length)
+        Assert.Equal(4, ReadGrid(Output & "m2d202003.bil").Length)
+        Assert.Equal(4, ReadGrid(Output & "last202001.bil").Length)
+    End Sub
+
 End Class
