@@ -52,6 +52,22 @@ Public Class WorkspaceFileTests
     End Sub
 
     <Fact>
+    Public Sub WRSIMask_TheShippedMaskIsInTheAfricaRegionOnACommaDecimalMachine()
+        WRSI.MakeDefaultRegions("EAC")
+        WRSI.readRegions()
+        Dim africa As RegionSet = WRSI.ReadARegion("Africa")
+        Dim was As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Try
+            ' As ReadMask checks the mask before a WRSI run; the header is read with its dot decimals.
+            Assert.True(GISfuncs.IsBilInRegion(Shipped & "data\static\Africa_chirps_mask.bil", africa))
+            Assert.Equal(0.5F, GISfuncs.hdr_xdim)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = was
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClimatologicalAnalysisSPI_ReadsTheShippedTableIntoTheSPIGrid()
         WRSI.ProgramApplicationDataDirectory = Shipped
         WRSI.Settings4Outputs.OutputFolder = Dir
