@@ -131,6 +131,17 @@ Public Class WorkspaceFileTests
     End Sub
 
     <Fact>
+    Public Sub PhotoPoint_PutsAPhotoTakenInTheSecondOfTwoTrackPointsOnTheLaterPoint()
+        ' Two track points logged in one second and a photo taken in it, searched from point 1 as
+        ' an earlier photo of the run leaves the search.
+        GeoLocatePhoto.lastintervalstartindex = 1
+        Dim track(,) As Double = {{0, 0, 0}, {0, 36.8, 36.9}, {0, -1.3, -1.2}, {0, 1700, 1750}}
+        Dim found As longlat = GeoLocatePhoto.GetPhotoLongLat("img1.jpg", track, New Long() {0, 1000, 1000}, 1000, 3600, True)
+        Assert.Equal(36.9, found.longitude)
+        Assert.Equal(-1.2, found.latitude)
+    End Sub
+
+    <Fact>
     Public Sub BatchIRE_SavesTheGraphInTheOutputFolder()
         File.WriteAllText(Dir & "regions" & Path.DirectorySeparatorChar & "test.region", "")
         WRSI.UserModelSettings.AnalysisRegion = "none"
