@@ -181,4 +181,17 @@ Public Class MapViewerTests
         Assert.Equal(18, frm.RasterMaps(1).ZoomParams.ImageLRzoomCol)
     End Sub
 
+    <Fact>
+    Public Sub PercentileBreaks_GridWithManyEqualHighValues_StayInOrderFromMinimumToMaximum()
+        ' A WRSI-like grid: 40 cells 0..39 and 60 cells at 100, classified into 4 percentile classes.
+        Dim cells As Single() = Enumerable.Range(0, 100).Select(Function(x) CSng(If(x < 40, x, 100))).ToArray()
+        Dim breaks As Double() = GraphicFuncsFree.CalculatePercentiles(cells, 4)
+        Assert.Equal(5, breaks.Length)
+        Assert.Equal(0.0, breaks(0))
+        Assert.Equal(100.0, breaks(4))
+        For i As Integer = 1 To 4
+            Assert.True(breaks(i - 1) <= breaks(i))
+        Next
+    End Sub
+
 End Class
