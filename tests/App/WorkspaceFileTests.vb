@@ -178,6 +178,16 @@ Public Class WorkspaceFileTests
     End Sub
 
     <Fact>
+    Public Sub CropCycleFromDEM_NoDataElevation_GetsTheShortestLength()
+        UseTwoCellRegion()
+        Dim dem As String = Path.Combine(Dir, "C:", "Work", "Data", "DEM")
+        Directory.CreateDirectory(Path.Combine(dem, "dembasedlgp"))
+        MapIO.writeArrayToBilFile(Path.Combine(dem, "afdemgeo01.bil"), New Short() {1800, -9999}, Grid)
+        InWorkingFolder(Sub() WRSI.CalcCropCycleLengthFromDEM("C:\Work\Data\DEM\afdemgeo01.bil", -9999, "C:\Work\Data\DEM\dembasedlgp\", 18, 9))
+        Assert.Equal(New Single() {15, 9}, ReadGrid(Path.Combine(dem, "dembasedlgp", "shortvar130.bil")))
+    End Sub
+
+    <Fact>
     Public Sub DaysToOctadsPET_ReadsTheDailyGridsAtTheFixedPath()
         Dim data As String = Path.Combine(Dir, "C:", "Work", "Data")
         Dim daily As String = Path.Combine(data, "daily RFE and PET from EDC", "Daily PET", "unzipped")
