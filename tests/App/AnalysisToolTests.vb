@@ -186,4 +186,32 @@ Public Class AnalysisToolTests
         Run(frm, "btnOK_Click")
         Assert.Contains("7, -2", File.ReadAllLines(Dir & "stats.csv"))
     End Sub
+
+    <Fact>
+    Public Sub CalcAnomalies_PercentOfAverage_WritesAZeroAverageAsMissing()
+        ' January 2020 against its average: 30 over 40 is 75 percent; 5 over an average of 0 has none.
+        WriteGrid("r202001.bil", New Short() {30, 5}, 2)
+        WriteGrid("a01.bil", New Short() {40, 0}, 2)
+        Dim frm As New frmCalcAnomalies
+        Run(frm, "frmCalcAnomalies_Load")
+        frm.cmbCurrDateFormat.SelectedIndex = 4
+        frm.cmbMonthFrom.SelectedItem = "01"
+        frm.cmbYearFrom.SelectedItem = "2020"
+        frm.cmbMonthTo.SelectedItem = "01"
+        frm.cmbYearTo.SelectedItem = "2020"
+        frm.txtCurrFolder.Text = Dir
+        frm.txtAvgFolder.Text = Dir
+        frm.txtOutputFolder.Text = Dir
+        frm.txtCurrPrefix.Text = "r"
+        frm.txtCurrSuffix.Text = ".bil"
+        frm.txtAvgPrefix.Text = "a"
+        frm.txtAvgSuffix.Text = ".bil"
+        For Each box As TextBox In {frm.txtCurrMissingFrom, frm.txtCurrMissingTo, frm.txtAvgMissingFrom, frm.txtAvgMissingTo, frm.txtOutMissing}
+            box.Text = "-9999"
+        Next
+        frm.rdbPctAvg.Checked = True
+        frm.txtoutputprefix.Text = "o"
+        Answering(Sub(f) f.Close(), Sub() Run(frm, "btnOK_Click"))
+        Assert.Equal(New Single() {75, -9999}, ReadGrid(Dir & "o202001.bil"))
+    End Sub
 End Class
