@@ -109,4 +109,15 @@ Public Class GridToolTests
         RunClosingMessageBoxes(frm, "btnOK_Click")
         Assert.Equal(New Single() {1, -9999, -9999, 4, -9999, 6}, ReadGrid(Dir & "masked.bil"))
     End Sub
+
+    <Fact>
+    Public Sub Bil2Ascii_NoOutputName_WritesBesideTheGridWithTheNewExtension()
+        ' A grid chosen under All files need not end in ".bil".
+        Dim frm As New frmBil2Ascii
+        frm.txtBilFile.Text = WriteGrid("rain", New Short() {1, 2, 3, 4, 5, 6})
+        Run(frm, "frmBil2Ascii_Load")
+        frm.cmbDelimiter.SelectedIndex = 0
+        Run(frm, "cmdOK_Click")
+        Assert.Equal({"1,2,3", "4,5,6"}, File.ReadAllLines(Dir & "rain.csv"))
+    End Sub
 End Class
