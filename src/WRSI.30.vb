@@ -907,7 +907,7 @@ Partial Module WRSI
                 CurVal = "yyyymm" Or CurVal = "yyyym" Or
                 CurVal = "yymm" Or CurVal = "yym" Or
                 CurVal = "mm" Or CurVal = "m" Or
-                CurLine = "n/a") Then
+                CurVal = "n/a") Then
                     anIREstr.STATIONDATEFORMAT = CurVal
                     ' The day names (dd, d, jjj, j) set daily mode, the k and ek names set dekadal
                     ' mode, and the p and pt names set pentad mode. Names made only of y and m set
@@ -999,7 +999,7 @@ Partial Module WRSI
                 CurVal = "yyyymm" Or CurVal = "yyyym" Or
                 CurVal = "yymm" Or CurVal = "yym" Or
                 CurVal = "mm" Or CurVal = "m" Or
-                CurLine = "n/a") Then
+                CurVal = "n/a") Then
                     anIREstr.GRIDDATEFORMAT = CurVal
                 Else
                     ErrorMessage += "griddateformat Error" & vbCrLf
@@ -1090,7 +1090,7 @@ Partial Module WRSI
                     CurVal = "yyyymm" Or CurVal = "yyyym" Or
                     CurVal = "yymm" Or CurVal = "yym" Or
                     CurVal = "mm" Or CurVal = "m" Or
-                    CurLine = "n/a") Then
+                    CurVal = "n/a") Then
                     anIREstr.OUTPUTDATEFORMAT = CurVal
                 Else
                     ErrorMessage += "outputdateformat Error" & vbCrLf
