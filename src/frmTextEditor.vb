@@ -614,6 +614,7 @@ Public Class frmTextEditor
         frmInput2.Controls.Add(SelectLabel)
         AddHandler ok.Click, AddressOf cmdComboBoxSelectOK_Click
         AddHandler cancel.Click, AddressOf cmdComboBoxSelectCancel_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         frmInput2.Update()
         frmInput2.ShowDialog()
@@ -729,6 +730,7 @@ Public Class frmTextEditor
         frmInput2.Controls.Add(SelectLabel)
         AddHandler ok.Click, AddressOf cmdComboBoxSelectOK_Click
         AddHandler cancel.Click, AddressOf cmdComboBoxSelectCancel_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         frmInput2.Update()
         frmInput2.ShowDialog()
@@ -871,6 +873,7 @@ Public Class frmTextEditor
         frmInput2.Controls.Add(SelectLabel)
         AddHandler ok.Click, AddressOf cmdComboBoxDateFormatSelectOK_Click
         AddHandler cancel.Click, AddressOf cmdComboBoxSelectCancel_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         frmInput2.Update()
         frmInput2.ShowDialog()
@@ -964,6 +967,7 @@ Public Class frmTextEditor
         frmInput2.Controls.Add(SelectLabel)
         AddHandler ok.Click, AddressOf cmdDateSelectOK_Click
         AddHandler cancel.Click, AddressOf cmdComboBoxSelectCancel_Click
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         AddHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
         frmInput2.Update()
         frmInput2.ShowDialog()
