@@ -199,9 +199,9 @@ Partial Public Class frmSpatialDataViewer
     End Sub
 
     ''' <summary>
-    ''' Only sets the drop effect. Dropped files are loaded in the DragEnter handler.
+    ''' Only sets the drop effect. Dropped files are loaded in the DragDrop handler.
     ''' </summary>
-    Private Sub frmFreeImageMapDisplay_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
+    Private Sub frmFreeImageMapDisplay_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
 
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.All
@@ -210,9 +210,9 @@ Partial Public Class frmSpatialDataViewer
     End Sub
 
     ''' <summary>
-    ''' Loading happens here, as soon as files are dragged over the form.
+    ''' Loading happens here, when files are dropped on the form.
     ''' </summary>
-    Private Sub frmFreeImageMapDisplay_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
+    Private Sub frmFreeImageMapDisplay_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
 
         Dim filename, ext As String
         Dim strarray() As String
