@@ -428,6 +428,7 @@ Partial Module WRSI
                             End If
                         End If
                     Else
+                        restartThreshold = False
                         If UserModelSettings.SOScalcSet.calcsUseSWIthreshold Or UserModelSettings.SOScalcSet.calcsUseTop15cmSoilMoisturethreshold Then
                             annualPrecip = True
                             ' This path reads the module-level pptIsAnnual, not
@@ -529,7 +530,7 @@ Partial Module WRSI
                         End If
                     End If
 
-                    Dim climDekad As DekDate
+                    Dim climDekad As DekDate = Nothing
                     ' Without a climatological start (0 or 60), the early/late window is built
                     ' around column 1.
                     If awbset.sosclim_grid(i) = 60 Or awbset.sosclim_grid(i) = 0 Then
