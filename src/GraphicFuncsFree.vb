@@ -208,6 +208,8 @@ Partial Module GraphicFuncsFree
                 .ColorTableBrushes(PenCounter).Color = Color.FromArgb(CInt(.ColorTableDoubleNums(PenCounter, 3)), CInt(.ColorTableDoubleNums(PenCounter, 4)), CInt(.ColorTableDoubleNums(PenCounter, 5)))
             Next
         End With
+        TmpPen.Dispose()
+        TmpBrush.Dispose()
         Return ColorRamp
     End Function
 
@@ -278,6 +280,8 @@ Partial Module GraphicFuncsFree
             Next
         End With
 
+        TmpPen.Dispose()
+        TmpBrush.Dispose()
         Return ColorRamp
     End Function
 
@@ -385,6 +389,8 @@ Partial Module GraphicFuncsFree
             Next
         End With
 
+        TmpPen.Dispose()
+        TmpBrush.Dispose()
         Return ColorRamp
     End Function
 
@@ -460,6 +466,8 @@ Partial Module GraphicFuncsFree
             Next
         End With
 
+        TmpPen.Dispose()
+        TmpBrush.Dispose()
         Return ColorRamp
     End Function
 
@@ -565,6 +573,8 @@ Partial Module GraphicFuncsFree
             Next
         End With
 
+        TmpPen.Dispose()
+        TmpBrush.Dispose()
         Return ColorRamp
     End Function
 
@@ -633,6 +643,8 @@ Partial Module GraphicFuncsFree
                 .ColorTableBrushes(PenCounter).Color = Color.FromArgb(CInt(.ColorTableDoubleNums(PenCounter, 3)), CInt(.ColorTableDoubleNums(PenCounter, 4)), CInt(.ColorTableDoubleNums(PenCounter, 5)))
             Next
         End With
+        TmpPen.Dispose()
+        TmpBrush.Dispose()
         Return ColorRamp
     End Function
 
