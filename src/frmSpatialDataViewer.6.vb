@@ -89,7 +89,7 @@ Partial Public Class frmSpatialDataViewer
         Dim WinsysFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\"
         ' The Windows folder, where HH.EXE is found, for example C:\Windows\. The -mapid switch opens the help file at
         ' the topic with that map ID.
-        Dim s As String = WinsysFolder & "HH.EXE -mapid 12051 " & AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm"
+        Dim s As String = WinsysFolder & "HH.EXE -mapid 12051 """ & AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm"""
         ' With Wait set to False, Shell returns at once with the process ID and does not wait for
         ' the help window to close.
         r = Shell(s, AppWinStyle.NormalFocus, False)
