@@ -96,6 +96,6 @@ Public Class frmValidateRFE
 
         ' The Windows folder, e.g. C:\Windows\.
         dirs = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\"
-        retval = Shell(dirs & "HH.EXE -mapid 12046 " & System.AppDomain.CurrentDomain.BaseDirectory + "help\geoclim.chm", AppWinStyle.NormalFocus)
+        retval = Shell(dirs & "HH.EXE -mapid 12046 """ & System.AppDomain.CurrentDomain.BaseDirectory + "help\geoclim.chm""", AppWinStyle.NormalFocus)
     End Sub
 End Class
