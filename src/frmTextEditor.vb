@@ -1163,7 +1163,7 @@ Public Class frmTextEditor
         ' HH.EXE is looked for in the Windows folder.
         Dim sispath As String = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\"
         ' Shell starts the help viewer without waiting and returns its process id.
-        programid = Shell(sispath & "HH.EXE -mapid 12042 " & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm", AppWinStyle.NormalFocus)
+        programid = Shell(sispath & "HH.EXE -mapid 12042 """ & System.AppDomain.CurrentDomain.BaseDirectory & "help\geoclim.chm""", AppWinStyle.NormalFocus)
     End Sub
 
     Private Sub InsertValidateRFELoopTemplateToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles InsertValidateRFELoopTemplateToolStripMenuItem.Click
