@@ -22,8 +22,6 @@ Public Class HTTPClient
 
     Public Function GetFileSize(ByVal host As String, ByVal remoteDir As String, ByVal remoteFileName As String, ByVal localdir As String, ByVal username As String, ByVal password As String) As Integer
 
-        Dim details As FileDetails() ' to store the details of all files in that directory
-
         Dim Length As Integer ' length of selected file
 
         'form directory name 

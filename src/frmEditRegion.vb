@@ -41,13 +41,7 @@ Public Class frmEditRegion
                     txtDefaultMask.Text <> "" And _
                     txtDataDirectory.Text <> "" And _
                    System.IO.File.Exists(tempRegionSet.defaultMapFile(1).MapFileName) Then
-                If Not (IsNumeric(txtMinLatitude.Text) And IsNumeric(txtMaxLatitude.Text) And _
-                        IsNumeric(txtMinLongitude.Text) And IsNumeric(txtMaxLongitude.Text) And _
-                        IsNumeric(txtPixelHeight.Text) And IsNumeric(txtPixelWidth.Text) And _
-                        IsNumeric(txtSeasonInitDekad.Text) And IsNumeric(txtSeasonEndDekad.Text)) Then
-                    MsgBox("Latitude, longitude, pixel size and dekad values must be numbers.", MsgBoxStyle.Exclamation, "Error")
-                    Exit Sub
-                End If
+                If Not RegionValuesAreNumbers() Then Exit Sub
                 With tempRegionSet
                     .RegionName = txtRegionName.Text
                     .RegionDescription = txtRegionDescription.Text
@@ -224,13 +218,7 @@ Public Class frmEditRegion
             txtDefaultMask.Text <> "" And _
             txtDataDirectory.Text <> "" And _
            System.IO.File.Exists(tempRegionSet.defaultMapFile(1).MapFileName)) Then
-                    If Not (IsNumeric(txtMinLatitude.Text) And IsNumeric(txtMaxLatitude.Text) And _
-                            IsNumeric(txtMinLongitude.Text) And IsNumeric(txtMaxLongitude.Text) And _
-                            IsNumeric(txtPixelHeight.Text) And IsNumeric(txtPixelWidth.Text) And _
-                            IsNumeric(txtSeasonInitDekad.Text) And IsNumeric(txtSeasonEndDekad.Text)) Then
-                        MsgBox("Latitude, longitude, pixel size and dekad values must be numbers.", MsgBoxStyle.Exclamation, "Error")
-                        Exit Sub
-                    End If
+                    If Not RegionValuesAreNumbers() Then Exit Sub
                     With tempRegionSet
                         ' The region name comes from the file name without its extension. For
                         ' example, "C:\x\North.region" gives the name "North".
@@ -374,4 +362,16 @@ Public Class frmEditRegion
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' Save and Save As convert these boxes to numbers; text that is not a number shows a message
+    ''' and returns False.
+    ''' </summary>
+    Private Function RegionValuesAreNumbers() As Boolean
+        If IsNumeric(txtMinLatitude.Text) And IsNumeric(txtMaxLatitude.Text) And _
+                IsNumeric(txtMinLongitude.Text) And IsNumeric(txtMaxLongitude.Text) And _
+                IsNumeric(txtPixelHeight.Text) And IsNumeric(txtPixelWidth.Text) And _
+                IsNumeric(txtSeasonInitDekad.Text) And IsNumeric(txtSeasonEndDekad.Text) Then Return True
+        MsgBox("Latitude, longitude, pixel size and dekad values must be numbers.", MsgBoxStyle.Exclamation, "Error")
+        Return False
+    End Function
 End Class

@@ -61,10 +61,7 @@ Public Class frmEditSOSLGPWHC
                 n = bh.nrows * bh.ncols
                 ReDim rasterImage(0 To n - 1)
                 Dim sosValue As Double
-                If Not Double.TryParse(txtSOSdekad.Text, sosValue) OrElse Math.Round(sosValue) < 0 OrElse Math.Round(sosValue) > 255 Then
-                    MsgBox("Please enter a whole number from 0 to 255.", MsgBoxStyle.Exclamation, "Invalid value")
-                    Exit Sub
-                End If
+                If Not TryReadConstant(sosValue) Then Exit Sub
                 ' Example: region R1 with value 12 gives "R1_SOSdek12_Modified.bil".
                 fileName = directoryName & region.RegionName & "_" & "SOSdek" & txtSOSdekad.Text & "_Modified.bil"
                 For i = 0 To n - 1
@@ -154,10 +151,7 @@ Public Class frmEditSOSLGPWHC
             ElseIf radioSOSdekad.Checked Then
                 l = bh.nrows * bh.ncols
                 Dim lgpValue As Double
-                If Not Double.TryParse(txtSOSdekad.Text, lgpValue) OrElse Math.Round(lgpValue) < 0 OrElse Math.Round(lgpValue) > 255 Then
-                    MsgBox("Please enter a whole number from 0 to 255.", MsgBoxStyle.Exclamation, "Invalid value")
-                    Exit Sub
-                End If
+                If Not TryReadConstant(lgpValue) Then Exit Sub
                 fileName = directoryName & region.RegionName & "_" & "LGPnumdeks" & txtSOSdekad.Text & "_Modified.bil"
                 ReDim rasterImage(0 To l - 1)
                 For i = 0 To l - 1
@@ -214,10 +208,7 @@ Public Class frmEditSOSLGPWHC
                 s = bh.nrows * bh.ncols
                 ReDim rasterImage(0 To s - 1)
                 Dim whcValue As Double
-                If Not Double.TryParse(txtSOSdekad.Text, whcValue) OrElse Math.Round(whcValue) < 0 OrElse Math.Round(whcValue) > 255 Then
-                    MsgBox("Please enter a whole number from 0 to 255.", MsgBoxStyle.Exclamation, "Invalid value")
-                    Exit Sub
-                End If
+                If Not TryReadConstant(whcValue) Then Exit Sub
                 ' Unlike the other outputs, this name has no region prefix (e.g.
                 ' "WHCmm100_Modified.bil"), so the same constant gives the same path for every
                 ' region.
@@ -585,4 +576,13 @@ Public Class frmEditSOSLGPWHC
         End If
     End Sub
 
+    ''' <summary>
+    ''' Reads the constant typed in txtSOSdekad. The grids hold bytes, so only a number that rounds
+    ''' to 0..255 is taken; any other text shows a message and returns False.
+    ''' </summary>
+    Private Function TryReadConstant(ByRef value As Double) As Boolean
+        If Double.TryParse(txtSOSdekad.Text, value) AndAlso Math.Round(value) >= 0 AndAlso Math.Round(value) <= 255 Then Return True
+        MsgBox("Please enter a whole number from 0 to 255.", MsgBoxStyle.Exclamation, "Invalid value")
+        Return False
+    End Function
 End Class

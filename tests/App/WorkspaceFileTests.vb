@@ -168,23 +168,23 @@ Public Class WorkspaceFileTests
 
     <Fact>
     Public Sub CropCycleFromDEM_ReadsTheDemAtItsFixedPath()
+        Assert.Equal(New Single() {15, 13}, ShortCropCycleFromDEM(1800, 1300))
+    End Sub
+
+    ''' <summary>Runs the DEM job on a two-cell DEM and returns its short-variety lengths.</summary>
+    Private Function ShortCropCycleFromDEM(ParamArray elevations As Short()) As Single()
         UseTwoCellRegion()
         Dim dem As String = Path.Combine(Dir, "C:", "Work", "Data", "DEM")
         Directory.CreateDirectory(Path.Combine(dem, "dembasedlgp"))
-        MapIO.writeArrayToBilFile(Path.Combine(dem, "afdemgeo01.bil"), New Short() {1800, 1300}, Grid)
+        MapIO.writeArrayToBilFile(Path.Combine(dem, "afdemgeo01.bil"), elevations, Grid)
         ' The paths the menu item passes.
         InWorkingFolder(Sub() WRSI.CalcCropCycleLengthFromDEM("C:\Work\Data\DEM\afdemgeo01.bil", -9999, "C:\Work\Data\DEM\dembasedlgp\", 18, 9))
-        Assert.Equal(New Single() {15, 13}, ReadGrid(Path.Combine(dem, "dembasedlgp", "shortvar130.bil")))
-    End Sub
+        Return ReadGrid(Path.Combine(dem, "dembasedlgp", "shortvar130.bil"))
+    End Function
 
     <Fact>
     Public Sub CropCycleFromDEM_NoDataElevation_GetsTheShortestLength()
-        UseTwoCellRegion()
-        Dim dem As String = Path.Combine(Dir, "C:", "Work", "Data", "DEM")
-        Directory.CreateDirectory(Path.Combine(dem, "dembasedlgp"))
-        MapIO.writeArrayToBilFile(Path.Combine(dem, "afdemgeo01.bil"), New Short() {1800, -9999}, Grid)
-        InWorkingFolder(Sub() WRSI.CalcCropCycleLengthFromDEM("C:\Work\Data\DEM\afdemgeo01.bil", -9999, "C:\Work\Data\DEM\dembasedlgp\", 18, 9))
-        Assert.Equal(New Single() {15, 9}, ReadGrid(Path.Combine(dem, "dembasedlgp", "shortvar130.bil")))
+        Assert.Equal(New Single() {15, 9}, ShortCropCycleFromDEM(1800, -9999))
     End Sub
 
     <Fact>
