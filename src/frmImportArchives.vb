@@ -7,7 +7,7 @@ Public Class frmImportArchives
     Private InputFiles() As String
 #Region "File Button Clicks"
     Private Sub btnImportDekadalPPT_Click(sender As System.Object, e As System.EventArgs) Handles btnImport.Click
-        If txtInputFile.Text = "" OrElse Not File.Exists(txtInputFile.Text) Then
+        If txtInputFile.Enabled AndAlso (txtInputFile.Text = "" OrElse Not File.Exists(txtInputFile.Text)) Then
             MsgBox("Please specify a valid archive to import", vbOKOnly + vbInformation, "Invalid archive specified")
             btnBrowseInputFile.PerformClick()
             ' Resetting DialogResult keeps the form open, since btnImport otherwise closes it with
@@ -18,18 +18,19 @@ Public Class frmImportArchives
 
         Dim t As New ConsoleWindow
         Dim i As Integer = 0
-        ' The dialog's FileNames is used rather than the text box, so every selected archive is
-        ' extracted.
-        Dim ifiles() As String = OpenFileDialog1.FileNames
+        ' The stored selection is used when several archives were chosen, otherwise the text box
+        ' path, so every selected archive is extracted.
+        Dim ifiles() As String = If(txtInputFile.Enabled, New String() {txtInputFile.Text}, InputFiles)
         ' Extraction records are 1-based, so slot 0 stays unused. For 3 selected files the upper
         ' bound is 2, i is 3, and rrec runs 0..3 with entries 1..3 filled.
         i = ifiles.GetUpperBound(0) + 1
         Dim rrec(i) As compressionDataInfo
         Dim outputfolder As String = txtOutputFolder.Text
+        If Not outputfolder.EndsWith("\") Then outputfolder &= "\"
         ' The dataset file is looked for in a folder named after the first selected archive,
-        ' without its extension. txtOutputFolder must end with a backslash because the name is
-        ' appended directly.
-        Dim outputdirectory As String = outputfolder & Path.GetFileNameWithoutExtension(OpenFileDialog1.FileName) & "\"
+        ' without its extension. A trailing backslash is ensured on the folder because the name
+        ' is appended directly.
+        Dim outputdirectory As String = outputfolder & Path.GetFileNameWithoutExtension(ifiles(0)) & "\"
         If Directory.Exists(outputdirectory) Then
             If MsgBox("The dataset with this name already exists. Do you want to overwrite it?", vbYesNo, "Dataset already Exists") = vbYes Then
                 Dim oldfiles() As String = Directory.GetFiles(outputdirectory, "*.*")
@@ -37,7 +38,7 @@ Public Class frmImportArchives
                     File.Delete(oldfiles(ofc))
                 Next
                 Directory.Delete(outputdirectory, True)
-            Else : Exit Sub
+            Else : Me.DialogResult = Windows.Forms.DialogResult.None : Exit Sub
             End If
         End If
         For i2 As Integer = 1 To i
@@ -74,30 +75,28 @@ Public Class frmImportArchives
                             loopnow = True
                             ' Merging is offered only when type, prefix, date format and suffix
                             ' all match the registered entry.
-                            If exdssets(dsi).DataType = ds.DataType And exdssets(dsi).DataPrefix = ds.DataPrefix And exdssets(dsi).DataDateFormat = ds.DataDateFormat And exdssets(dsi).DataSuffix = ds.DataSuffix Then
-                                'if the dataset already exists - allow them to merge data/overwrite info
-                                If MsgBox("The Dataset Name already exists. Are you purposefully adding new data to an existing dataset with the same settings?", vbYesNo, "Dataset Name Already Exists") = vbYes Then
-                                    ' Merging leaves the options file unwritten, so the existing
-                                    ' entry's settings are kept.
-                                    MsgBox("Data Importing Complete.", vbInformation, "Data Importing Complete")
-                                    Me.DialogResult = Windows.Forms.DialogResult.OK
-                                    Exit Sub
+                            'if the dataset already exists - allow them to merge data/overwrite info
+                            If (exdssets(dsi).DataType = ds.DataType And exdssets(dsi).DataPrefix = ds.DataPrefix And exdssets(dsi).DataDateFormat = ds.DataDateFormat And exdssets(dsi).DataSuffix = ds.DataSuffix) AndAlso MsgBox("The Dataset Name already exists. Are you purposefully adding new data to an existing dataset with the same settings?", vbYesNo, "Dataset Name Already Exists") = vbYes Then
+                                ' Merging leaves the options file unwritten, so the existing
+                                ' entry's settings are kept.
+                                MsgBox("Data Importing Complete.", vbInformation, "Data Importing Complete")
+                                Me.DialogResult = Windows.Forms.DialogResult.OK
+                                Exit Sub
+                            Else
+                                Dim dnewform As New frmTextEntry
+                                dnewform.Text = "Dataset Name Already Exists"
+                                dnewform.RejectNullEntry = True
+                                dnewform.DisallowSpecificEntry = True
+                                ' The rename dialog rejects the clashing name, so the user
+                                ' can't resubmit it unchanged.
+                                dnewform.SpecificDisallowedEntry = ds.DatasetName
+                                dnewform.Label1.Text = "Please Specify a Different DataSet Name for the dataset being imported"
+                                dnewform.TextBox1.Text = ds.DatasetName
+                                If dnewform.ShowDialog = Windows.Forms.DialogResult.OK Then
+                                    ds.DatasetName = dnewform.TextBox1.Text
                                 Else
-                                    Dim dnewform As New frmTextEntry
-                                    dnewform.Text = "Dataset Name Already Exists"
-                                    dnewform.RejectNullEntry = True
-                                    dnewform.DisallowSpecificEntry = True
-                                    ' The rename dialog rejects the clashing name, so the user
-                                    ' can't resubmit it unchanged.
-                                    dnewform.SpecificDisallowedEntry = ds.DatasetName
-                                    dnewform.Label1.Text = "Please Specify a Different DataSet Name for the dataset being imported"
-                                    dnewform.TextBox1.Text = ds.DatasetName
-                                    If dnewform.ShowDialog = Windows.Forms.DialogResult.OK Then
-                                        ds.DatasetName = dnewform.TextBox1.Text
-                                    Else
-                                        MsgBox("You have cancelled. The new data may not be fully registered for GeoCLIM, or may have been merged with the currently registered same-named dataset if you specified the same data directory (in which case ignore this message)", vbOKOnly, "Incomplete registration")
-                                        Exit Sub
-                                    End If
+                                    MsgBox("You have cancelled. The new data may not be fully registered for GeoCLIM, or may have been merged with the currently registered same-named dataset if you specified the same data directory (in which case ignore this message)", vbOKOnly, "Incomplete registration")
+                                    Exit Sub
                                 End If
                             End If
                         End If

@@ -176,6 +176,37 @@ Public Class DataJobTests
     End Sub
 
     <Fact>
+    Public Sub ImportArchives_TypedArchiveNamedLikeADatasetOfAnotherType_IsExtractedAndRegisteredUnderANewName()
+        ' The archive rain.climdata holds the folder rain with a PET dataset "rain"; a rainfall dataset "rain" is registered.
+        Directory.CreateDirectory(Dir & "rain")
+        WRSI.WriteClimateDatasetSingleFile(New ClimateDataset With {.DatasetName = "rain", .DataType = ClimateDataType.pet, .DataFolder = Dir & "rain", .DataPrefix = "PET", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}, Dir & "rain" & Path.DirectorySeparatorChar & "_dataset")
+        WriteGrid("rain" & Path.DirectorySeparatorChar & "PET202401.bil", {1S, 2S})
+        Using zip As New Ionic.Zip.ZipFile
+            zip.AddDirectory(Dir & "rain", "rain")
+            zip.Save(Dir & "rain.climdata")
+        End Using
+        WRSI.WriteClimateDatasetOptionsFile({Nothing, New ClimateDataset With {.DatasetName = "rain", .DataType = ClimateDataType.ppt, .DataFolder = Dir, .DataPrefix = "rain", .DataDateFormat = "YYYYEK", .DataSuffix = ".bil"}})
+        Dim frm As New frmImportArchives
+        Run(frm, "frmImportArchives_Load")
+        ' Typed, without the browse dialog, and the folder without a trailing separator.
+        frm.txtInputFile.Text = Dir & "rain.climdata"
+        frm.txtOutputFolder.Text = Dir & "climate"
+
+        TestUi.Answering(Sub(f)
+                             If TypeOf f Is ConsoleWindow Then
+                                 CType(f, ConsoleWindow).CloseWhenDone = True
+                             ElseIf TypeOf f Is frmTextEntry Then
+                                 CType(f, frmTextEntry).TextBox1.Text = "rain_pet"
+                                 CType(f, frmTextEntry).btnOK.PerformClick()
+                             End If
+                         End Sub, Sub() Run(frm, "btnImportDekadalPPT_Click"))
+
+        Dim datasets() As ClimateDataset = WRSI.ReadClimateDatasetOptionsFile()
+        Assert.Equal({"rain", "rain_pet"}, {datasets(1).DatasetName, datasets(2).DatasetName})
+        Assert.Equal(New Single() {1, 2}, ReadGrid(datasets(2).DataFolder & "PET202401.bil"))
+    End Sub
+
+    <Fact>
     Public Sub BatchAssistant_ValidateRfe_TakesTheGridFolderFromTheRainfallDataset()
         Directory.CreateDirectory(Dir & "rain")
         Dim datasets(2) As ClimateDataset
