@@ -158,18 +158,20 @@ Public Class frmKrigingInterpolation
             ' been picked.
             kmethod = cmbKrigingMethod.SelectedIndex
             variomodel = cmbVariogramModel.SelectedIndex
-            ' These are parsed for point kriging too, so the boxes must still hold whole numbers.
-            numXSamples = CInt(txtNumXdirSamples.Text)
-            numYSamples = CInt(txtNumYdirSamples.Text)
+            ' These are parsed only for block kriging. Point kriging sends 0 for both.
+            If cmbPointOrBlock.SelectedIndex <> 0 Then
+                numXSamples = CInt(txtNumXdirSamples.Text)
+                numYSamples = CInt(txtNumYdirSamples.Text)
+            End If
             ' If a bound box is left empty, that bound is sent as -9999999.
             minallowablevalue = -9999999
             maxallowablevalue = -9999999
             If Not txtMinValue.Text = "" Then
-                ' Both bounds go through CInt, so a decimal bound such as 0.4 becomes 0.
-                minallowablevalue = CInt(txtMinValue.Text)
+                ' Both bounds go through CDbl, so a decimal bound such as 0.4 is kept.
+                minallowablevalue = CDbl(txtMinValue.Text)
             End If
             If Not txtMaxValue.Text = "" Then
-                maxallowablevalue = CInt(txtMaxValue.Text)
+                maxallowablevalue = CDbl(txtMaxValue.Text)
             End If
             ' The arguments are positional. Swapping two of the same type would still compile but
             ' send the wrong values.
