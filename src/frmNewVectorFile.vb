@@ -85,7 +85,10 @@ Public Class frmNewVectorFile
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         If txtMapLineWidth.Text <> "" Then
             ' An empty width falls back to 1.
-            PenWidth = txtMapLineWidth.Text
+            If Not Single.TryParse(txtMapLineWidth.Text, PenWidth) Then
+                MsgBox("The line width specified is invalid", MsgBoxStyle.Exclamation, "Error")
+                Exit Sub
+            End If
         Else
             PenWidth = 1
         End If
@@ -102,6 +105,7 @@ Public Class frmNewVectorFile
         Catch ex As Exception
             MsgBox("The colors specified are invalid", MsgBoxStyle.Exclamation, "Error")
             Me.DialogResult = Cancel
+            Exit Sub
         End Try
 
         ' The dialog closes with OK only when a file name is given; otherwise it stays open.
