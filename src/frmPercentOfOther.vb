@@ -78,6 +78,10 @@ Public Class frmPercentOfOther
             ' The loop follows numvals, so denomvals and PercentArr must hold at least as many
             ' cells.
             For idx = 0 To numvals.GetUpperBound(0)
+                If numvals(idx) = MissingValue Or denomvals(idx) = MissingValue Then
+                    PercentArr(idx) = MissingValue
+                    Continue For
+                End If
                 Numerator = numvals(idx) + Epsilon
                 Denominator = denomvals(idx) + Epsilon
                 ' Worked example with Epsilon 1: numerator 10 and denominator 40 give 11 * 100 /

@@ -81,6 +81,20 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
+    Public Sub PercentOfOther_MissingCells_AreWrittenAsMissing()
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region", {"DefaultMapFile, " & Dir & "none.shp"})
+        WRSI.readRegions()
+        WRSI.UserModelSettings.AnalysisRegion = "tiny"
+        Dim frm As New frmPercentOfOther
+        frm.txtNumerator.Text = WriteGrid("num.bil", New Short() {10, -9999, 5}, 3)
+        frm.txtDenominator.Text = WriteGrid("den.bil", New Short() {40, -9999, -9999}, 3)
+        frm.txtOutput.Text = Dir & "pct.bil"
+        Run(frm, "btnOK_Click")
+        ' Epsilon 1 and missing value -9999 as the form opens: 11 * 100 / 41 is 26.8.
+        Assert.Equal(New Single() {27, -9999, -9999}, ReadGrid(Dir & "pct.bil"))
+    End Sub
+
+    <Fact>
     Public Sub ReadLGP_RegionDefault_IsNotFoundWhenTheRegionNamesNoLGPGrid()
         ' As Dry Spells reads it for the season on the shipped Africa region, which names no LGP grid.
         File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region",
