@@ -273,7 +273,7 @@ Public Class frmRegressSingleModel
                     End If
                 Next j
                 '-------------------------------------------
-                If (ABuffer.GetUpperBound(0) > 1) Then
+                If (NumValues > 1) Then
                     LeastSquaresSimpleLinear(NumValues, ABuffer, YBuffer, RegResults, missingvalue_from, missingvalue_to) 'Ybuffer newly passed as an argument
                     lvwVariables.Items(i).SubItems.Add(CStr(Math.Round(RegResults(8), 4)))
                     ' Infinity or NaN R2 is blanked, and Add will not move a variable with a blank
@@ -331,6 +331,7 @@ Public Class frmRegressSingleModel
             Next jrow
 
         End If
+        If LoadResult = False Then PopulateRegressForm(lblVectorFeature.Text)
 
         If Not (IsNothing(Solutions(FeaturePosInTable).SolnCoeffs)) Then
             WriteModelToScreen()
@@ -379,6 +380,7 @@ Public Class frmRegressSingleModel
             Next jrow
 
         End If
+        If LoadResult = False Then PopulateRegressForm(lblVectorFeature.Text)
 
         If Not (IsNothing(Solutions(FeaturePosInTable).SolnCoeffs)) Then
             WriteModelToScreen()
@@ -396,7 +398,7 @@ Public Class frmRegressSingleModel
         If lvwVariables.SelectedItems.Count > 0 Then
             For i = 0 To lvwVariables.SelectedItems.Count - 1
                 ' Only variables with a numeric R2 in the list can be added to the model.
-                If Not lvwVariables.SelectedItems(i).SubItems(1).Text = "" Then
+                If lvwVariables.SelectedItems(i).SubItems.Count > 1 AndAlso Not lvwVariables.SelectedItems(i).SubItems(1).Text = "" Then
 
                     lstModelParameters.Items.Add(lvwVariables.SelectedItems(i).SubItems(0).Text)
                 End If
@@ -857,12 +859,14 @@ Public Class frmRegressSingleModel
             ReDim MultiRegrVarsArray(NumberOfVars, TotalRows - 1)
             ReDim ValuesForEstimating(NumberOfVars)
             ReDim ConstColumnArray(TotalRows - 1)
+            Dim ValidPos As Integer = 0
             ValidCount = 0
             For i = 1 To TotalRows
                 If ValidColumn(i) = True Then
+                    ValidPos += 1
                     ' The held-out row is kept out of the fit. Its dependent value becomes
                     ' ObservedValue and its predictor values go to ValuesForEstimating.
-                    If Not i = k Then
+                    If Not ValidPos = k Then
                         ValidCount += 1
                         ConstColumnArray(ValidCount) = CDbl(FoundRows(i - 1)(cmbDependentVariable.Text))
                     Else
@@ -873,9 +877,11 @@ Public Class frmRegressSingleModel
 
             For i = 1 To NumberOfVars
                 ValidCount = 0
+                ValidPos = 0
                 For j = 1 To TotalRows
                     If ValidColumn(j) = True Then
-                        If Not j = k Then
+                        ValidPos += 1
+                        If Not ValidPos = k Then
                             ValidCount += 1
                             MultiRegrVarsArray(i, ValidCount) = CDbl(FoundRows(j - 1)(lstModelParameters.Items(i - 1)))
                         Else
@@ -886,7 +892,7 @@ Public Class frmRegressSingleModel
             Next i
 
             '______ NOW TRIM EXCESS ELEMENTS FROM ARRAYS ___________________
-            TrimmedUpperBound = ValidCount - 1
+            TrimmedUpperBound = ValidCount
             ReDim Preserve ConstColumnArray(TrimmedUpperBound)
             ReDim Preserve MultiRegrVarsArray(NumberOfVars, TrimmedUpperBound)
 
@@ -1046,10 +1052,12 @@ Public Class frmRegressSingleModel
             ReDim MultiRegrVarsArray(NumberOfVars, TotalRows - 1)
             ReDim ValuesForEstimating(NumberOfVars)
             ReDim ConstColumnArray(TotalRows - 1)
+            Dim ValidPos As Integer = 0
             ValidCount = 0
             For i = 1 To TotalRows
                 If ValidColumn(i) = True Then
-                    If Not i = k Then
+                    ValidPos += 1
+                    If Not ValidPos = k Then
                         ValidCount += 1
                         ConstColumnArray(ValidCount) = CDbl(FoundRows(i - 1)(cmbDependentVariable.Text))
                     Else
@@ -1060,9 +1068,11 @@ Public Class frmRegressSingleModel
 
             For i = 1 To NumberOfVars
                 ValidCount = 0
+                ValidPos = 0
                 For j = 1 To TotalRows
                     If ValidColumn(j) = True Then
-                        If Not j = k Then
+                        ValidPos += 1
+                        If Not ValidPos = k Then
                             ValidCount += 1
                             MultiRegrVarsArray(i, ValidCount) = CDbl(FoundRows(j - 1)(lstModelParameters.Items(i - 1)))
                         Else
@@ -1073,7 +1083,7 @@ Public Class frmRegressSingleModel
             Next i
 
             '______ NOW TRIM EXCESS ELEMENTS FROM ARRAYS ___________________
-            TrimmedUpperBound = ValidCount - 1
+            TrimmedUpperBound = ValidCount
             ReDim Preserve ConstColumnArray(TrimmedUpperBound)
             ReDim Preserve MultiRegrVarsArray(NumberOfVars, TrimmedUpperBound)
 
@@ -1209,11 +1219,12 @@ Public Class frmRegressSingleModel
         ' Percent of all values whose forecast class matched the observed class. Example: 20 of 30
         ' on the diagonal gives 66.7. With a grand total of zero, the Double division gives NaN.
         Dim HSS As Double = (100 * (DiffIndex(1, 1) + DiffIndex(2, 2) + DiffIndex(3, 3))) / DiffIndex(4, 4)
-        Dim HS As Double = (HSS * 3 / 2) - 0.5
-        ' These rates divide by the forecast-class column total. A column with no forecasts gives
+        Dim HS As Double = (HSS * 3 / 2) - 50
+        ' Detection rates divide by the observed-class row total and false alarm rates by the
+        ' forecast-class column total. A zero total gives
         ' Infinity or NaN, and Math.Round passes that through to the report.
-        Dim prob_detect_dry As Double = (100 * DiffIndex(1, 1)) / DiffIndex(4, 1)
-        Dim prob_detect_wet As Double = (100 * DiffIndex(3, 3)) / DiffIndex(4, 3)
+        Dim prob_detect_dry As Double = (100 * DiffIndex(1, 1)) / DiffIndex(1, 4)
+        Dim prob_detect_wet As Double = (100 * DiffIndex(3, 3)) / DiffIndex(3, 4)
         Dim false_alarm_dry As Double = (100 * DiffIndex(3, 1)) / DiffIndex(4, 1)
         Dim false_alarm_wet As Double = (100 * DiffIndex(1, 3)) / DiffIndex(4, 3)
         '
@@ -1328,10 +1339,12 @@ Public Class frmRegressSingleModel
             ReDim MultiRegrVarsArray(NumberOfVars, TotalRows - 1)
             ReDim ValuesForEstimating(NumberOfVars)
             ReDim ConstColumnArray(TotalRows - 1)
+            Dim ValidPos As Integer = 0
             ValidCount = 0
             For i = 1 To TotalRows
                 If ValidColumn(i) = True Then
-                    If Not i = k Then
+                    ValidPos += 1
+                    If Not ValidPos = k Then
                         ValidCount += 1
                         ConstColumnArray(ValidCount) = CDbl(FoundRows(i - 1)(cmbDependentVariable.Text))
                     Else
@@ -1342,9 +1355,11 @@ Public Class frmRegressSingleModel
 
             For i = 1 To NumberOfVars
                 ValidCount = 0
+                ValidPos = 0
                 For j = 1 To TotalRows
                     If ValidColumn(j) = True Then
-                        If Not j = k Then
+                        ValidPos += 1
+                        If Not ValidPos = k Then
                             ValidCount += 1
                             MultiRegrVarsArray(i, ValidCount) = CDbl(FoundRows(j - 1)(lstModelParameters.Items(i - 1)))
                         Else
@@ -1355,7 +1370,7 @@ Public Class frmRegressSingleModel
             Next i
 
             '______ NOW TRIM EXCESS ELEMENTS FROM ARRAYS ___________________
-            TrimmedUpperBound = ValidCount - 1
+            TrimmedUpperBound = ValidCount
             ReDim Preserve ConstColumnArray(TrimmedUpperBound)
             ReDim Preserve MultiRegrVarsArray(NumberOfVars, TrimmedUpperBound)
 
@@ -1434,8 +1449,9 @@ Public Class frmRegressSingleModel
         Dim FeatureNamesUsedArray() As String
 
         ' Before this point, Try Model has been clicked again, so the current solution holds the
-        ' fit on all valid rows. The loops here run over NumVars, which may still hold the value
-        ' from the loaded record or an earlier call.
+        ' fit on all valid rows. NumVars is set from that fit here, so the loops below cover
+        ' every predictor of the current model.
+        Solutions(FeaturePosInTable).NumVars = Solutions(FeaturePosInTable).VariableNames.GetUpperBound(0) - 1
         For i2 = 2 To Solutions(FeaturePosInTable).NumVars + 1
             For j = 1 To CurrentPredictorColNames.GetUpperBound(0)
                 If Solutions(FeaturePosInTable).VariableNames(i2) = CurrentPredictorColNames(j) Then
@@ -1504,10 +1520,6 @@ Public Class frmRegressSingleModel
         Dim myForm As frmTextViewer
 
         Dim ModelToForecast As String = runforecast()
-        ' NumVars is only set near the end of runforecast, and Try Model never sets it. The first
-        ' call leaves NumVars matching the current model, so this second call's loops cover every
-        ' predictor.
-        ModelToForecast = runforecast()
 
         'Finally, create forecast
         '===================================================================

@@ -286,4 +286,29 @@ Public Class FormsTests
         Run(frm, "btnOK_Click")
         Assert.Equal({"Lag distance, Semivariance, Pairs", "1.5, 2, 1", "2.5, 2, 1", "3.5, 8, 1"}, frm.txtResults.Lines.Where(Function(l) l <> "").ToArray())
     End Sub
+
+    <Fact>
+    Public Sub RegressSingleModel_ModelStats_ScoresAFitThatHitsEveryTercileAt100()
+        ' yield = 20 - 2 x in six years, and a first year without a yield: every left-out year is
+        ' estimated exactly, so all six fall on the diagonal of the tercile table.
+        Dim table As New DataTable
+        table.Columns.Add("Feature", GetType(String))
+        table.Columns.Add("x", GetType(Double))
+        table.Columns.Add("yield", GetType(Double))
+        table.Rows.Add("A", 0, DBNull.Value)
+        For x As Integer = 1 To 6 : table.Rows.Add("A", x, 20 - 2 * x) : Next
+        Dim frm As New frmRegressSingleModel With {.OutDataTable = table, .PredictantFeatureField = "Feature", .FeatureNames = {"A"}}
+        ' The form's Load reads the models database; Solutions is what it would leave for one unit.
+        GetType(frmRegressSingleModel).GetField("Solutions", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, New RegrSol(0) {})
+        frm.lblVectorFeature.Text = "A"
+        frm.cmbDependentVariable.Items.Add("yield")
+        frm.cmbDependentVariable.SelectedIndex = 0
+        frm.lstModelParameters.Items.Add("x")
+        Run(frm, "btnCrossValidationTable_Click")
+        Dim report As frmTextViewer = Application.OpenForms.OfType(Of frmTextViewer)().Last()
+        Dim lines() As String = report.RichTextBox1.Lines
+        report.Close()
+        Assert.Contains("Obs_wet, 0,0,2,2", lines)
+        Assert.Contains("Hit Skill Score: 100", lines)
+    End Sub
 End Class
