@@ -55,6 +55,7 @@ Public Class frmSettings
 
         Dim temp As String
         temp = WRSI.ProgramSettingsFilesDirectory + "ShowAllMenus"
+        IsLoading = False
 
 
     End Sub
@@ -165,6 +166,7 @@ Public Class frmSettings
             Else
             End If
         End If
+        PermanentWiltingOptionsForm.Dispose()
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImportMaskFromVector.Click
