@@ -75,7 +75,9 @@ Public Class frmSettingsForSaving
         myWriter.WriteLine("showtitle, all, " & chkShowTitle.Checked)
         myWriter.WriteLine("showfulltitle, all, " & chkShowFullTitle.Checked)
         myWriter.WriteLine("titlefontname, title, " & cmbFontName.Text)
-        myWriter.WriteLine("titlefontsize, title, " & cmbFontSize.Text)
+        ' Size text that is not a number is written as the size in use, so that the file still
+        ' reads back below.
+        myWriter.WriteLine("titlefontsize, title, " & If(IsNumeric(cmbFontSize.Text), cmbFontSize.Text, CStr(WRSI.Settings4Outputs.TitleFontSize)))
         myWriter.WriteLine("titlefontstyle, title, " & cmbFontStyle.Text)
         ' Unlike the other lines, width and height follow the key directly, e.g. "startupsize,
         ' 800,600".
@@ -107,9 +109,11 @@ Public Class frmSettingsForSaving
         ' afterwards from the controls.
         WRSI.Settings4Outputs = WRSI.ReadSaveSettings()
         WRSI.Settings4Outputs.TitleFontName = cmbFontName.Text
-        ' The size text must parse as a number; it is rounded to one decimal, e.g. "10.26" gives
-        ' 10.3.
-        WRSI.Settings4Outputs.TitleFontSize = Math.Round(CDbl(cmbFontSize.Text), 1)
+        ' Size text that does not parse as a number keeps the size read back; otherwise it is
+        ' rounded to one decimal, e.g. "10.26" gives 10.3.
+        If IsNumeric(cmbFontSize.Text) Then
+            WRSI.Settings4Outputs.TitleFontSize = Math.Round(CDbl(cmbFontSize.Text), 1)
+        End If
         WRSI.Settings4Outputs.TitleFontStyle = WRSI.FontStyleFromString(cmbFontStyle.Text)
 
         WRSI.Settings4Outputs.MaximizeStartUp = chkStartUpMaximized.Checked

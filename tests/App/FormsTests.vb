@@ -135,6 +135,23 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub SettingsForSaving_OK_WithoutAFontSize_KeepsTheOtherSettings()
+        Dim found As OutputConfiguration = WRSI.Settings4Outputs
+        Try
+            WRSI.WriteDefaultSettingsForSavingOutputs()
+            Dim frm As New frmSettingsForSaving
+            Run(frm, "frmSettingsForSaving_Load")
+            frm.txtOutputPrefix.Text = "x_"
+            frm.cmbFontSize.Text = ""
+            Run(frm, "btnOK_Click")
+            Assert.Equal("x_", WRSI.ReadSaveSettings().OutputPrefix)
+            Assert.Equal(10, WRSI.Settings4Outputs.TitleFontSize)
+        Finally
+            WRSI.Settings4Outputs = found
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ImportVectortoRaster_Mask_KeepsTheCellsInsideTheShapes()
         WRSI.UserModelSettings.UserRegionSet = New RegionSet With {.minLon = 0.5, .maxLon = 1.5, .minLat = 0.5, .maxLat = 1.5, .PixelLon = 1, .PixelLat = 1}
         Dim frm As New frmImportVectortoRaster With {.ConvertType = "Mask"}
