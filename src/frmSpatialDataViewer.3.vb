@@ -378,14 +378,23 @@ Partial Public Class frmSpatialDataViewer
                             End If
                             Dim PhotoFile As String = Directory + FileName
                             ' Bitmap.FromFile throws if the file is missing or is not a readable
-                            ' image, and there is no handler in this method. The file stays locked
-                            ' for as long as the Image object is alive.
-                            Dim newimage As Image = Bitmap.FromFile(PhotoFile)
-                            PhotoForm.PictureBox1.SizeMode = PictureBoxSizeMode.Zoom
-                            PhotoForm.PictureBox1.Image = newimage
+                            ' image; a message is shown then and no photo is displayed. The file
+                            ' stays locked for as long as the Image object is alive.
+                            Dim newimage As Image = Nothing
+                            Try
+                                newimage = Bitmap.FromFile(PhotoFile)
+                            Catch ex As Exception
+                                MsgBox("Unable to open photo " & PhotoFile, MsgBoxStyle.Information, "View Photo")
+                            End Try
+                            If Not IsNothing(newimage) Then
+                                Dim oldimage As Image = PhotoForm.PictureBox1.Image
+                                PhotoForm.PictureBox1.SizeMode = PictureBoxSizeMode.Zoom
+                                PhotoForm.PictureBox1.Image = newimage
+                                If Not IsNothing(oldimage) Then oldimage.Dispose()
 
-                            PhotoForm.BringToFront()
-                            PhotoForm.Show()
+                                PhotoForm.BringToFront()
+                                PhotoForm.Show()
+                            End If
                         End If
                     End If
                 End If
@@ -480,12 +489,13 @@ Partial Public Class frmSpatialDataViewer
                             ReDim Me.FeatureComplete(nFeatures)
                             FeatureIndexBeingEdited = nFeatures
                             VectorMaps(VectorMapIndexBeingEdited).TotalNumVertices += 1
-                            ReDim VectorMaps(VectorMapIndexBeingEdited).Featurenames(2, nFeatures)
-                            ReDim VectorMaps(VectorMapIndexBeingEdited).featureIndex(nFeatures)
-                            ReDim VectorMaps(VectorMapIndexBeingEdited).featureNumberOfVertices(nFeatures)
-                            ReDim VectorMaps(VectorMapIndexBeingEdited).FeatureLR(nFeatures)
-                            ReDim VectorMaps(VectorMapIndexBeingEdited).FeatureUL(nFeatures)
-                            ReDim VectorMaps(VectorMapIndexBeingEdited).FeatureValuesOfInterest(nFeatures)
+                            Dim tv As Integer = VectorMaps(VectorMapIndexBeingEdited).TotalNumVertices
+                            ReDim Preserve VectorMaps(VectorMapIndexBeingEdited).Featurenames(2, nFeatures)
+                            ReDim Preserve VectorMaps(VectorMapIndexBeingEdited).featureIndex(nFeatures)
+                            ReDim Preserve VectorMaps(VectorMapIndexBeingEdited).featureNumberOfVertices(nFeatures)
+                            ReDim Preserve VectorMaps(VectorMapIndexBeingEdited).FeatureLR(nFeatures)
+                            ReDim Preserve VectorMaps(VectorMapIndexBeingEdited).FeatureUL(nFeatures)
+                            ReDim Preserve VectorMaps(VectorMapIndexBeingEdited).FeatureValuesOfInterest(nFeatures)
                             VectorMaps(VectorMapIndexBeingEdited).featureNumberOfVertices(nFeatures) = 1
                             If Not EditValue_1 = -99999 Then
                                 VectorMaps(VectorMapIndexBeingEdited).Featurenames(1, nFeatures) = EditValue_1
@@ -501,14 +511,14 @@ Partial Public Class frmSpatialDataViewer
                                     VectorMaps(VectorMapIndexBeingEdited).Featurenames(2, nFeatures) = "1"
                                 End If
                             End If
-                            VectorMaps(VectorMapIndexBeingEdited).featureIndex(nFeatures) = nFeatures
+                            VectorMaps(VectorMapIndexBeingEdited).featureIndex(nFeatures) = tv
                             ReDim Preserve Me.VectorMaps(VectorMapIndexBeingEdited).featureNumberOfSubFeatures(nFeatures)
                             VectorMaps(VectorMapIndexBeingEdited).featureNumberOfSubFeatures(nFeatures) = 1
 
                             VectorMaps(VectorMapIndexBeingEdited).FeatureValuesOfInterest(nFeatures) = 1.0
-                            ReDim VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, nFeatures)
-                            VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(1, nFeatures) = EditX
-                            VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, nFeatures) = EditY
+                            ReDim Preserve VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, tv)
+                            VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(1, tv) = EditX
+                            VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, tv) = EditY
                         End If
 
                         ' An open feature is extended by appending the click at the end of the
@@ -541,6 +551,7 @@ Partial Public Class frmSpatialDataViewer
                             Dim g As Graphics = ee.Graphics
 
                             g.DrawLine(FeaturePen, Xpt1, Ypt1, e.X, e.Y)
+                            g.Dispose()
 
                         ElseIf FeatureComplete(FeatureIndexBeingEdited) = True Then
                             ' The last feature is closed, so this click starts a new one. Its
@@ -636,7 +647,7 @@ Partial Public Class frmSpatialDataViewer
                             VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, tv) = EditY
                         End If
                     End If
-                ElseIf e.Button = MouseButtons.Right Then
+                ElseIf e.Button = MouseButtons.Right AndAlso Not IsNothing(FeatureComplete) AndAlso FeatureComplete(FeatureIndexBeingEdited) = False Then
                     ' Right mouse click. This is the beginning of the next route.
                     'Ending the current Image number. The next time the user clicks on the map, a new Image number will be set in the code for left mouse click. This is { next route}
                     'Or a new file can be started by clicking on {start new file} from the menu
@@ -715,11 +726,12 @@ Partial Public Class frmSpatialDataViewer
                     Dim g As Graphics = ee.Graphics
 
                     g.DrawLine(FeaturePen, Xpt1, Ypt1, Xpt2, Ypt2)
+                    g.Dispose()
 
                 End If
                 ' Save is enabled only while the feature just edited is closed. Refresh then
                 ' replaces the temporary segment lines with a full redraw.
-                If FeatureComplete(FeatureIndexBeingEdited) = True Then
+                If Not IsNothing(FeatureComplete) AndAlso FeatureComplete(FeatureIndexBeingEdited) = True Then
                     ToolStripButtonEditSave.Enabled = True
                     PictureBox1.Refresh()
                 Else
@@ -732,9 +744,9 @@ Partial Public Class frmSpatialDataViewer
                     MsgBox("Please select a Vector Map to edit before continuing", MsgBoxStyle.Information, "No Vector File Bein Edited")
                     Exit Sub
                 End If
-                ' Here VectorMapIndexBeingEdited is used as an index into MapDisplayDataType and
-                ' MapDisplayIndex.
-                If MapDisplayDataType(VectorMapIndexBeingEdited) = 2 Then
+                ' Here VectorMapIndexBeingEdited is used as an index into VectorMaps, and the
+                ' layer must be shown as a vector layer.
+                If IsDisplayedVectorMap(VectorMapIndexBeingEdited) Then
                     Dim ColumnEntries(1) As String
                     Dim ColumnNames() As String
                     Dim ColumnValues() As String
@@ -745,26 +757,26 @@ Partial Public Class frmSpatialDataViewer
                         Dim InPoly As Boolean = False
                         Dim ptinpoly As Integer
                         Dim ptfound As Boolean = False
-                        Select Case VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapFeaturesType
+                        Select Case VectorMaps(VectorMapIndexBeingEdited).MapFeaturesType
                             Case gisfunctions.gisTypes.ShapeType.Polygon, gisfunctions.gisTypes.ShapeType.PolygonM, gisfunctions.gisTypes.ShapeType.PolygonZ
-                                For lay = 1 To VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).NumFeatures
-                                    InPoly = gisfunctions.Topology.IsPointinMapPolygon(VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)), lay, X1, Y1)
+                                For lay = 1 To VectorMaps(VectorMapIndexBeingEdited).NumFeatures
+                                    InPoly = gisfunctions.Topology.IsPointinMapPolygon(VectorMaps(VectorMapIndexBeingEdited), lay, X1, Y1)
                                     If InPoly = True Then
                                         ptfound = True
                                         ptinpoly = lay
-                                        Dim nCols As Integer = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapDataTable.Columns.Count
+                                        Dim nCols As Integer = VectorMaps(VectorMapIndexBeingEdited).MapDataTable.Columns.Count
                                         ' The name and value arrays are 1-based, with slot 0
                                         ' unused. With 4 columns, slots 1 to 4 are filled.
                                         ReDim ColumnNames(nCols)
                                         ReDim ColumnValues(nCols)
 
                                         For mapf = 0 To nCols - 1
-                                            ColumnNames(mapf + 1) = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapDataTable.Columns(mapf).ColumnName
+                                            ColumnNames(mapf + 1) = VectorMaps(VectorMapIndexBeingEdited).MapDataTable.Columns(mapf).ColumnName
                                             Dim CheckPoly As String
-                                            If IsDBNull(VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapDataTable.Rows(ptinpoly - 1).Item(mapf)) Then
+                                            If IsDBNull(VectorMaps(VectorMapIndexBeingEdited).MapDataTable.Rows(ptinpoly - 1).Item(mapf)) Then
                                                 CheckPoly = ""
                                             Else
-                                                CheckPoly = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapDataTable.Rows(ptinpoly - 1).Item(mapf)
+                                                CheckPoly = VectorMaps(VectorMapIndexBeingEdited).MapDataTable.Rows(ptinpoly - 1).Item(mapf)
                                             End If
                                             ColumnValues(mapf + 1) = CheckPoly
                                         Next mapf
@@ -780,26 +792,26 @@ Partial Public Class frmSpatialDataViewer
 
                                 MinimumPointDistance = 0
                                 distfromclick = 5
-                                For lay = 1 To VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).NumFeatures
-                                    Dim CurPointX As Double = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).FeatureVertices(1, lay)
-                                    Dim CurPointY As Double = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).FeatureVertices(2, lay)
+                                For lay = 1 To VectorMaps(VectorMapIndexBeingEdited).NumFeatures
+                                    Dim CurPointX As Double = VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(1, lay)
+                                    Dim CurPointY As Double = VectorMaps(VectorMapIndexBeingEdited).FeatureVertices(2, lay)
                                     Dim pt1_x As Double = ScreenXfree(CurPointX, Me)
                                     Dim pt1_y As Double = ScreenYfree(CurPointY, Me)
                                     If (Abs(pt1_x - e.X) < distfromclick) And Abs(pt1_y - e.Y) < distfromclick Then
                                         'point identified
                                         ptinpoly = lay
                                         ptfound = True
-                                        Dim nCols As Integer = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapDataTable.Columns.Count
+                                        Dim nCols As Integer = VectorMaps(VectorMapIndexBeingEdited).MapDataTable.Columns.Count
                                         ReDim ColumnNames(nCols)
                                         ReDim ColumnValues(nCols)
 
                                         For mapf = 0 To nCols - 1
-                                            ColumnNames(mapf + 1) = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapDataTable.Columns(mapf).ColumnName
+                                            ColumnNames(mapf + 1) = VectorMaps(VectorMapIndexBeingEdited).MapDataTable.Columns(mapf).ColumnName
                                             Dim CheckPoly As String
-                                            If IsDBNull(VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapDataTable.Rows(ptinpoly - 1).Item(mapf)) Then
+                                            If IsDBNull(VectorMaps(VectorMapIndexBeingEdited).MapDataTable.Rows(ptinpoly - 1).Item(mapf)) Then
                                                 CheckPoly = ""
                                             Else
-                                                CheckPoly = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapDataTable.Rows(ptinpoly - 1).Item(mapf)
+                                                CheckPoly = VectorMaps(VectorMapIndexBeingEdited).MapDataTable.Rows(ptinpoly - 1).Item(mapf)
                                             End If
                                             ColumnValues(mapf + 1) = CheckPoly
                                         Next mapf
@@ -817,7 +829,7 @@ Partial Public Class frmSpatialDataViewer
                             ' ActiveRecordIndex is the 1-based feature number, not the data table
                             ' row.
                             EditAttributesForm.ActiveRecordIndex = ptinpoly
-                            EditAttributesForm.ActiveMapSet = VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited))
+                            EditAttributesForm.ActiveMapSet = VectorMaps(VectorMapIndexBeingEdited)
                             If EditAttributesForm.ShowDialog = Windows.Forms.DialogResult.OK Then
                                 IdentifyForm.DataTableChanged = True
                                 IdentifyForm.ActiveMapSet = EditAttributesForm.ActiveMapSet
@@ -836,14 +848,14 @@ Partial Public Class frmSpatialDataViewer
                     MsgBox("Please select a Vector Map to edit before continuing", MsgBoxStyle.Information, "No Vector File Bein Edited")
                     Exit Sub
                 End If
-                If MapDisplayDataType(VectorMapIndexBeingEdited) = 2 Then
+                If IsDisplayedVectorMap(VectorMapIndexBeingEdited) Then
                     Dim ColumnEntries(1) As String
                     If NumberOfVectorMaps > 0 Then
                         Dim X1 As Double = GeoXfree(e.X, Me)
                         Dim Y1 As Double = GeoYfree(e.Y, Me)
                         Dim InPoly As Boolean = False
                         Dim VertexIsPartOfPoly As Boolean = False
-                        Select Case VectorMaps(MapDisplayIndex(VectorMapIndexBeingEdited)).MapFeaturesType
+                        Select Case VectorMaps(VectorMapIndexBeingEdited).MapFeaturesType
                             Case gisfunctions.gisTypes.ShapeType.Polygon, gisfunctions.gisTypes.ShapeType.PolygonM, gisfunctions.gisTypes.ShapeType.PolygonZ
                                 ' FeatureIndexBeingEdited = 0 means no polygon is selected. Only
                                 ' then is the vertex search skipped. Vertices are searched only
@@ -1202,10 +1214,23 @@ Partial Public Class frmSpatialDataViewer
                 StatusLabel_Longitude.Text = ""
                 StatusLabel_Value.Text = ""
             End If
+            g.Dispose()
 
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Returns True when a display layer of type 2 refers to the given VectorMaps index.
+    ''' </summary>
+    Private Function IsDisplayedVectorMap(ByVal vectorIndex As Integer) As Boolean
+        For d As Integer = 0 To MapDisplayDataType.GetUpperBound(0)
+            If MapDisplayDataType(d) = 2 AndAlso MapDisplayIndex(d) = vectorIndex Then
+                Return True
+            End If
+        Next d
+        Return False
+    End Function
 #End Region
 
 End Class

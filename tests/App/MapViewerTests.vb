@@ -89,6 +89,28 @@ Public Class MapViewerTests
     End Sub
 
     <Fact>
+    Public Sub EditNew_FirstClickOnALoadedLayerKeepsItsFeaturesAndAppendsTheVertex()
+        File.WriteAllLines(Dir & "squares.bna", {"""1"",""inside"",5", "5,5", "5,10", "10,10", "10,5", "5,5",
+                                                 """2"",""outside"",5", "22,5", "22,10", "27,10", "27,5", "22,5"})
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        GraphicFuncsFree.LoadUniClassVectorMap(frm, Dir & "squares.bna")
+        ' Editing put on the layer without the Edit New button, as Find Predictor Regions does.
+        frm.VectorMapIndexBeingEdited = 1
+        frm.ToolStripButtonStartEditing.Checked = True
+        frm.ToolStripButtonEditNew.Checked = True
+        Run(frm, "PictureBox1_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0))
+
+        Dim map As VectorMapSet = frm.VectorMaps(1)
+        Assert.Equal(3, map.NumFeatures)
+        Assert.Equal({5.0, 5.0, 10.0, 10.0, 5.0}, {1, 2, 3, 4, 5}.Select(Function(v) CDbl(map.FeatureVertices(1, v))).ToArray())
+        Assert.Equal({5.0, 10.0, 10.0, 5.0, 5.0}, {1, 2, 3, 4, 5}.Select(Function(v) CDbl(map.FeatureVertices(2, v))).ToArray())
+        Assert.Equal({1, 6}, {map.featureIndex(1), map.featureIndex(2)})
+        Assert.Equal(11, map.featureIndex(3))
+        Assert.Equal(CDbl(CSng(GraphicFuncsFree.GeoXfree(100, frm))), map.FeatureVertices(1, 11))
+        Assert.Equal(CDbl(CSng(GraphicFuncsFree.GeoYfree(100, frm))), map.FeatureVertices(2, 11))
+    End Sub
+
+    <Fact>
     Public Sub EditMapTitle_ShowsTheTitleAndTheMenuChecksFollowTheViewer()
         Dim frm As frmSpatialDataViewer = NewViewer()
         Assert.True(frm.ShowLegendToolStripMenuItem.Checked)
