@@ -239,6 +239,8 @@ Partial Public Class frmSpatialDataViewer
             Dim mapset As VectorMapSet = VectorMaps(NumberOfVectorMaps)
             ZoomMapExtent(Me, mapset)
         End If
+        FormSelectMapSet.Dispose()
+        frmvm.Dispose()
     End Sub
 
     Private Sub ImageToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ImageToolStripMenuItem.Click
@@ -249,7 +251,10 @@ Partial Public Class frmSpatialDataViewer
             ' image while LoadImage2 runs.
             Dim bmp As New Bitmap(10, 10)
             Dim gss As Graphics = Graphics.FromImage(bmp)
+            gss.Dispose()
+            Dim oldImage As Image = PictureBox1.Image
             PictureBox1.Image = bmp
+            If oldImage IsNot Nothing Then oldImage.Dispose()
 
             If imageform.ColorTableName <> "" Then
                 LoadImage2(Me, imageform.ImageName, imageform.ImageType, imageform.ColorTableName, 0, 0, 0, 0)
@@ -260,6 +265,7 @@ Partial Public Class frmSpatialDataViewer
             End If
             PictureBox1.Refresh()
         End If
+        imageform.Dispose()
 
     End Sub
 
