@@ -266,6 +266,16 @@ Partial Public Class frmViewBasicRainfallSummaries
             cmbDekadFrom.Text = ResultDek.Dekad
             cmbMonthFrom.Text = justify2digitstr(ResultDek.Month)
             cmbYearFrom.Text = ResultDek.Year
+        ElseIf cmbTimeInterval.SelectedIndex = 3 Then
+            Dim MonthTo As MonthDate
+            MonthTo.Month = Val(cmbMonthTo.Text)
+            MonthTo.Year = Val(cmbYearTo.Text)
+
+            Dim ResultMonth As MonthDate
+            ResultMonth = SubtractMonths(MonthTo, Val(txtNumDekads.Text))
+
+            cmbMonthFrom.Text = justify2digitstr(ResultMonth.Month)
+            cmbYearFrom.Text = ResultMonth.Year
         End If
     End Sub
 
