@@ -44,11 +44,6 @@ Partial Public Class frmViewBasicRainfallSummaries
         Dim INIPath As String = ProgramSettingsFilesDirectory
         Dim inifile As String = INIPath & "rainfallsummaries.ini"
 
-        ' FileMode.Create replaces any existing settings file. The new settings are only written
-        ' further down, after the region check has passed.
-        Dim fs As System.IO.FileStream = New System.IO.FileStream(inifile, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.ReadWrite)
-        Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(fs)
-
         ' A negative period count means the end date comes before the start date.
         If Val(txtNumDekads.Text) < 0 Then
             MsgBox("Top date should be smaller than bottom date. Re-select dates", vbCritical, "Error")
@@ -201,6 +196,9 @@ Partial Public Class frmViewBasicRainfallSummaries
             ' The settings file is written and closed here, after the region check but before the
             ' data checks. The settings are therefore saved even when missing or invalid data
             ' stops the run.
+            ' FileMode.Create replaces any existing settings file.
+            Dim fs As System.IO.FileStream = New System.IO.FileStream(inifile, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.ReadWrite)
+            Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(fs)
             sw.WriteLine("BEGIN RAINFALLSUMMARIES")
             sw.WriteLine("  REGION " & cmbRegion.SelectedItem)
             sw.WriteLine("  VECTORMAP " & chkVectorDefaults.Checked & " " & txtVectorFile.Text)
@@ -447,6 +445,7 @@ Partial Public Class frmViewBasicRainfallSummaries
                             ' They are read back under the same condition when the wrapper lists
                             ' are filled.
                             If daily_dekadal_avg Then
+                                curdate_dek = YMD2YMK(curdate_day)
                                 ReDim Preserve avenumdaysindekad(totalQfes)
                                 avenumdaysindekad(totalQfes) = GetAvgNumDaysInDekad(curdate_dek)
                             End If

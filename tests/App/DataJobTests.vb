@@ -292,4 +292,16 @@ Public Class DataJobTests
         Assert.Equal(New Single() {50, 0}, ReadGrid(WRSI.WRSITempDir & "emodis_dif2024011.bil"))
     End Sub
 
+    <Fact>
+    Public Sub ViewRainfallSummaries_OK_WithTheEndBeforeTheStart_KeepsTheSavedSettings()
+        Dim saved() As String = {"BEGIN RAINFALLSUMMARIES", "  VIEWTOTAL True", "  MAXPCT 300", "END RAINFALLSUMMARIES"}
+        File.WriteAllLines(Dir & "rainfallsummaries.ini", saved)
+        Dim dialog As New frmViewBasicRainfallSummaries
+        dialog.txtNumDekads.Text = "-1"
+
+        Answering(Of frmViewBasicRainfallSummaries)(Sub(f) f.Close(), Sub() Run(dialog, "cmdOK_Click"))
+
+        Assert.Equal(saved, File.ReadAllLines(Dir & "rainfallsummaries.ini"))
+    End Sub
+
 End Class
