@@ -265,6 +265,11 @@ Partial Public Class frmViewBasicRainfallSummaries
 
                 End If
 
+            Else
+                MsgBox("The data for the date requested does not exist." & vbCrLf & _
+                        "Please select a different date, or get the data for the specified data" _
+                        , MsgBoxStyle.Exclamation, "Missing data")
+                Exit Function
             End If
         Else
             MsgBox("The data for the date requested does not exist." & vbCrLf & _
