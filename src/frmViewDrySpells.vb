@@ -293,17 +293,19 @@ Public Class frmViewDrySpells
             cmbDekadFrom.DroppedDown = True
             Exit Sub
         ElseIf tempStartDate.Year = 0 Or tempEndDate.Year = 0 Then
+            Dim regionFirstDekad As DekDate = DateFunctions.EK2YMK(regionSet.initialDekad, startDekadDate.Year)
+            Dim regionLastDekad As DekDate = DateFunctions.EK2YMK(regionSet.finalDekad, startDekadDate.Year)
 
             If tempStartDate.Year = 0 And tempEndDate.Year = 0 Then
-                MsgBox("The 'From' date and 'To' date fall outside the dates over which the region " & GeoCLIMregionName & " is valid." & vbCrLf & "The dates should fall between dekad " & tempStartDate.Dekad & "/" & tempStartDate.Month & " and " & tempStartDate.Dekad & "/" & tempStartDate.Month & ". Please correct the dates or change the region.", MsgBoxStyle.Exclamation, "GeoCLIM Error")
+                MsgBox("The 'From' date and 'To' date fall outside the dates over which the region " & GeoCLIMregionName & " is valid." & vbCrLf & "The dates should fall between dekad " & regionFirstDekad.Dekad & "/" & regionFirstDekad.Month & " and " & regionLastDekad.Dekad & "/" & regionLastDekad.Month & ". Please correct the dates or change the region.", MsgBoxStyle.Exclamation, "GeoCLIM Error")
                 cmbDekadFrom.DroppedDown = True
                 Exit Sub
             ElseIf tempStartDate.Year = 0 Then
-                MsgBox("The 'From' date falls outside the dates over which the region " & GeoCLIMregionName & " is valid." & vbCrLf & "The dates should fall between dekad " & tempStartDate.Dekad & "/" & tempStartDate.Month & " and " & tempStartDate.Dekad & "/" & tempStartDate.Month & ". Please correct the dates or change the region.", MsgBoxStyle.Exclamation, "GeoCLIM Error")
+                MsgBox("The 'From' date falls outside the dates over which the region " & GeoCLIMregionName & " is valid." & vbCrLf & "The dates should fall between dekad " & regionFirstDekad.Dekad & "/" & regionFirstDekad.Month & " and " & regionLastDekad.Dekad & "/" & regionLastDekad.Month & ". Please correct the dates or change the region.", MsgBoxStyle.Exclamation, "GeoCLIM Error")
                 cmbDekadFrom.DroppedDown = True
                 Exit Sub
             ElseIf tempEndDate.Year = 0 Then
-                MsgBox("The 'To' date falls outside the dates over which the region " & GeoCLIMregionName & " is valid." & vbCrLf & "The dates should fall between dekad " & tempStartDate.Dekad & "/" & tempStartDate.Month & " and " & tempStartDate.Dekad & "/" & tempStartDate.Month & ". Please correct the dates or change the region.", MsgBoxStyle.Exclamation, "GeoCLIM Error")
+                MsgBox("The 'To' date falls outside the dates over which the region " & GeoCLIMregionName & " is valid." & vbCrLf & "The dates should fall between dekad " & regionFirstDekad.Dekad & "/" & regionFirstDekad.Month & " and " & regionLastDekad.Dekad & "/" & regionLastDekad.Month & ". Please correct the dates or change the region.", MsgBoxStyle.Exclamation, "GeoCLIM Error")
                 cmbDekadTo.DroppedDown = True
                 Exit Sub
             End If
@@ -329,9 +331,13 @@ Public Class frmViewDrySpells
             outputArrangement = "date"
         End If
 
-        ' CInt and CDbl throw on non-numeric text, and this handler has no error handling around
-        ' them.
-        thres = CInt(txtThreshold.Text)
+        ' The threshold text is checked as a number before it is converted.
+        If Not Double.TryParse(txtThreshold.Text, drythreshold) Then
+            MsgBox("Please enter a numeric threshold.", MsgBoxStyle.Exclamation, "GeoCLIM Error")
+            txtThreshold.Focus()
+            Exit Sub
+        End If
+        thres = CInt(drythreshold)
 
         If txtMinSpellLength.Text <> "" Then
             minspellLength = CInt(txtMinSpellLength.Text)
@@ -481,6 +487,10 @@ Public Class frmViewDrySpells
                     If loadPPT And availableMask And availableLGP And availableWHC Then
                         If searchAfterSOS = True Then
                             loadPPT = WRSI.CalcSOS(yearsOK(i3), sosTemp, True, OutputPath, "")
+                            If Not loadPPT Then
+                                MsgBox("The start of season could not be calculated for " & yearsOK(i3) & ". Please ensure that the correct data exists before continuing", MsgBoxStyle.Exclamation, "Missing Data, Cannot Proceed")
+                                Exit Sub
+                            End If
                             ReDim startSOS(sosTemp.sos_grid.GetUpperBound(0))
                             ' Season offsets are counted from six dekads before the region's
                             ' initial dekad, wrapped into 1..36. For example, initialDekad 4 gives
@@ -518,6 +528,8 @@ Public Class frmViewDrySpells
 
 
                             loadPPT = WRSI.CalcEOS(yearsOK(i3), sosTemp, True, OutputPath, "")
+                            ' CalcEOS fails only when no SOS was calculated, and says so itself.
+                            If Not loadPPT Then Exit Sub
                             ReDim endEOS(sosTemp.eos_grid.GetUpperBound(0))
                             ' EOS offsets use the same origin as SOS (initialDekad - 6, not
                             ' finalDekad), so both grids stay on one scale.

@@ -105,6 +105,26 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
+    Public Sub DrySpells_ViewSpells_WithTheThresholdLeftEmpty_AsksForANumber()
+        ' A region valid all year round, so the default dates pass the date checks.
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region",
+                           {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1", "initialDekad, 1", "finalDekad, 36",
+                            "MaskName, " & WriteGrid("mask.bil", New Byte() {1, 1}, 2), "WRSIDataDir, " & Dir})
+        WRSI.readRegions()
+        WRSI.UserModelSettings.AnalysisRegion = "tiny"
+        Dim frm As New frmViewDrySpells
+        Run(frm, "frmViewDrySpells_Load")
+        frm.cmbRegion.SelectedItem = "Tiny"
+        frm.txtThreshold.Text = ""
+        Dim asked As String = Nothing
+        Answering(Sub(f)
+                      asked = f.Text & "|" & CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                      f.Close()
+                  End Sub, Sub() Run(frm, "btnViewSpells_Click"), answerMessageBoxes:=True)
+        Assert.Equal("GeoCLIM Error|Please enter a numeric threshold.", asked)
+    End Sub
+
+    <Fact>
     Public Sub ClimatologicalSOS_WithOwnAverages_WritesTheFourGrids()
         ' Cell 1 is wet in dekads 10 to 20, cell 2 in dekads 30 to 3 across the year end; PET is
         ' 40 throughout, so rain of 50 is above half PET and above PET.
