@@ -478,6 +478,7 @@ Public Class frmViewGeoCLIMdata
                             For Each infile As String In fileList
                                 Dim outfile As String = ZipFolder & Path.GetFileName(infile)
                                 System.IO.File.Copy(infile, outfile)
+                                If infile.EndsWith(".bil") Then numFilesCopied = numFilesCopied + 1
                             Next
                             Dim ZipClass As New frmZipUp
                             ZipClass.autocalled = True
@@ -488,7 +489,7 @@ Public Class frmViewGeoCLIMdata
                             ZipClass.ShowDialog()
                             Directory.Delete(ZipFolder, True)   ' remove temporary directory
                             Dim nexportedfiles As Integer = ListView1.SelectedItems.Count
-                            If numFilesCopied > 0 Then MsgBox(numFilesCopied & " Data bil files exported to " & vbCrLf & "'" & FolderBrowserDialog1.SelectedPath & "'", MsgBoxStyle.Information)
+                            If numFilesCopied > 0 Then MsgBox(numFilesCopied & " Data bil files exported to " & vbCrLf & "'" & SaveFileDialog1.FileName & "'", MsgBoxStyle.Information)
 
                         End If
                     ElseIf f.rbtnNetCDF.Checked Then
