@@ -7,10 +7,10 @@ Public Class frmZipFiles
     Public ImageListArray As String(,)
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
-        SaveFileDialog1.CheckFileExists = True
+        SaveFileDialog1.CheckFileExists = False
         SaveFileDialog1.Title = "Please specfy a zip output File"
         SaveFileDialog1.Filter = "Zip File (*.zip)|*.zip|All files (*.*)|*.*"
-        SaveFileDialog1.CheckFileExists = True
+        SaveFileDialog1.CheckFileExists = False
         SaveFileDialog1.OverwritePrompt = True
         If (txtZip.Text <> "") Then
             SaveFileDialog1.InitialDirectory = txtZip.Text
@@ -36,6 +36,7 @@ Public Class frmZipFiles
         Me.ImageListFile = ImageListBuilder.filename
         txtListFile.Text = Me.ImageListFile
         Me.ImageListArray = ImageListBuilder.listarray
+        ImageListBuilder.Dispose()
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
