@@ -86,9 +86,10 @@ Public Class frmTextEditor
                     End If
                 End If
 
-                ' Neither pps command is a Case below. After the marker file is written or
-                ' removed, the same text falls through to Case Else and is passed to a batch run.
+                ' Both pps commands have an empty Case below, so after the marker file is
+                ' written or removed nothing else runs.
                 Select Case RichTextBox1.Text.ToLower
+                    Case "activate pps correction", "deactivate pps correction"
                     Case "split envi file"
                         Dim SplitEnviForm As New frmReadandsplitenvi
                         SplitEnviForm.ShowDialog()
@@ -372,8 +373,9 @@ Public Class frmTextEditor
         Dim ok As Integer = PromptToSaveIfNecessary()
         If Not ok = vbCancel Then
             currentFile = ""
-            Me.Text = "GeoCLIM Batch Text Editor - Untitled"
             RichTextBox1.Text = ""
+            TextChanged = False
+            Me.Text = "GeoCLIM Batch Text Editor - Untitled"
         End If
     End Sub
 
@@ -626,13 +628,15 @@ Public Class frmTextEditor
     ''' </summary>
     Private Sub cmdComboBoxSelectOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim myregion As String = cmbComboBox.SelectedItem
-        If myregion.Contains(" ") Then
-            myregion = Chr(34) & myregion & Chr(34)
+        If myregion IsNot Nothing Then
+            If myregion.Contains(" ") Then
+                myregion = Chr(34) & myregion & Chr(34)
+            End If
+            ' Going through the clipboard replaces whatever the user had copied. Paste puts the text
+            ' at the caret, over any selection.
+            Clipboard.SetText(myregion)
+            RichTextBox1.Paste()
         End If
-        ' Going through the clipboard replaces whatever the user had copied. Paste puts the text
-        ' at the caret, over any selection.
-        Clipboard.SetText(myregion)
-        RichTextBox1.Paste()
         ' Removes the shared combo box from frmInput2 so that the next picker can add it again.
         frmInput2.Controls.Clear()
         frmInput2.Close()
@@ -652,7 +656,7 @@ Public Class frmTextEditor
             Clipboard.SetText(DateFormatTypes(cmbComboBox.SelectedIndex + 1))
             RichTextBox1.Paste()
         End If
-        ' The format picker adds its 25 entries without clearing first, so they are removed here.
+        ' The format picker's 25 entries are removed here.
         cmbComboBox.Items.Clear()
         frmInput2.Controls.Clear()
         frmInput2.Close()
@@ -742,6 +746,7 @@ Public Class frmTextEditor
     ''' </summary>
     Private Sub frmInput2Closing_Click(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         frmInput2.Controls.Clear()
+        RemoveHandler frmInput2.FormClosing, AddressOf frmInput2Closing_Click
     End Sub
 
     ''' <summary>
@@ -857,6 +862,7 @@ Public Class frmTextEditor
         DateFormatDescriptions(25) = "1-to-3-digit Julian day (1-366) [Averages]"
 
         ' GetUpperBound(0) is 25, so the loop adds entries 1 to 25 and skips slot 0.
+        cmbComboBox.Items.Clear()
         For index = 1 To DateFormatDescriptions.GetUpperBound(0)
             cmbComboBox.Items.Add(DateFormatDescriptions(index))
         Next index
