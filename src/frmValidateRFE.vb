@@ -20,6 +20,9 @@ Public Class frmValidateRFE
         ElseIf cmbDelimiter.SelectedIndex = -1 Then
             MsgBox("Please specify a delimitier before proceeding", MsgBoxStyle.Exclamation, "Missing Parameters")
             cmbDelimiter.DroppedDown = True
+        ElseIf Not IsNumeric(txtMissingFrom.Text) OrElse Not IsNumeric(txtMissingTo.Text) Then
+            MsgBox("Please specify numeric missing values before proceeding", MsgBoxStyle.Exclamation, "Missing Parameters")
+            txtMissingFrom.Focus()
         Else
             Dim newform As New ConsoleWindow
             newform.processfunction = "validate1rfe"
