@@ -25,7 +25,10 @@ Partial Public Class frmSpatialDataViewer
             ' A blank 10 x 10 bitmap replaces the old image before the new raster is loaded.
             Dim bmp As New Bitmap(10, 10)
             Dim g As Graphics = Graphics.FromImage(bmp)
+            g.Dispose()
+            Dim oldImage As Image = PictureBox1.Image
             PictureBox1.Image = bmp
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             If frmRasteropen.ColorTableName <> "" Then
                 LoadImage2(Me, frmRasteropen.ImageName, frmRasteropen.ImageType, frmRasteropen.ColorTableName)
             Else
@@ -35,6 +38,7 @@ Partial Public Class frmSpatialDataViewer
             End If
             PictureBox1.Refresh()
         End If
+        frmRasteropen.Dispose()
     End Sub
 
     Private Sub ToolStripButtonDisplayVector_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonDisplayVector.Click
@@ -64,6 +68,8 @@ Partial Public Class frmSpatialDataViewer
             Dim MapOnTopOfDisplay As VectorMapSet = VectorMaps(NumberOfVectorMaps)
             ZoomMapExtent(Me, MapOnTopOfDisplay)
         End If
+        frmVectorMopen.Dispose()
+        frmVectorClass.Dispose()
     End Sub
 
     Private Sub ToolStripMenuItemMoveUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemMoveUp.Click
