@@ -248,7 +248,10 @@ Partial Public Class frmSpatialDataViewer
                     ContainsImage = False
                     b = New Bitmap(10, 10)
                     graphics2 = Graphics.FromImage(b)
+                    graphics2.Dispose()
+                    Dim oldImage As Image = Me.PictureBox1.Image
                     Me.PictureBox1.Image = b
+                    If oldImage IsNot Nothing Then oldImage.Dispose()
                     imgType = gisTypes.ImageType.image
 
                     Dim CLRFile As String
