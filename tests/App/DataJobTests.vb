@@ -217,6 +217,8 @@ Public Class DataJobTests
         Dim step3 As frmBatchAssist3 = WRSI.BatchAssistStep3
         WRSI.BatchAssistStep1.optValidateRFE.Checked = True
         Run(WRSI.BatchAssistStep1, "cmdNext_Click")
+        ' Step 2 is one shared instance, and an earlier test may have left another interval chosen.
+        WRSI.BatchAssistStep2b.cmbTimeInterval.SelectedIndex = 2
         Run(WRSI.BatchAssistStep2b, "cmdNext_Click")
         Assert.Equal({"rain_dekadal"}, step3.cmbClimateDatasets.Items.Cast(Of String)().ToArray())
         step3.cmbClimateDatasets.SelectedItem = "rain_dekadal"
