@@ -68,31 +68,28 @@ Public Class AnalysisToolTests
 
     <Fact>
     Public Sub PercentOfOther_EpsilonZero_WritesAZeroDenominatorAsMissing()
-        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region", {"DefaultMapFile, " & Dir & "none.shp"})
-        WRSI.readRegions()
-        WRSI.UserModelSettings.AnalysisRegion = "tiny"
-        Dim frm As New frmPercentOfOther
-        frm.txtNumerator.Text = WriteGrid("num.bil", New Short() {10, 5, 0}, 3)
-        frm.txtDenominator.Text = WriteGrid("den.bil", New Short() {40, 0, 0}, 3)
-        frm.txtEpsilon.Text = "0"
-        frm.txtOutput.Text = Dir & "pct.bil"
-        Run(frm, "btnOK_Click")
-        Assert.Equal(New Single() {25, -9999, -9999}, ReadGrid(Dir & "pct.bil"))
+        Assert.Equal(New Single() {25, -9999, -9999}, PercentOfOther({10, 5, 0}, {40, 0, 0}, "0"))
     End Sub
 
     <Fact>
     Public Sub PercentOfOther_MissingCells_AreWrittenAsMissing()
+        ' Epsilon 1 and missing value -9999 as the form opens: 11 * 100 / 41 is 26.8.
+        Assert.Equal(New Single() {27, -9999, -9999}, PercentOfOther({10, -9999, 5}, {40, -9999, -9999}))
+    End Sub
+
+    ''' <summary>Runs Percent of Other on two one-row grids, in a region without a map, and returns its output.</summary>
+    Private Function PercentOfOther(ByVal num() As Short, ByVal den() As Short, Optional ByVal epsilon As String = Nothing) As Single()
         File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region", {"DefaultMapFile, " & Dir & "none.shp"})
         WRSI.readRegions()
         WRSI.UserModelSettings.AnalysisRegion = "tiny"
         Dim frm As New frmPercentOfOther
-        frm.txtNumerator.Text = WriteGrid("num.bil", New Short() {10, -9999, 5}, 3)
-        frm.txtDenominator.Text = WriteGrid("den.bil", New Short() {40, -9999, -9999}, 3)
+        frm.txtNumerator.Text = WriteGrid("num.bil", num, 3)
+        frm.txtDenominator.Text = WriteGrid("den.bil", den, 3)
+        If epsilon IsNot Nothing Then frm.txtEpsilon.Text = epsilon
         frm.txtOutput.Text = Dir & "pct.bil"
         Run(frm, "btnOK_Click")
-        ' Epsilon 1 and missing value -9999 as the form opens: 11 * 100 / 41 is 26.8.
-        Assert.Equal(New Single() {27, -9999, -9999}, ReadGrid(Dir & "pct.bil"))
-    End Sub
+        Return ReadGrid(Dir & "pct.bil")
+    End Function
 
     <Fact>
     Public Sub ReadLGP_RegionDefault_IsNotFoundWhenTheRegionNamesNoLGPGrid()
