@@ -1,5 +1,5 @@
 ' Part of the Windisp2Bil stand-in (see wd2bilconvClass.vb): the component's WinDisp header type.
-' GeoCLIM only declares a variable of it (GeoCLIMmainForm.4.vb) and reads nothing from it.
+' GeoCLIM only declares a variable of it (GeoCLIMmainForm.RegionAndImportMenus.vb) and reads nothing from it.
 
 Public Class WindispHeaderType
 End Class
