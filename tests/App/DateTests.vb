@@ -4,7 +4,8 @@ Imports gisfunctions
 Imports gisfunctions.gisTypes
 
 ''' <summary>
-''' Date arithmetic, date file names and the other small jobs of issue 7.
+''' Date arithmetic, date file names, the download date bracket, octads summed from daily grids,
+''' zipping a file and the saved graphing environment.
 ''' </summary>
 Public Class DateTests
     Implements IDisposable
