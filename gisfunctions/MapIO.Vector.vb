@@ -209,7 +209,7 @@ Partial Public Class MapIO
                 Dim nv As Integer = aMap.featureNumberOfVertices(i)
                 If nv = 0 Then
                     w.Write(0)
-                ElseIf shpType = 1 Then
+                ElseIf shpType = ShapeType.pntShp Then
                     w.Write(1)
                     w.Write(aMap.FeatureVertices(1, aMap.featureIndex(i)))
                     w.Write(aMap.FeatureVertices(2, aMap.featureIndex(i)))
@@ -219,7 +219,7 @@ Partial Public Class MapIO
                     Dim xs = Enumerable.Range(v0, nv).Select(Function(v) aMap.FeatureVertices(1, v)).ToArray()
                     Dim ys = Enumerable.Range(v0, nv).Select(Function(v) aMap.FeatureVertices(2, v)).ToArray()
                     w.Write(xs.Min()) : w.Write(ys.Min()) : w.Write(xs.Max()) : w.Write(ys.Max())
-                    If shpType <> 8 Then
+                    If shpType <> ShapeType.MultiPntShp Then
                         w.Write(aMap.featureNumberOfSubFeatures(i))
                         w.Write(nv)
                         For p As Integer = 1 To aMap.featureNumberOfSubFeatures(i)
@@ -411,7 +411,7 @@ Partial Public Class MapIO
     ''' feature is its own record (lines with a negative count).
     ''' </summary>
     Public Shared Sub write_bna(ByVal aMap As VectorMapSet, ByVal filename As String)
-        Dim polygon As Boolean = aMap.MapFeaturesType Mod 10 = 5
+        Dim polygon As Boolean = aMap.MapFeaturesType Mod 10 = ShapeType.PolyShp
         Using w As New StreamWriter(filename)
             For i As Integer = 1 To aMap.NumFeatures
                 Dim head As String = """" & aMap.Featurenames(1, i) & """,""" & aMap.Featurenames(2, i) & ""","
