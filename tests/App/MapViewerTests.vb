@@ -102,8 +102,8 @@ Public Class MapViewerTests
 
         Dim map As VectorMapSet = frm.VectorMaps(1)
         Assert.Equal(3, map.NumFeatures)
-        Assert.Equal({5.0, 5.0, 10.0, 10.0, 5.0}, {1, 2, 3, 4, 5}.Select(Function(v) CDbl(map.FeatureVertices(1, v))).ToArray())
-        Assert.Equal({5.0, 10.0, 10.0, 5.0, 5.0}, {1, 2, 3, 4, 5}.Select(Function(v) CDbl(map.FeatureVertices(2, v))).ToArray())
+        Assert.Equal({5.0, 5.0, 10.0, 10.0, 5.0}, {1, 2, 3, 4, 5}.Select(Function(v) map.FeatureVertices(1, v)).ToArray())
+        Assert.Equal({5.0, 10.0, 10.0, 5.0, 5.0}, {1, 2, 3, 4, 5}.Select(Function(v) map.FeatureVertices(2, v)).ToArray())
         Assert.Equal({1, 6}, {map.featureIndex(1), map.featureIndex(2)})
         Assert.Equal(11, map.featureIndex(3))
         Assert.Equal(CDbl(CSng(GraphicFuncsFree.GeoXfree(100, frm))), map.FeatureVertices(1, 11))
