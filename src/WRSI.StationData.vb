@@ -31,14 +31,14 @@ Partial Module WRSI
         Dim rasml_monthnumdate As MonthDate
         Dim rawmindek, rawmaxdek As Integer
         Dim rawmial As Integer
-        Dim ramam As ADate
-        Dim rasml_ramam As ADate
+        Dim bracketdayfrom As ADate
+        Dim bracketdayto As ADate
         Dim yearval As Integer
         Dim rainydataarray(,) As Single
         Dim chardatelength As Integer
-        Dim pentdatenfo As PentadDate
-        Dim pramenp As PentadDate
-        Dim mmnfo As MonthDate
+        Dim bracketpentadto As PentadDate
+        Dim bracketpentadfrom As PentadDate
+        Dim bracketmonthfrom As MonthDate
         Dim longitude_array(,) As Double
         Dim stationnames_array() As String
         Dim stationid_array() As String
@@ -470,31 +470,31 @@ Partial Module WRSI
         If anIREstructure.IRE_DAY Then
             ' In daily and pentad mode, the day or pentad number travels in the Dekad field of the
             ' date bracket.
-            ramam.Day = anIREstructure.DATEBRACKETfrom.Dekad
-            ramam.Month = anIREstructure.DATEBRACKETfrom.Month
-            ramam.Year = anIREstructure.DATEBRACKETfrom.Year
-            rasml_ramam.Day = anIREstructure.DATEBRACKETto.Dekad
-            rasml_ramam.Month = anIREstructure.DATEBRACKETto.Month
-            rasml_ramam.Year = anIREstructure.DATEBRACKETto.Year
+            bracketdayfrom.Day = anIREstructure.DATEBRACKETfrom.Dekad
+            bracketdayfrom.Month = anIREstructure.DATEBRACKETfrom.Month
+            bracketdayfrom.Year = anIREstructure.DATEBRACKETfrom.Year
+            bracketdayto.Day = anIREstructure.DATEBRACKETto.Dekad
+            bracketdayto.Month = anIREstructure.DATEBRACKETto.Month
+            bracketdayto.Year = anIREstructure.DATEBRACKETto.Year
         ElseIf anIREstructure.IRE_PENTAD Then
-            pramenp.Pentad = anIREstructure.DATEBRACKETfrom.Dekad
-            pramenp.Month = anIREstructure.DATEBRACKETfrom.Month
-            pramenp.Year = anIREstructure.DATEBRACKETfrom.Year
-            pentdatenfo.Pentad = anIREstructure.DATEBRACKETto.Dekad
-            pentdatenfo.Month = anIREstructure.DATEBRACKETto.Month
-            pentdatenfo.Year = anIREstructure.DATEBRACKETto.Year
+            bracketpentadfrom.Pentad = anIREstructure.DATEBRACKETfrom.Dekad
+            bracketpentadfrom.Month = anIREstructure.DATEBRACKETfrom.Month
+            bracketpentadfrom.Year = anIREstructure.DATEBRACKETfrom.Year
+            bracketpentadto.Pentad = anIREstructure.DATEBRACKETto.Dekad
+            bracketpentadto.Month = anIREstructure.DATEBRACKETto.Month
+            bracketpentadto.Year = anIREstructure.DATEBRACKETto.Year
         ElseIf anIREstructure.IRE_MONTH Or anIREstructure.IRE_MONTHTODEKAD Then
-            mmnfo.Month = anIREstructure.DATEBRACKETfrom.Month
-            mmnfo.Year = anIREstructure.DATEBRACKETfrom.Year
+            bracketmonthfrom.Month = anIREstructure.DATEBRACKETfrom.Month
+            bracketmonthfrom.Year = anIREstructure.DATEBRACKETfrom.Year
             rasml_monthnumdate.Month = anIREstructure.DATEBRACKETto.Month
             rasml_monthnumdate.Year = anIREstructure.DATEBRACKETto.Year
         End If
         If anIREstructure.IRE_DAY Then
             ' daysinbracket is counted in units of the chosen period. The loop below runs from 0
             ' to this value inclusive, so both ends of the bracket get a file.
-            daysinbracket = Subtract2Days(rasml_ramam, ramam)
+            daysinbracket = Subtract2Days(bracketdayto, bracketdayfrom)
         ElseIf anIREstructure.IRE_PENTAD Then
-            daysinbracket = Subtract2Pentads(pentdatenfo, pramenp)
+            daysinbracket = Subtract2Pentads(bracketpentadto, bracketpentadfrom)
         ElseIf anIREstructure.IRE_DEKAD Then
             daysinbracket = Subtract2Dekads(bracketdtto, bracketdtfrom)
         ElseIf anIREstructure.IRE_MONTH Or anIREstructure.IRE_MONTHTODEKAD Then
@@ -524,11 +524,11 @@ Partial Module WRSI
 
             ReDim tempdtimagestr(0)
             If anIREstructure.IRE_DAY Then
-                dekdate = AddDays(ramam, k)
+                dekdate = AddDays(bracketdayfrom, k)
                 aday = dekdate.Day
                 tempdtimagestr(0) = "BEGIN DAY " & dekdate.Year & "/" & dekdate.Month & "/" & dekdate.Day
             ElseIf anIREstructure.IRE_PENTAD Then
-                pentaddate = AddPentads(pramenp, k)
+                pentaddate = AddPentads(bracketpentadfrom, k)
                 ' aday is used as the first index into rainydataarray. It must fall within the 72
                 ' pentads, 36 dekads or 12 months that each row can hold.
                 aday = YMP2PT(pentaddate)
@@ -538,7 +538,7 @@ Partial Module WRSI
                 aday = YMK2EK(jdekdate)
                 tempdtimagestr(0) = "BEGIN DEKAD " & jdekdate.Year & "/" & jdekdate.Month & "/" & jdekdate.Dekad
             ElseIf anIREstructure.IRE_MONTH Or anIREstructure.IRE_MONTHTODEKAD Then
-                monthdate = AddMonths(mmnfo, k)
+                monthdate = AddMonths(bracketmonthfrom, k)
                 aday = monthdate.Month
                 tempdtimagestr(0) = "BEGIN MONTH " & monthdate.Year & "/" & monthdate.Month
             End If
