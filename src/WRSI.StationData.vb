@@ -28,9 +28,9 @@ Partial Module WRSI
         Dim dek1start As ADate
         Dim omdek1start As MonthDate
         Dim curmonth As MonthDate
-        Dim rasml_monthnumdate As MonthDate
+        Dim latestmonth As MonthDate
         Dim rawmindek, rawmaxdek As Integer
-        Dim rawmial As Integer
+        Dim rawcurmonth As Integer
         Dim bracketdayfrom As ADate
         Dim bracketdayto As ADate
         Dim yearval As Integer
@@ -92,7 +92,7 @@ Partial Module WRSI
             Dim rawmonth_array() As Integer
             Dim rawyear_array() As Integer
             Dim pre_chararray() As String
-            Dim stationume As Integer
+            Dim numericmonth As Integer
             Dim tempmonthnumberMonthDate As MonthDate
             ReDim StationNames(numcolnfields)
             For k = 1 To rs.NumHdrLines
@@ -128,7 +128,7 @@ Partial Module WRSI
                         ' middle date part parses as a number, every row is read as a numeric
                         ' month; otherwise every row goes through MonthStringToNumeric.
                         Try
-                            stationume = pre_chararray(1)
+                            numericmonth = pre_chararray(1)
                             IS_array = True
                         Catch ex As Exception
                             IS_array = False
@@ -165,28 +165,28 @@ Partial Module WRSI
             'Find the earliest and the latest month in the data
             omdek1start.Month = 12
             omdek1start.Year = 30000
-            rasml_monthnumdate.Month = 1
-            rasml_monthnumdate.Year = 1800
+            latestmonth.Month = 1
+            latestmonth.Year = 1800
             ' The minimum starts at a month far in the future and the maximum at one far in the
             ' past, so the first real month replaces both. A month is counted as year*12+month, so
             ' March 2020 is 2020*12+3 = 24243.
             rawmindek = omdek1start.Year * 12 + omdek1start.Month
-            rawmaxdek = rasml_monthnumdate.Year * 12 + rasml_monthnumdate.Month
+            rawmaxdek = latestmonth.Year * 12 + latestmonth.Month
             For i = 1 To rainfall_numstations
-                rawmial = curmonth.Year * 12 + curmonth.Month
+                rawcurmonth = curmonth.Year * 12 + curmonth.Month
                 curmonth.Month = rawmonth_array(i)
                 curmonth.Year = rawyear_array(i)
-                rawmial = curmonth.Year * 12 + curmonth.Month
-                If rawmial > rawmaxdek Then
-                    rasml_monthnumdate.Year = curmonth.Year
-                    rasml_monthnumdate.Month = curmonth.Month
+                rawcurmonth = curmonth.Year * 12 + curmonth.Month
+                If rawcurmonth > rawmaxdek Then
+                    latestmonth.Year = curmonth.Year
+                    latestmonth.Month = curmonth.Month
                 End If
-                If rawmial < rawmindek Then
+                If rawcurmonth < rawmindek Then
                     omdek1start.Year = curmonth.Year
                     omdek1start.Month = curmonth.Month
                 End If
                 rawmindek = omdek1start.Year * 12 + omdek1start.Month
-                rawmaxdek = rasml_monthnumdate.Year * 12 + rasml_monthnumdate.Month
+                rawmaxdek = latestmonth.Year * 12 + latestmonth.Month
             Next i
             ' Both ends are counted. January to March of one year gives 3 months.
             totmonths = rawmaxdek - rawmindek + 1
@@ -486,8 +486,8 @@ Partial Module WRSI
         ElseIf anIREstructure.IRE_MONTH Or anIREstructure.IRE_MONTHTODEKAD Then
             bracketmonthfrom.Month = anIREstructure.DATEBRACKETfrom.Month
             bracketmonthfrom.Year = anIREstructure.DATEBRACKETfrom.Year
-            rasml_monthnumdate.Month = anIREstructure.DATEBRACKETto.Month
-            rasml_monthnumdate.Year = anIREstructure.DATEBRACKETto.Year
+            latestmonth.Month = anIREstructure.DATEBRACKETto.Month
+            latestmonth.Year = anIREstructure.DATEBRACKETto.Year
         End If
         If anIREstructure.IRE_DAY Then
             ' daysinbracket is counted in units of the chosen period. The loop below runs from 0
