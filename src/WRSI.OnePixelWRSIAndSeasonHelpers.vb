@@ -862,16 +862,16 @@ fileErr:
 
         Dim afname As String
         Dim afile As FileStream
-        Dim ano34_des As StreamWriter
+        Dim deswriter As StreamWriter
 
         ' The .des file sits beside the data file with the extension replaced. Example: rain.bil
         ' gives rain.des.
         afname = Path.GetDirectoryName(abilfname) & "\" & Path.GetFileNameWithoutExtension(abilfname) & ".des"
         afile = New FileStream(afname, FileMode.Create, FileAccess.Write, FileShare.Read)
-        ano34_des = New StreamWriter(afile)
+        deswriter = New StreamWriter(afile)
         ' Any existing .des file is overwritten with this single line.
-        ano34_des.WriteLine("TimeInterval " & aTimeInterval.ToString)
-        ano34_des.Close()
+        deswriter.WriteLine("TimeInterval " & aTimeInterval.ToString)
+        deswriter.Close()
         Return True
 
     End Function
