@@ -143,11 +143,9 @@ Partial Module WRSI
 
         Dim osfilefs As IO.FileStream
         Dim ossw As IO.StreamWriter
-        Dim slh As String
-        slh = outputfile
         ' Any existing file at outputfile is replaced. If the dataset has no name or folder, the
         ' file is left empty.
-        osfilefs = New IO.FileStream(slh, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Read)
+        osfilefs = New IO.FileStream(outputfile, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Read)
         ossw = New IO.StreamWriter(osfilefs)
 
         If (aclimatedataset.DatasetName <> "") And (aclimatedataset.DataFolder <> "") Then
