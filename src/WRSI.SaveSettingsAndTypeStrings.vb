@@ -418,7 +418,7 @@ Partial Module WRSI
 
                 ' The dekad is split into two sub-steps, each limited by the water left after the
                 ' one before. crop_c1 and crop_c2 weight their ET into the dekad's AET.
-                AET = (crop_c1 * CSng(aeti) + crop_c2 * CSng(aeti2))
+                AET = (crop_c1 * aeti + crop_c2 * aeti2)
                 ' Soil water is worked out again from the value at the start of the dekad, not
                 ' from what the sub-steps left. Any excess above the water-holding capacity is
                 ' clipped off, and the result is floored at 0.
