@@ -68,11 +68,11 @@ Partial Module WRSI
                 ' A season that crosses the year end wraps by 36 dekads, and 18 dekads are added
                 ' beyond the season's own span. For example, initialDekad 30 and finalDekad 6 give
                 ' 6 + 36 - 30 + 18 = 30 dekads.
-                numDekads = CInt(aRegionSet.finalDekad) + 36 - CInt(aRegionSet.initialDekad) + 18
+                numDekads = aRegionSet.finalDekad + 36 - aRegionSet.initialDekad + 18
             Else
                 ' This is the same span for a season within one year. For example, initialDekad 10
                 ' and finalDekad 25 give 25 - 10 + 18 = 33 dekads.
-                numDekads = CInt(aRegionSet.finalDekad) - CInt(aRegionSet.initialDekad) + 18
+                numDekads = aRegionSet.finalDekad - aRegionSet.initialDekad + 18
             End If
             Dim LastDateOfRain As DekDate
             Dim FirstDateOfRain As DekDate
@@ -142,9 +142,9 @@ Partial Module WRSI
             If aRegionSet.finalDekad < aRegionSet.initialDekad Then
                 ' The wrap rule matches the dekadal branch. The count stays in dekads here and is
                 ' only turned into pentads through the dates below.
-                numDekads = CInt(aRegionSet.finalDekad) + 36 - CInt(aRegionSet.initialDekad) + 18
+                numDekads = aRegionSet.finalDekad + 36 - aRegionSet.initialDekad + 18
             Else
-                numDekads = CInt(aRegionSet.finalDekad) - CInt(aRegionSet.initialDekad) + 18
+                numDekads = aRegionSet.finalDekad - aRegionSet.initialDekad + 18
             End If
             Dim LastDateOfRainD As DekDate
             Dim FirstDateOfRainD As DekDate
@@ -265,9 +265,9 @@ Partial Module WRSI
 
             Dim numDekads As Integer
             If aRegionSet.finalDekad < aRegionSet.initialDekad Then
-                numDekads = CInt(aRegionSet.finalDekad) + 36 - CInt(aRegionSet.initialDekad) + 18
+                numDekads = aRegionSet.finalDekad + 36 - aRegionSet.initialDekad + 18
             Else
-                numDekads = CInt(aRegionSet.finalDekad) - CInt(aRegionSet.initialDekad) + 18
+                numDekads = aRegionSet.finalDekad - aRegionSet.initialDekad + 18
             End If
             Dim LastDateOfRain As DekDate
             Dim FirstDateOfRain As DekDate
@@ -327,9 +327,9 @@ Partial Module WRSI
 
             Dim numDekads As Integer
             If aRegionSet.finalDekad < aRegionSet.initialDekad Then
-                numDekads = CInt(aRegionSet.finalDekad) + 36 - CInt(aRegionSet.initialDekad) + 18
+                numDekads = aRegionSet.finalDekad + 36 - aRegionSet.initialDekad + 18
             Else
-                numDekads = CInt(aRegionSet.finalDekad) - CInt(aRegionSet.initialDekad) + 18
+                numDekads = aRegionSet.finalDekad - aRegionSet.initialDekad + 18
             End If
             Dim LastDateOfRainD As DekDate
             Dim FirstDateOfRainD As DekDate
