@@ -537,7 +537,7 @@ Partial Module WRSI
         Dim foundStart As Boolean, foundEnd As Boolean
         Dim iij As Integer
         Dim bx_irecords0 As Double, bx_irecords1 As Double
-        Dim records_istartDown As Integer
+        Dim recordcount As Integer
         Dim jjj As Integer
 
         '-------------------------------------------
@@ -584,9 +584,9 @@ Partial Module WRSI
             ReadPET_cube(2000, bigWBsetClim, PETdataset, True, True, False, -9999, useUserDefinedData)
         End If
         ' Determine how many records (pixels) are in the cube
-        records_istartDown = bigWBsetClim.wrsi_grid.GetUpperBound(0) + 1 'number of records
-        ReDim ibx2(records_istartDown - 1) 'index of the dekad with the lowest rainfall for each pixel
-        For ii = 0 To records_istartDown - 1  ' for each record
+        recordcount = bigWBsetClim.wrsi_grid.GetUpperBound(0) + 1 'number of records
+        ReDim ibx2(recordcount - 1) 'index of the dekad with the lowest rainfall for each pixel
+        For ii = 0 To recordcount - 1  ' for each record
             ' 32767 is the largest Short, so the first dekad always passes. Because the test is
             ' <=, ties pick the last driest dekad.
             bx_irecords1 = 32767
@@ -764,7 +764,7 @@ Partial Module WRSI
         ' The mask is read only after the calculation; pixels outside it are zeroed in all four
         ' maps.
         ReadMask(True, bigWBsetClim, UserModelSettings, True, "", "")
-        For k = 0 To records_istartDown - 1
+        For k = 0 To recordcount - 1
             If bigWBsetClim.mask_grid(k) = 0 Then
                 climsos_grid(k) = 0
                 climeos_grid(k) = 0
