@@ -215,9 +215,7 @@ TestWithNewRegion:
 
         sr.Close()
         Dim aRes() As String = FixLineArguments(aString, " ") 'Get the last line and split it by spaces
-        Dim LastLogID As Long
-        LastLogID = CLng(aRes(0))
-        Return LastLogID
+        Return CLng(aRes(0))
 
     End Function
 
