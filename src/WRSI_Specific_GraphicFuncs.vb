@@ -75,9 +75,7 @@ Module WRSI_Specific_GraphicFuncs
     ''' </summary>
     Public Function FlipScreenCoord(ByVal acoord As Single) As Single
         'used to flip the screen coords
-        Dim flippedcoord As Single
-        flippedcoord = maxScreenY - acoord
-        Return flippedcoord
+        Return maxScreenY - acoord
     End Function
 
 
