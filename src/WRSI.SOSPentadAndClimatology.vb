@@ -44,7 +44,7 @@ Partial Module WRSI
         Const daysFilledOnceStarted As Integer = 6
         Dim dekadDateNeedToRestartFrom As DekDate
         Dim pentadNeedToRestartFrom As PentadDate
-        Dim tmp001 As Integer
+        Dim sosclimyear As Integer
 
         ' 160 is the "no SOS yet" marker for sos_grid. Every in-mask pixel starts here and returns
         ' here whenever the water balance restarts. Any other value means an SOS has been fixed
@@ -297,19 +297,19 @@ Partial Module WRSI
                         SOSfromClimForOneYearanom = 1
                         sosStartingPentad = Nothing
                     Else
-                        tmp001 = year
+                        sosclimyear = year
                         ' When the search start pentad lies after the final pentad, the season
                         ' spans the year end. A climatological SOS numbered below the search start
                         ' then belongs to the next year.
                         If SearchForSOSdowntoThisPentad_PT > DoNotSearchDownToThisPentad Then
                             If awbset.sosclim_grid(k) < SearchForSOSdowntoThisPentad_PT Then
-                                tmp001 = year + 1
+                                sosclimyear = year + 1
                             Else
-                                tmp001 = year
+                                sosclimyear = year
                             End If
                         End If
 
-                        sosStartingPentad = DateFunctions.PT2YMP(awbset.sosclim_grid(k), tmp001)
+                        sosStartingPentad = DateFunctions.PT2YMP(awbset.sosclim_grid(k), sosclimyear)
 
                         ' Offset of the climatological SOS from the first searched pentad, in the
                         ' same index space as i.
