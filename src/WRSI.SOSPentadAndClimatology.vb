@@ -522,7 +522,7 @@ Partial Module WRSI
         Dim climsos_grid() As Byte
         Dim climlgp_grid() As Byte
         Dim climeos_grid() As Byte
-        Dim pppt As Integer
+        Dim cubedekad As Integer
         Dim pet_grid() As Short
         Dim ppt_grid() As Short, pet_grid_short() As Short, ibx2() As Integer
         Dim legacyPETdata As ClimateDataset
@@ -610,7 +610,7 @@ Partial Module WRSI
         For k = 0 To ibx2.Length - 1
             'this sets up the dekadal spread for each pixel based on where its lowest ppt dekad was
             bx_irecords0 = ibx2(k)
-            pppt = bx_irecords0
+            cubedekad = bx_irecords0
 
             'This code builds up ppt and PET series starting at the driest dekad
             '---------------------------------------------------------------------------------------------
@@ -618,11 +618,11 @@ Partial Module WRSI
                 ' The series is rotated to start at the driest dekad so the wet season is not
                 ' split by the year end. With the driest dekad at cube index 30, j = 10 reads
                 ' index 4 (dekad 5).
-                pppt = bx_irecords0 + j
-                If pppt > 35 Then pppt = pppt - 36 ' wraps around the year
+                cubedekad = bx_irecords0 + j
+                If cubedekad > 35 Then cubedekad = cubedekad - 36 ' wraps around the year
 
-                ppt_grid(j) = bigWBsetClim.ppt_cube(k, pppt)
-                pet_grid_short(j) = bigWBsetClim.pet_cube(k, pppt)
+                ppt_grid(j) = bigWBsetClim.ppt_cube(k, cubedekad)
+                pet_grid_short(j) = bigWBsetClim.pet_cube(k, cubedekad)
 
                 ' Math.Round rounds halves to even: PET 7 gives 4 and PET 5 gives 2. With
                 ' smoothing this half-PET is replaced by PET times PETfactor.
