@@ -40,7 +40,7 @@ Partial Public Class frmBatchAssist3
                 Dim msg As Integer = MsgBox("Are You sure that the grid files have no prefix?", MsgBoxStyle.YesNo, "Missing Information")
                 ' MsgBox returns 7 for No. No sends the user back to the prefix box, and Yes
                 ' carries on with an empty prefix.
-                If msg = 7 Then
+                If msg = MsgBoxResult.No Then
                     txtGridPrefix.Focus()
                     Exit Sub
                 End If
@@ -85,7 +85,7 @@ Partial Public Class frmBatchAssist3
 
             If txtStationPrefix.Text = "" Then
                 Dim msg As Integer = MsgBox("Are You sure that the station files have no prefix?", MsgBoxStyle.YesNo, "Missing Information")
-                If msg = 7 Then
+                If msg = MsgBoxResult.No Then
                     txtStationPrefix.Focus()
                     Exit Sub
                 End If
@@ -235,7 +235,7 @@ Partial Public Class frmBatchAssist3
 
                 If txtOutputPrefix.Text = "" Then
                     Dim msg As Integer = MsgBox("Are You sure that the output files have no prefix?", MsgBoxStyle.YesNo, "Missing Information")
-                    If msg = 7 Then
+                    If msg = MsgBoxResult.No Then
                         txtOutputPrefix.Focus()
                         Exit Sub
                     End If
