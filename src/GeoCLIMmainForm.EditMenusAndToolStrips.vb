@@ -658,9 +658,9 @@ Partial Public Class GeoCLIMmainForm
 
     Private Sub MenuItemNetCDFfromBil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemNetCDFfromBil.Click
         Dim commandstring As String = Chr(34) & Application.StartupPath & "\netCDFconverterV2.exe" & Chr(34) & " bil2netcdf"
-        ' Style 1 opens the converter in a normal window with focus. Shell does not wait for it to
+        ' NormalFocus opens the converter in a normal window with focus. Shell does not wait for it to
         ' finish.
-        Shell(commandstring, 1)
+        Shell(commandstring, AppWinStyle.NormalFocus)
     End Sub
 
 End Class
