@@ -273,9 +273,7 @@ Public Class WrapGISfunctions
     End Function
 
     Public Function GetCurrentProcess() As String
-        Dim theProcess As String
-        theProcess = mainargs.CurrentProcess
-        Return theProcess
+        Return mainargs.CurrentProcess
     End Function
 
     Public Sub WriteArray()
