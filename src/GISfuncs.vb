@@ -46,8 +46,7 @@ Module GISfuncs
     ''' back whole, and a trailing backslash gives an empty string.
     ''' </summary>
     Public Function GetFileNameFromPath(ByVal aPath As String) As String
-        Dim word As String = aPath
-        Dim parts() As String = word.Split(New Char() {"\"c})
+        Dim parts() As String = aPath.Split(New Char() {"\"c})
         If parts.Length = 1 Then
             Return aPath
         Else
