@@ -28,12 +28,12 @@ Public Class frmMessageBoxNoClimateData
     End Sub
 
     Private Sub btnImport_Click(sender As Object, e As EventArgs) Handles btnImport.Click
-        Dim f8 = New frmImportArchives
-        f8.StartPosition = FormStartPosition.Manual
-        f8.Location = New Point(Me.Location.X, Me.Location.Y + 50)
-        Dim b8 As DialogResult
-        b8 = f8.ShowDialog()
-        If b8 = Windows.Forms.DialogResult.OK Then
+        Dim importForm = New frmImportArchives
+        importForm.StartPosition = FormStartPosition.Manual
+        importForm.Location = New Point(Me.Location.X, Me.Location.Y + 50)
+        Dim importResult As DialogResult
+        importResult = importForm.ShowDialog()
+        If importResult = Windows.Forms.DialogResult.OK Then
             Me.DialogResult = Windows.Forms.DialogResult.No
             Me.Close()
 
