@@ -267,15 +267,15 @@ Partial Public Class ConsoleWindow
                     Next
                     If Not indexubrf = 0 And Not indexrfe = 0 Then
                         '' rfe missing values gave ubr missing values so they need to be repaired
-                        Dim byte1, byte2 As Short
+                        Dim ubrfValue, rfeValue As Short
                         Dim index As Integer
                         ' Cells of ubrf inside the missing range take the rfe value instead. CType
                         ' to Short rounds to the nearest value and throws on values outside the
                         ' Short range.
                         For index = 0 To GridAlgebra1.UsedVariables(indexubrf).VarArray.GetUpperBound(0)
-                            byte1 = CType(GridAlgebra1.UsedVariables(indexubrf).VarArray(index), Short)
-                            byte2 = CType(GridAlgebra1.UsedVariables(indexrfe).VarArray(index), Short)
-                            If byte1 >= MissingValueFrom And byte1 <= MissingValueTo Then GridAlgebra1.UsedVariables(indexubrf).VarArray(index) = byte2
+                            ubrfValue = CType(GridAlgebra1.UsedVariables(indexubrf).VarArray(index), Short)
+                            rfeValue = CType(GridAlgebra1.UsedVariables(indexrfe).VarArray(index), Short)
+                            If ubrfValue >= MissingValueFrom And ubrfValue <= MissingValueTo Then GridAlgebra1.UsedVariables(indexubrf).VarArray(index) = rfeValue
                         Next
                     End If
                     Dim ok As Boolean
