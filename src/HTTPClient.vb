@@ -271,7 +271,7 @@ Public Class HTTPClient
 
         Dim FileDetails As FileDetails() ' to store the details of all files in that directory
         Dim FileDetailsLines() As String 'received lines from stream containing file details
-        Dim FileMarix(,) As String ' to store file details after fixing column widths
+        Dim FileMatrix(,) As String ' to store file details after fixing column widths
         'disable proxy so it takes less time
         http.Proxy = Nothing
 
@@ -299,27 +299,27 @@ Public Class HTTPClient
         ' A VB string compared with Nothing also matches "". If the last line read is empty,
         ' nothing is parsed and every entry keeps its defaults (Size 0, Name Nothing).
         If FileDetailsLines(cnt) <> Nothing Then ' last line would be nothing so we know how many files are in directory
-            FileMarix = GetFixedWidthColumns(FileDetailsLines) ' fix column width of filewidth
-            Dim Col_cnt As Integer = UBound(FileMarix, 2) ' last column # in matrix. First column 0
+            FileMatrix = GetFixedWidthColumns(FileDetailsLines) ' fix column width of filewidth
+            Dim Col_cnt As Integer = UBound(FileMatrix, 2) ' last column # in matrix. First column 0
             Dim cnt0 As Integer = cnt
             Dim cnt1 As Integer
             For cnt1 = 1 To cnt0
-                FileDetails(cnt1).Permissions = FileMarix(cnt1, 1) ' permissions are in second column
-                FileDetails(cnt1).Name = FileMarix(cnt1, Col_cnt) ' file/directory name in last column
+                FileDetails(cnt1).Permissions = FileMatrix(cnt1, 1) ' permissions are in second column
+                FileDetails(cnt1).Name = FileMatrix(cnt1, Col_cnt) ' file/directory name in last column
                 ' Fields are taken from the right: name, then time or year, day, month and size.
                 ' The row needs at least five columns.
-                If FileMarix(cnt1, Col_cnt - 1).Contains(":") Then ' if second to last column has a : then second to last column is time of creation
-                    FileDetails(cnt1).Time_ = FileMarix(cnt1, Col_cnt - 1) ' specify creation time (year of current day)
+                If FileMatrix(cnt1, Col_cnt - 1).Contains(":") Then ' if second to last column has a : then second to last column is time of creation
+                    FileDetails(cnt1).Time_ = FileMatrix(cnt1, Col_cnt - 1) ' specify creation time (year of current day)
                     FileDetails(cnt1).Year_ = Date.Today.Year
                 Else ' otherwise it is year of creation
                     FileDetails(cnt1).Time_ = "00:00"
                     ' A string is converted to Integer here, so a cell that is not numeric throws.
                     ' The Val calls below give 0 instead.
-                    FileDetails(cnt1).Year_ = FileMarix(cnt1, Col_cnt - 1)
+                    FileDetails(cnt1).Year_ = FileMatrix(cnt1, Col_cnt - 1)
                 End If
-                FileDetails(cnt1).Day_ = Val(FileMarix(cnt1, Col_cnt - 2))
-                FileDetails(cnt1).Month_ = FileMarix(cnt1, Col_cnt - 3)
-                FileDetails(cnt1).Size = Val(FileMarix(cnt1, Col_cnt - 4))
+                FileDetails(cnt1).Day_ = Val(FileMatrix(cnt1, Col_cnt - 2))
+                FileDetails(cnt1).Month_ = FileMatrix(cnt1, Col_cnt - 3)
+                FileDetails(cnt1).Size = Val(FileMatrix(cnt1, Col_cnt - 4))
             Next
         End If
 
