@@ -334,9 +334,9 @@ Public Class frmFindPredictorRegions_Part2
         For i = 1 To PredictantArrayValues.GetUpperBound(0)
             For j = 1 To PredictantArrayValues.GetUpperBound(1)
                 If j <> PredictantArrayValues.GetUpperBound(1) Then
-                    sw.Write(CStr(PredictantArrayValues(i, j)) & ", ")
+                    sw.Write(PredictantArrayValues(i, j) & ", ")
                 Else
-                    sw.WriteLine(CStr(PredictantArrayValues(i, j)))
+                    sw.WriteLine(PredictantArrayValues(i, j))
                 End If
 
             Next
@@ -399,9 +399,9 @@ Public Class frmFindPredictorRegions_Part2
         For i = 1 To RowColArray.GetUpperBound(0)
             For j = 1 To RowColArray.GetUpperBound(1)
                 If j <> RowColArray.GetUpperBound(1) Then
-                    sw.Write(CStr(RowColArray(i, j)) & ", ")
+                    sw.Write(RowColArray(i, j) & ", ")
                 Else
-                    sw.WriteLine(CStr(RowColArray(i, j)))
+                    sw.WriteLine(RowColArray(i, j))
                 End If
 
             Next
