@@ -150,7 +150,7 @@ Public Class frmFindAnalogYears
 
         currYear = CInt(Me.cmbCurrentYear.SelectedItem)
         If DateType = "dekad" Then months_in_ts *= 3
-        CompPredictor = DateFunctions.MakeMonthDate(iPredictMonth, CInt(currYear))
+        CompPredictor = DateFunctions.MakeMonthDate(iPredictMonth, currYear)
         inputgrid = Nothing
         outputgrid = Nothing
         selectedcols = Nothing
@@ -173,7 +173,7 @@ Public Class frmFindAnalogYears
                     blnProceed = True
                     ' With 2020 and a range of 25, the years tried are 2019 down to 1995.
                     iyear = CompPredictor.Year - currYear
-                    compymonth = DateFunctions.MakeMonthDate(CompPredictor.Month, CInt(iyear))
+                    compymonth = DateFunctions.MakeMonthDate(CompPredictor.Month, iyear)
                     For k = 0 To months_in_ts - 1
                         MonthPredictor = DateFunctions.SubtractMonths(compymonth, k) 'k not k+1 because want t anomaly
                         strFilename = DateFunctions.MakeMonthDateFileName(Me.DateFormatSelected, MonthPredictor, grid_prefix, grid_suffix)
