@@ -1282,7 +1282,7 @@ Public Class frmCalcAnomalies
     ''' The bar's range is 0 to 100, which the progress values never leave.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer1.Tick
-        progRainfallAnalysisProgress.Value = CInt(progRainfallAnalysisProgress_Value)
+        progRainfallAnalysisProgress.Value = progRainfallAnalysisProgress_Value
 
         If progRainfallAnalysisProgress.Value = 100 Then
             Timer1.Stop()
