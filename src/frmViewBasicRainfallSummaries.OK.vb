@@ -129,7 +129,7 @@ Partial Public Class frmViewBasicRainfallSummaries
         Dim MissingPaths As String()
         Dim invalidpath As String()
 
-        Dim ceresFiles As String()
+        Dim currentFiles As String()
         Dim aveFiles As String()
         Dim avenumdaysindekad As Integer()
         Dim totaltimes As Integer
@@ -284,9 +284,9 @@ Partial Public Class frmViewBasicRainfallSummaries
                             ' Every list here is 1-based. ReDim Preserve (n) gives indices 0..n,
                             ' and index 0 is never filled.
                             totalQfes = totalQfes + 1
-                            ReDim Preserve ceresFiles(totalQfes)
+                            ReDim Preserve currentFiles(totalQfes)
                             ReDim Preserve aveFiles(totalQfes)
-                            ceresFiles(totalQfes) = CurDekadFile
+                            currentFiles(totalQfes) = CurDekadFile
                             aveFiles(totalQfes) = AvgDekadFile
 
                         End If
@@ -335,9 +335,9 @@ Partial Public Class frmViewBasicRainfallSummaries
                         If IsCurDekadInRegion And IsAvgDekadInRegion Then
 
                             totalQfes = totalQfes + 1
-                            ReDim Preserve ceresFiles(totalQfes)
+                            ReDim Preserve currentFiles(totalQfes)
                             ReDim Preserve aveFiles(totalQfes)
-                            ceresFiles(totalQfes) = CurDekadFile
+                            currentFiles(totalQfes) = CurDekadFile
                             aveFiles(totalQfes) = AvgDekadFile
 
 
@@ -386,9 +386,9 @@ Partial Public Class frmViewBasicRainfallSummaries
                         If IsCurDekadInRegion And IsAvgDekadInRegion Then
 
                             totalQfes = totalQfes + 1
-                            ReDim Preserve ceresFiles(totalQfes)
+                            ReDim Preserve currentFiles(totalQfes)
                             ReDim Preserve aveFiles(totalQfes)
-                            ceresFiles(totalQfes) = CurDekadFile
+                            currentFiles(totalQfes) = CurDekadFile
                             aveFiles(totalQfes) = AvgDekadFile
 
                         End If
@@ -436,9 +436,9 @@ Partial Public Class frmViewBasicRainfallSummaries
                         If IsCurDekadInRegion And IsAvgDekadInRegion Then
 
                             totalQfes = totalQfes + 1
-                            ReDim Preserve ceresFiles(totalQfes)
+                            ReDim Preserve currentFiles(totalQfes)
                             ReDim Preserve aveFiles(totalQfes)
-                            ceresFiles(totalQfes) = CurDekadFile
+                            currentFiles(totalQfes) = CurDekadFile
                             aveFiles(totalQfes) = AvgDekadFile
 
                             ' Days-per-dekad values are stored only in dekadal-average fallback.
@@ -538,7 +538,7 @@ Partial Public Class frmViewBasicRainfallSummaries
                 ReDim con.wrapper.rainsumm_numdaysindekad(totalQfes)
 
                 For YCount As Integer = 1 To totalQfes
-                    con.wrapper.rainsumm_currentrainfallFiles_(YCount) = ceresFiles(YCount)
+                    con.wrapper.rainsumm_currentrainfallFiles_(YCount) = currentFiles(YCount)
                     con.wrapper.rainsumm_averagerainfallFiles_(YCount) = aveFiles(YCount)
 
                     If cmbTimeInterval.SelectedIndex = 0 AndAlso daily_dekadal_avg Then 'day
