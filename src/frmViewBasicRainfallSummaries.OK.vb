@@ -189,7 +189,7 @@ Partial Public Class frmViewBasicRainfallSummaries
             ' totaltimes = 2 covers three periods.
             totaltimes = CInt(StrArr(6))
 
-            Dim totalQfes As Integer = 0
+            Dim totalvalid As Integer = 0
             Dim totalmissing As Integer = 0
             Dim totalinvalid As Integer = 0
 
@@ -283,11 +283,11 @@ Partial Public Class frmViewBasicRainfallSummaries
 
                             ' Every list here is 1-based. ReDim Preserve (n) gives indices 0..n,
                             ' and index 0 is never filled.
-                            totalQfes = totalQfes + 1
-                            ReDim Preserve currentFiles(totalQfes)
-                            ReDim Preserve aveFiles(totalQfes)
-                            currentFiles(totalQfes) = CurDekadFile
-                            aveFiles(totalQfes) = AvgDekadFile
+                            totalvalid = totalvalid + 1
+                            ReDim Preserve currentFiles(totalvalid)
+                            ReDim Preserve aveFiles(totalvalid)
+                            currentFiles(totalvalid) = CurDekadFile
+                            aveFiles(totalvalid) = AvgDekadFile
 
                         End If
 
@@ -334,11 +334,11 @@ Partial Public Class frmViewBasicRainfallSummaries
 
                         If IsCurDekadInRegion And IsAvgDekadInRegion Then
 
-                            totalQfes = totalQfes + 1
-                            ReDim Preserve currentFiles(totalQfes)
-                            ReDim Preserve aveFiles(totalQfes)
-                            currentFiles(totalQfes) = CurDekadFile
-                            aveFiles(totalQfes) = AvgDekadFile
+                            totalvalid = totalvalid + 1
+                            ReDim Preserve currentFiles(totalvalid)
+                            ReDim Preserve aveFiles(totalvalid)
+                            currentFiles(totalvalid) = CurDekadFile
+                            aveFiles(totalvalid) = AvgDekadFile
 
 
                         End If
@@ -385,11 +385,11 @@ Partial Public Class frmViewBasicRainfallSummaries
 
                         If IsCurDekadInRegion And IsAvgDekadInRegion Then
 
-                            totalQfes = totalQfes + 1
-                            ReDim Preserve currentFiles(totalQfes)
-                            ReDim Preserve aveFiles(totalQfes)
-                            currentFiles(totalQfes) = CurDekadFile
-                            aveFiles(totalQfes) = AvgDekadFile
+                            totalvalid = totalvalid + 1
+                            ReDim Preserve currentFiles(totalvalid)
+                            ReDim Preserve aveFiles(totalvalid)
+                            currentFiles(totalvalid) = CurDekadFile
+                            aveFiles(totalvalid) = AvgDekadFile
 
                         End If
 
@@ -435,19 +435,19 @@ Partial Public Class frmViewBasicRainfallSummaries
 
                         If IsCurDekadInRegion And IsAvgDekadInRegion Then
 
-                            totalQfes = totalQfes + 1
-                            ReDim Preserve currentFiles(totalQfes)
-                            ReDim Preserve aveFiles(totalQfes)
-                            currentFiles(totalQfes) = CurDekadFile
-                            aveFiles(totalQfes) = AvgDekadFile
+                            totalvalid = totalvalid + 1
+                            ReDim Preserve currentFiles(totalvalid)
+                            ReDim Preserve aveFiles(totalvalid)
+                            currentFiles(totalvalid) = CurDekadFile
+                            aveFiles(totalvalid) = AvgDekadFile
 
                             ' Days-per-dekad values are stored only in dekadal-average fallback.
                             ' They are read back under the same condition when the wrapper lists
                             ' are filled.
                             If daily_dekadal_avg Then
                                 curdate_dek = YMD2YMK(curdate_day)
-                                ReDim Preserve avenumdaysindekad(totalQfes)
-                                avenumdaysindekad(totalQfes) = GetAvgNumDaysInDekad(curdate_dek)
+                                ReDim Preserve avenumdaysindekad(totalvalid)
+                                avenumdaysindekad(totalvalid) = GetAvgNumDaysInDekad(curdate_dek)
                             End If
 
                         End If
@@ -505,7 +505,7 @@ Partial Public Class frmViewBasicRainfallSummaries
 
             ' Zero usable periods is possible even when nothing was reported missing or invalid,
             ' for example when totaltimes is negative.
-            If totalQfes > 0 Then
+            If totalvalid > 0 Then
 
 
                 con.processfunction = "viewrainfallsummaries"
@@ -529,15 +529,15 @@ Partial Public Class frmViewBasicRainfallSummaries
                 con.wrapper.rainsumm_unlesscurrraingt = txtUnlessCurrRain.Text
 
 
-                ' The wrapper arrays are sized to totalQfes and filled from index 1, matching the
+                ' The wrapper arrays are sized to totalvalid and filled from index 1, matching the
                 ' 1-based lists above.
-                ReDim con.wrapper.rainsumm_currentrainfallFiles_(totalQfes)
-                ReDim con.wrapper.rainsumm_averagerainfallFiles_(totalQfes)
+                ReDim con.wrapper.rainsumm_currentrainfallFiles_(totalvalid)
+                ReDim con.wrapper.rainsumm_averagerainfallFiles_(totalvalid)
                 ' This array is always sized but filled only for daily runs using dekadal
                 ' averages. Otherwise its entries stay 0.
-                ReDim con.wrapper.rainsumm_numdaysindekad(totalQfes)
+                ReDim con.wrapper.rainsumm_numdaysindekad(totalvalid)
 
-                For YCount As Integer = 1 To totalQfes
+                For YCount As Integer = 1 To totalvalid
                     con.wrapper.rainsumm_currentrainfallFiles_(YCount) = currentFiles(YCount)
                     con.wrapper.rainsumm_averagerainfallFiles_(YCount) = aveFiles(YCount)
 
