@@ -460,11 +460,11 @@ Partial Public Class frmClimatologicalAnalysis
 
                                     ' Display the trend r-square values (> threshold only) output file from the analysis
                                     ClearFreeMapDisplays()
-                                    Dim axxx As Integer = selectedRegion.defaultMapFile.GetUpperBound(0)
+                                    Dim mapcount As Integer = selectedRegion.defaultMapFile.GetUpperBound(0)
                                     Dim currentmapdisplay As Integer = CreateNewFreeMapDisplay()
 
-                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(axxx)
-                                    For count = 1 To axxx
+                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(mapcount)
+                                    For count = 1 To mapcount
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count) = selectedRegion.defaultMapFile(count)
                                         ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1)
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1) = selectedRegion.defaultMapFile(count).MapGraphics(1)
@@ -473,8 +473,8 @@ Partial Public Class frmClimatologicalAnalysis
                                     ClearFreeMapDisplays()
 
                                     currentmapdisplay = CreateNewFreeMapDisplay()
-                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(axxx)
-                                    For count = 1 To axxx
+                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(mapcount)
+                                    For count = 1 To mapcount
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count) = selectedRegion.defaultMapFile(count)
                                         ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1)
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1) = selectedRegion.defaultMapFile(count).MapGraphics(1)
@@ -483,8 +483,8 @@ Partial Public Class frmClimatologicalAnalysis
                                     ClearFreeMapDisplays()
 
                                     currentmapdisplay = CreateNewFreeMapDisplay()
-                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(axxx)
-                                    For count = 1 To axxx
+                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(mapcount)
+                                    For count = 1 To mapcount
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count) = selectedRegion.defaultMapFile(count)
                                         ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1)
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1) = selectedRegion.defaultMapFile(count).MapGraphics(1)
@@ -506,11 +506,11 @@ Partial Public Class frmClimatologicalAnalysis
                                     End If
 
                                 Else
-                                    Dim axxx As Integer = selectedRegion.defaultMapFile.GetUpperBound(0)
+                                    Dim mapcount As Integer = selectedRegion.defaultMapFile.GetUpperBound(0)
                                     ClearFreeMapDisplays()
                                     Dim currentmapdisplay As Integer = CreateNewFreeMapDisplay()
-                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(axxx)
-                                    For count = 1 To axxx
+                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(mapcount)
+                                    For count = 1 To mapcount
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count) = selectedRegion.defaultMapFile(count)
                                         ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1)
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1) = selectedRegion.defaultMapFile(count).MapGraphics(1)
@@ -520,8 +520,8 @@ Partial Public Class frmClimatologicalAnalysis
                                     ClearFreeMapDisplays()
 
                                     currentmapdisplay = CreateNewFreeMapDisplay()
-                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(axxx)
-                                    For count = 1 To axxx
+                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(mapcount)
+                                    For count = 1 To mapcount
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count) = selectedRegion.defaultMapFile(count)
                                         ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1)
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1) = selectedRegion.defaultMapFile(count).MapGraphics(1)
@@ -530,8 +530,8 @@ Partial Public Class frmClimatologicalAnalysis
                                     ClearFreeMapDisplays()
 
                                     currentmapdisplay = CreateNewFreeMapDisplay()
-                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(axxx)
-                                    For count = 1 To axxx
+                                    ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(mapcount)
+                                    For count = 1 To mapcount
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count) = selectedRegion.defaultMapFile(count)
                                         ReDim FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1)
                                         FreeMapDisplays(currentmapdisplay).VectorMaps(count).MapGraphics(1) = selectedRegion.defaultMapFile(count).MapGraphics(1)
