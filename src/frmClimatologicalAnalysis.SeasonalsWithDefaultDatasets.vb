@@ -256,11 +256,11 @@ Partial Public Class frmClimatologicalAnalysis
 
                 If IsNothing(fileRastersWithinMask) = False AndAlso IsNothing(lstYears.SelectedIndices) = False Then
                     'Then the list of selected years or time interval include more than 1 year
-                    Dim uGen As Integer = existsCounter - 1
+                    Dim lastIndex As Integer = existsCounter - 1
                     ' Since every year passed, this copies all the yearly sum file names in
                     ' selection order.
-                    ReDim filesList(0 To uGen)
-                    For kk = 0 To uGen
+                    ReDim filesList(0 To lastIndex)
+                    For kk = 0 To lastIndex
                         filesList(kk) = outputFilesList(kk)
                     Next
 
