@@ -96,12 +96,12 @@ Public Class frmFindPredictorRegions
         ' CInt throws on non-numeric text and rounds decimals.
         Dim MissValue As Integer = CInt(txtMissingValue.Text)
         Dim ClimateZMap As String = txtClimateZonesFile.Text
-        Dim MissingDecomp As New frmFindPredictorRegions_Part2
+        Dim part2Form As New frmFindPredictorRegions_Part2
 
         ' For example, C:\z\zones.bil gives C:\z\zones_p_reg.shp, beside the zone file.
         Dim Predregfile As String = Path.GetDirectoryName(txtClimateZonesFile.Text) & "\"
         Predregfile = Predregfile & Path.GetFileNameWithoutExtension(txtClimateZonesFile.Text) & "_p_reg.shp"
-        MissingDecomp.txtPredictorRegionsFile.Text = Predregfile
+        part2Form.txtPredictorRegionsFile.Text = Predregfile
 
 
         Dim predictorcols As Integer = Me.PredictorListArray.GetUpperBound(1) + 1
@@ -187,7 +187,7 @@ Public Class frmFindPredictorRegions
             Next
 
             For i As Integer = 0 To uniquezones.GetUpperBound(0)
-                MissingDecomp.lstZones.Items.Add("Zone " & uniquezones(i))
+                part2Form.lstZones.Items.Add("Zone " & uniquezones(i))
             Next
 
         ElseIf Path.GetExtension(ClimateZMap).ToLower = ".csv" Then 'coming from some predictant file like rainfall totals
@@ -216,7 +216,7 @@ Public Class frmFindPredictorRegions
                     Next
 
                     For i As Integer = 0 To uniquezones.GetUpperBound(0)
-                        MissingDecomp.lstZones.Items.Add(values(i))
+                        part2Form.lstZones.Items.Add(values(i))
                     Next
                 Else
                     ' Each data row adds one time step. A row with fewer fields than the header
@@ -233,33 +233,33 @@ Public Class frmFindPredictorRegions
             sr.Close()
         End If
         ' Slot 0 is left empty and the paths fill 1..predictorcols.
-        MissingDecomp.PredictorListArray = New String(predictorcols) {}
+        part2Form.PredictorListArray = New String(predictorcols) {}
         For i As Integer = 0 To predictorcols - 1
             ' Row 2 of a list array holds the raster path, and the second index selects the file.
-            MissingDecomp.PredictorListArray(i + 1) = PredictorListArray(2, i)
+            part2Form.PredictorListArray(i + 1) = PredictorListArray(2, i)
         Next
-        MissingDecomp.PredictantAverages = PredictantAverages
-        MissingDecomp.uniquezones = uniquezones
+        part2Form.PredictantAverages = PredictantAverages
+        part2Form.uniquezones = uniquezones
         ' These conversions are not guarded, so non-numeric text throws here.
-        MissingDecomp.PredictantMissingFrom = CInt(txtPredntMissFrom.Text)
-        MissingDecomp.PredictantMissingTo = CInt(txtPredntMissTo.Text)
-        MissingDecomp.PredictorMissingFrom = CInt(txtPredctrMissFrom.Text)
-        MissingDecomp.PredictorMissingTo = CInt(txtPredctrMissTo.Text)
-        MissingDecomp.PredictorListFile = PredictorListFile
-        MissingDecomp.CurrentPredictor = txtCurrentPredictor.Text
+        part2Form.PredictantMissingFrom = CInt(txtPredntMissFrom.Text)
+        part2Form.PredictantMissingTo = CInt(txtPredntMissTo.Text)
+        part2Form.PredictorMissingFrom = CInt(txtPredctrMissFrom.Text)
+        part2Form.PredictorMissingTo = CInt(txtPredctrMissTo.Text)
+        part2Form.PredictorListFile = PredictorListFile
+        part2Form.CurrentPredictor = txtCurrentPredictor.Text
         ' Only the current-predictor range is optional. If either field is not a number, both ends
         ' become -9999.
         Try
-            MissingDecomp.CurrentPredictorMissingFrom = CInt(txtCurrPredictorMissFrom.Text)
-            MissingDecomp.CurrentPredictorMissingTo = CInt(txtCurrPredictorMissTo.Text)
+            part2Form.CurrentPredictorMissingFrom = CInt(txtCurrPredictorMissFrom.Text)
+            part2Form.CurrentPredictorMissingTo = CInt(txtCurrPredictorMissTo.Text)
         Catch ex As Exception
-            MissingDecomp.CurrentPredictorMissingFrom = -9999
-            MissingDecomp.CurrentPredictorMissingTo = -9999
+            part2Form.CurrentPredictorMissingFrom = -9999
+            part2Form.CurrentPredictorMissingTo = -9999
         End Try
-        MissingDecomp.StartPosition = FormStartPosition.CenterScreen
-        MissingDecomp.ShowDialog()
+        part2Form.StartPosition = FormStartPosition.CenterScreen
+        part2Form.ShowDialog()
 
-        MissingDecomp.climatezonesmap = txtClimateZonesFile.Text
+        part2Form.climatezonesmap = txtClimateZonesFile.Text
 
     End Sub
 
