@@ -252,10 +252,10 @@ Public Class frmFindPredictorRegions_Part2
 
         Dim fileargs As String
 
-        Dim predictantthink(), predictantthink2(), predictantthink3() As Integer
+        Dim predictantCellIndexes(), predictantCellZones(), predictantZoneCellCounts() As Integer
         Dim predictantdummy, predictantncells As Integer
         Dim recomputepredictants As Boolean
-        Dim think(), think2(), think3() As Integer
+        Dim cellIndexes(), cellZones(), zoneCellCounts() As Integer
         Dim Dummy, ncells As Integer
 
 
@@ -273,7 +273,7 @@ Public Class frmFindPredictorRegions_Part2
 
             ZonalStats = New gisfunctions.ExtractStats
             'Compute zonal stats 
-            ZonalStats.ExtractRasterZonalStats(PredictantsArray, climatezonesmap, Me.PredictantAverages, Me.uniquezones, Me.PredictantMissingFrom, Me.PredictantMissingTo, predictantthink, predictantthink2, predictantthink3, predictantdummy, recomputepredictants, predictantncells)
+            ZonalStats.ExtractRasterZonalStats(PredictantsArray, climatezonesmap, Me.PredictantAverages, Me.uniquezones, Me.PredictantMissingFrom, Me.PredictantMissingTo, predictantCellIndexes, predictantCellZones, predictantZoneCellCounts, predictantdummy, recomputepredictants, predictantncells)
 
         End If
 
@@ -465,7 +465,7 @@ Public Class frmFindPredictorRegions_Part2
 
                 Dim predictorzonalstats As New ExtractStats
                 ' Must insure that CurrentPredictorAverages always has ahead for [ , 0]
-                predictorzonalstats.ExtractPolygonStats(CurrentPredictor, regionsvectorfile, CurrentPredictorAverages, CurrentPredictorMissingFrom, CurrentPredictorMissingTo, think, think2, think3, Dummy, recomputeCurrentPredictors, ncells, 1)
+                predictorzonalstats.ExtractPolygonStats(CurrentPredictor, regionsvectorfile, CurrentPredictorAverages, CurrentPredictorMissingFrom, CurrentPredictorMissingTo, cellIndexes, cellZones, zoneCellCounts, Dummy, recomputeCurrentPredictors, ncells, 1)
 
 
             End If
