@@ -642,7 +642,7 @@ Public Class frmRegressSingleModel
         Dim NumberOfLines As Integer
         Dim LineData(,) As Double
         Dim LineLabels() As String
-        Dim kolor() As Integer
+        Dim yColumns() As Integer
         Dim LineColors() As System.Drawing.Color
         Dim GraphResultsFromModel() As Double
         Dim NumValidRows As Integer
@@ -756,12 +756,12 @@ Public Class frmRegressSingleModel
         ReDim LineLabels(NumberOfLines)
         LineLabels(1) = "Actual"
         LineLabels(2) = "Estimated"
-        ReDim kolor(NumberOfLines)
-        kolor(1) = 1 : kolor(2) = 2
+        ReDim yColumns(NumberOfLines)
+        yColumns(1) = 1 : yColumns(2) = 2
         ReDim LineColors(NumberOfLines)
         LineColors(1) = System.Drawing.Color.Blue
         LineColors(2) = System.Drawing.Color.Green
-        GraphForm.MakeLineGraphsFromArray(LineData, 2, True, LineLabels, -1, kolor, LineColors)
+        GraphForm.MakeLineGraphsFromArray(LineData, 2, True, LineLabels, -1, yColumns, LineColors)
 
         ' A fixed file name in the temp folder, so each graph replaces the previous one.
         Dim testFileName As String = WRSITempDir & "\testyieldmodelgraph.png"
@@ -793,7 +793,7 @@ Public Class frmRegressSingleModel
         Dim NumberOfLines As Integer
         Dim XvalLineData(,) As Double
         Dim LineLabels() As String
-        Dim kolor() As Integer
+        Dim yColumns() As Integer
         Dim LineColors() As System.Drawing.Color
         Dim NumValidRows As Integer
         Dim TrimmedUpperBound As Integer
@@ -958,14 +958,14 @@ Public Class frmRegressSingleModel
         ReDim LineLabels(NumberOfLines)
         LineLabels(1) = "Actual"
         LineLabels(2) = "Crossvalidated"
-        ReDim kolor(NumberOfLines)
-        kolor(1) = 1 : kolor(2) = 2
+        ReDim yColumns(NumberOfLines)
+        yColumns(1) = 1 : yColumns(2) = 2
         ReDim LineColors(NumberOfLines)
         LineColors(1) = System.Drawing.Color.Blue
         LineColors(2) = System.Drawing.Color.Green
         ' XvalLineData is indexed (row, series), the transpose of the in-sample graph data, which
         ' is why the orientation flag is False here.
-        XVALGraphForm.MakeLineGraphsFromArray(XvalLineData, 2, False, LineLabels, -1, kolor, LineColors)
+        XVALGraphForm.MakeLineGraphsFromArray(XvalLineData, 2, False, LineLabels, -1, yColumns, LineColors)
 
         Dim XvalTestFileName As String = WRSITempDir & "\testxvalyieldmodelgraph.png"
         XVALGraphForm.SaveCurrentLineGraph(XvalTestFileName)
