@@ -498,8 +498,7 @@ Public Class frmViewGeoCLIMdata
                         Dim tmp1 As String = WRSI.ProgramApplicationDataDirectory & "Temp\exportfilesanddates.txt"
                         Dim sw As New StreamWriter(tmp1)
                         For i As Integer = 0 To fileNames.GetUpperBound(0)
-                            Dim t As String = datelist(i) & "|" & fileNames(i)
-                            sw.WriteLine(t)
+                            sw.WriteLine(datelist(i) & "|" & fileNames(i))
                         Next
                         ' The list is closed before the converter starts, so the converter reads a
                         ' complete file.
