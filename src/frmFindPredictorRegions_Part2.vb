@@ -514,10 +514,7 @@ Public Class frmFindPredictorRegions_Part2
     End Function
 
     Public Function ConvertAllOutputsArrayToDataTable(ByVal predictorsarray(,) As String, ByVal PredictorsArrayColNames() As String) As DataTable
-        Dim predictorstable As DataTable
-
-        predictorstable = MapIO.ReadDataTables.ReadColRowArrayToDataTable(predictorsarray, PredictorsArrayColNames, False)
-        Return predictorstable
+        Return MapIO.ReadDataTables.ReadColRowArrayToDataTable(predictorsarray, PredictorsArrayColNames, False)
 
     End Function
 
