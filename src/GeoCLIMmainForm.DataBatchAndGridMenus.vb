@@ -279,7 +279,7 @@ Partial Public Class GeoCLIMmainForm
         End If
 
         ' Set after the text is loaded, so the loaded text is not counted as an unsaved edit.
-        texter.TextChanged = False
+        texter.UnsavedChanges = False
 
         texter.ExitAfterRunToolStripMenuItem.Checked = True
 

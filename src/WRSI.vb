@@ -431,7 +431,7 @@ Partial Module WRSI
         aTextEditor.currentFile = batchcommandsfile
         ' The flag is cleared after the text is placed in the box, so the editor opens with its
         ' content counted as unchanged.
-        aTextEditor.TextChanged = False
+        aTextEditor.UnsavedChanges = False
 
         aTextEditor.Text = "GeoCLIM Batch Text Editor - " & System.IO.Path.GetFileName(aTextEditor.currentFile)
 

@@ -714,7 +714,7 @@ Partial Public Class frmBatchAssist3
 
         txteditor.currentFile = ""
         txteditor.Text = "GeoCLIM Batch Text Editor - " & "Untitled"
-        txteditor.TextChanged = True
+        txteditor.UnsavedChanges = True
 
         txteditor.RichTextBox1.Text = strWholeBatchProcess
         txteditor.ExitAfterRunToolStripMenuItem.Checked = True

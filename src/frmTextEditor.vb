@@ -25,7 +25,7 @@ Public Class frmTextEditor
     ''' only after a save or a load. The save prompts and the choice of which file to run both read
     ''' this flag.
     ''' </summary>
-    Public TextChanged As Boolean = False
+    Public UnsavedChanges As Boolean = False
     ''' <summary>
     ''' True once the save question has been answered, so FormClosing lets the form close without
     ''' asking a second time.
@@ -137,7 +137,7 @@ Public Class frmTextEditor
 
                         ' ShowDialog returns only after the console window closes, so this close
                         ' waits for the run. Running from the temp copy does not clear
-                        ' TextChanged, so closing still asks to save.
+                        ' UnsavedChanges, so closing still asks to save.
                         If ExitAfterRunToolStripMenuItem.Checked Then Me.Close()
                 End Select
             End If
@@ -224,7 +224,7 @@ Public Class frmTextEditor
     ''' text modified. The trailing asterisk in the title shows pending changes.
     ''' </summary>
     Private Sub RichTextBox1_TextChanged(sender As System.Object, e As System.EventArgs) Handles RichTextBox1.TextChanged
-        TextChanged = True
+        UnsavedChanges = True
         If currentFile = "" Then
             Me.Text = "GeoCLIM Batch Text Editor - Untitled*"
         Else
@@ -264,7 +264,7 @@ Public Class frmTextEditor
                 currentFile = selectedfile
                 ' Cleared after the Text assignment above, because that assignment raised
                 ' TextChanged and set the flag.
-                TextChanged = False
+                UnsavedChanges = False
                 Me.Text = "GeoCLIM Batch Text Editor - " & System.IO.Path.GetFileName(currentFile)
             End If
         End If
@@ -307,7 +307,7 @@ Public Class frmTextEditor
         textout.Write(textstring)
         textout.Close()
         ' Cleared only after the write, so a write that throws leaves the text marked modified.
-        TextChanged = False
+        UnsavedChanges = False
         ' A title without the asterisk marks the text as saved.
         Me.Text = "GeoCLIM Batch Text Editor - " & System.IO.Path.GetFileName(currentFile)
     End Sub
@@ -334,7 +334,7 @@ Public Class frmTextEditor
     ''' </summary>
     Private Function PromptToSaveIfNecessary() As Integer
         Dim result As Integer = MsgBoxResult.No
-        If TextChanged Then
+        If UnsavedChanges Then
             result = MsgBox("Do you want to save the file", MsgBoxStyle.YesNoCancel, "Save File")
             If result = MsgBoxResult.Yes Then
                 If currentFile = "" Then
@@ -362,7 +362,7 @@ Public Class frmTextEditor
     ''' True means the caller should run tempFile rather than currentFile.
     ''' </summary>
     Private Function SaveCurrentTextToTempFileIfNecessary() As Boolean
-        If TextChanged Then
+        If UnsavedChanges Then
             SaveCurrentTextToTempFile()
             Return True
         End If
@@ -374,7 +374,7 @@ Public Class frmTextEditor
         If Not ok = vbCancel Then
             currentFile = ""
             RichTextBox1.Text = ""
-            TextChanged = False
+            UnsavedChanges = False
             Me.Text = "GeoCLIM Batch Text Editor - Untitled"
         End If
     End Sub
@@ -1232,7 +1232,7 @@ Public Class frmTextEditor
         ' A caller that fills the box before the form is shown has already raised TextChanged.
         ' Clearing the flag here keeps a file passed in unmodified from showing as changed.
         If Not currentFile = "" Then
-            TextChanged = False
+            UnsavedChanges = False
             Me.Text = "GeoCLIM Batch Text Editor - " & System.IO.Path.GetFileName(currentFile)
         End If
     End Sub
