@@ -5,10 +5,10 @@ Partial Public Class frmSpatialDataViewer
 
     Public Property VectorMapIndexBeingEdited() As Integer
         Get
-            Return _vmibe
+            Return _vectorMapIndexBeingEdited
         End Get
         Set(value As Integer)
-            _vmibe = value
+            _vectorMapIndexBeingEdited = value
 
             If value > 1 Then
                 value = value

@@ -90,7 +90,7 @@ Partial Public Class frmSpatialDataViewer
     Public GraphImagesListFile As String
     Public GraphImagesListArray(,) As String
 
-    Private _vmibe As Integer
+    Private _vectorMapIndexBeingEdited As Integer
     Public EditingVectorMap As Boolean
     ''' <summary>
     ''' Both edit values start at -99999 rather than 0, so 0 stays usable as a real attribute value.
