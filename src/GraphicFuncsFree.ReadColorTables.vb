@@ -83,7 +83,7 @@ Partial Module GraphicFuncsFree
                 ' Fields 0 to 4 go to columns 1 to 5, and field 5 is the label, so each row needs
                 ' at least six fields.
                 ColorTableNums(x, y) = CInt(lineitems(y - 1))
-                ColorTableLabels(x) = CStr(lineitems(5))
+                ColorTableLabels(x) = lineitems(5)
             Next
         Next
         Finally
