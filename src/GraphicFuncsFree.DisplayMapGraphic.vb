@@ -229,7 +229,7 @@ Partial Module GraphicFuncsFree
             ReDim Preserve adisplay.MapDisplayIndex(adisplay.TotalNumberOfMaps + 1)
             ReDim Preserve adisplay.MapDisplayDataType(adisplay.TotalNumberOfMaps + 1)
             adisplay.MapDisplayIndex(adisplay.MapDisplayIndex.GetUpperBound(0)) = adisplay.NumberOfVectorMaps
-            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = 2
+            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.VectorMap
             MoveLayerToTopOfLegend(adisplay, adisplay.MapDisplayIndex.GetUpperBound(0))
 
 
@@ -237,7 +237,7 @@ Partial Module GraphicFuncsFree
             For midx = 1 To adisplay.VectorMaps.GetUpperBound(0)
 
                 adisplay.MapDisplayIndex(midx) = midx
-                adisplay.MapDisplayDataType(midx) = 2
+                adisplay.MapDisplayDataType(midx) = DisplayDataType.VectorMap
             Next
 
         End If
@@ -247,7 +247,7 @@ Partial Module GraphicFuncsFree
         ' raster, and TotalNumberOfMaps is 3.
         adisplay.TotalNumberOfMaps += 1
         adisplay.MapDisplayIndex(midx) = 1
-        adisplay.MapDisplayDataType(midx) = 1 'the midx here should be equal to the nummap
+        adisplay.MapDisplayDataType(midx) = DisplayDataType.Image 'the midx here should be equal to the nummap
 
 
 
@@ -510,14 +510,14 @@ Partial Module GraphicFuncsFree
             ReDim Preserve adisplay.ShowLabel(adisplay.NumberOfVectorMaps)
 
             adisplay.MapDisplayIndex(adisplay.MapDisplayIndex.GetUpperBound(0)) = adisplay.NumberOfVectorMaps
-            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = 2
+            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.VectorMap
             MoveLayerToTopOfLegend(adisplay, adisplay.MapDisplayIndex.GetUpperBound(0))
 
 
             For midx = 1 To adisplay.VectorMaps.GetUpperBound(0)
 
                 adisplay.MapDisplayIndex(midx) = midx
-                adisplay.MapDisplayDataType(midx) = 2
+                adisplay.MapDisplayDataType(midx) = DisplayDataType.VectorMap
             Next
 
 
@@ -525,7 +525,7 @@ Partial Module GraphicFuncsFree
         adisplay.TotalNumberOfMaps += 1
         ' This uses the same raster slot rule as in DisplayFreeMapGraphicWithEditing.
         adisplay.MapDisplayIndex(midx) = 1
-        adisplay.MapDisplayDataType(midx) = 1 'the midx here should be equal to the nummap
+        adisplay.MapDisplayDataType(midx) = DisplayDataType.Image 'the midx here should be equal to the nummap
 
 
         'Let's build the image to save as graphic
@@ -724,21 +724,21 @@ Partial Module GraphicFuncsFree
             ReDim Preserve adisplay.ShowLabel(adisplay.NumberOfVectorMaps)
 
             adisplay.MapDisplayIndex(adisplay.MapDisplayIndex.GetUpperBound(0)) = adisplay.NumberOfVectorMaps
-            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = 2
+            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.VectorMap
             MoveLayerToTopOfLegend(adisplay, adisplay.MapDisplayIndex.GetUpperBound(0))
 
 
             For midx = 1 To adisplay.VectorMaps.GetUpperBound(0)
 
                 adisplay.MapDisplayIndex(midx) = midx
-                adisplay.MapDisplayDataType(midx) = 2
+                adisplay.MapDisplayDataType(midx) = DisplayDataType.VectorMap
             Next
 
 
         End If
         adisplay.TotalNumberOfMaps += 1
         adisplay.MapDisplayIndex(midx) = 1
-        adisplay.MapDisplayDataType(midx) = 1 'the midx here should be equal to the nummap
+        adisplay.MapDisplayDataType(midx) = DisplayDataType.Image 'the midx here should be equal to the nummap
 
 
         'Let's build the image to save as graphic

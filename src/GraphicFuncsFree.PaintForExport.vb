@@ -81,9 +81,9 @@ Partial Module GraphicFuncsFree
         For counterForMapIndex = fromForm.TotalNumberOfMaps To 1 Step -1
             If Not fromForm.MapIsHidden(counterForMapIndex) Then
                 mapIndex = fromForm.MapDisplayIndex(counterForMapIndex)
-                If fromForm.MapDisplayDataType(counterForMapIndex) = 1 Then
+                If fromForm.MapDisplayDataType(counterForMapIndex) = DisplayDataType.Image Then
                     draw_free_rastermap(g, fromForm.RasterMaps(mapIndex), fromForm, mapIndex)
-                ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = 2 Then
+                ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = DisplayDataType.VectorMap Then
                     ' -99999 means no vector map is being edited. The feature index is passed only
                     ' while vertex editing is checked for this same map.
                     If fromForm.VectorMapIndexBeingEdited <> -99999 AndAlso fromForm.MapDisplayIndex(counterForMapIndex) = fromForm.VectorMapIndexBeingEdited And fromForm.ToolStripButtonEditVertex.Checked Then
@@ -120,7 +120,7 @@ Partial Module GraphicFuncsFree
                 mapIndex1 = fromForm.MapDisplayIndex(counterForMapIndex)
                 ' Each block starts where the previous block ended plus its gap.
                 fromForm.Legend(counterForMapIndex).UL_Y = totalLegendHeight
-                If fromForm.MapDisplayDataType(counterForMapIndex) = 1 Then
+                If fromForm.MapDisplayDataType(counterForMapIndex) = DisplayDataType.Image Then
                     If fromForm.RasterMaps(mapIndex1).DisplayName = "" Then
                         g.DrawString(fromForm.RasterMaps(mapIndex1).FileNameRef, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(counterForMapIndex).UL_Y + 5)
 
@@ -145,7 +145,7 @@ Partial Module GraphicFuncsFree
                     ' The next block starts 30 pixels below this one. With 3 categories, Height is
                     ' 18 + 3 * 18 = 72, so the next UL_Y is 102 further down.
                     totalLegendHeight += fromForm.Legend(counterForMapIndex).Height + 30
-                ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = 2 Then
+                ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = DisplayDataType.VectorMap Then
                     If fromForm.VectorMaps(mapIndex1).DisplayName = "" Then
                         g.DrawString(fromForm.VectorMaps(mapIndex1).FileNameRef, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(counterForMapIndex).UL_Y + 5)
                     Else
@@ -296,9 +296,9 @@ Partial Module GraphicFuncsFree
             If Not fromForm.MapIsHidden(counterForMapIndex) Then
             'Retrieve the correct index
             mapIndex = fromForm.MapDisplayIndex(counterForMapIndex)
-            If fromForm.MapDisplayDataType(counterForMapIndex) = 1 Then
+            If fromForm.MapDisplayDataType(counterForMapIndex) = DisplayDataType.Image Then
                 draw_free_rastermap(g, fromForm.RasterMaps(mapIndex), fromForm, mapIndex)
-            ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = 2 Then
+            ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = DisplayDataType.VectorMap Then
                 draw_free_vectormap(g, fromForm.VectorMaps(mapIndex), fromForm, mapIndex)
             End If
             End If
@@ -327,7 +327,7 @@ Partial Module GraphicFuncsFree
                 'Retrieve the correct index per map title
                 mapIndex1 = fromForm.MapDisplayIndex(counterForMapIndex)
                 fromForm.Legend(counterForMapIndex).UL_Y = totalLegendHeight
-                If fromForm.MapDisplayDataType(counterForMapIndex) = 1 Then
+                If fromForm.MapDisplayDataType(counterForMapIndex) = DisplayDataType.Image Then
                     If fromForm.RasterMaps(mapIndex1).DisplayName = "" Then
                         g.DrawString(fromForm.RasterMaps(mapIndex1).FileNameRef, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(counterForMapIndex).UL_Y + 5)
                     Else
@@ -348,7 +348,7 @@ Partial Module GraphicFuncsFree
                     Next
 
                     totalLegendHeight += fromForm.Legend(counterForMapIndex).Height + 30
-                ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = 2 Then
+                ElseIf fromForm.MapDisplayDataType(counterForMapIndex) = DisplayDataType.VectorMap Then
                     If fromForm.VectorMaps(mapIndex1).DisplayName = "" Then
                         g.DrawString(fromForm.VectorMaps(mapIndex1).FileNameRef, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(counterForMapIndex).UL_Y + 5)
                     Else

@@ -67,9 +67,9 @@ Partial Module GraphicFuncsFree
             mapIndex = fromForm.MapDisplayIndex(k)
             ' Type 1 is a raster layer and type 2 is a vector layer. The same codes are used in
             ' the legend loop and when a layer is added.
-            If fromForm.MapDisplayDataType(k) = 1 Then
+            If fromForm.MapDisplayDataType(k) = DisplayDataType.Image Then
                 draw_free_rastermap(g, fromForm.RasterMaps(mapIndex), fromForm, mapIndex)
-            ElseIf fromForm.MapDisplayDataType(k) = 2 Then
+            ElseIf fromForm.MapDisplayDataType(k) = DisplayDataType.VectorMap Then
                 ' The call that takes a feature index is used only while a vector map is marked as
                 ' being edited (not -99999) and vertex editing is switched on.
                 If Not fromForm.VectorMapIndexBeingEdited = -99999 AndAlso mapIndex = fromForm.VectorMapIndexBeingEdited And fromForm.ToolStripButtonEditVertex.Checked = True Then
@@ -103,7 +103,7 @@ Partial Module GraphicFuncsFree
             For MapID = 1 To fromForm.TotalNumberOfMaps
                 mapIndex = fromForm.MapDisplayIndex(MapID)
                 fromForm.Legend(MapID).UL_Y = legendPosY
-                If fromForm.MapDisplayDataType(MapID) = 1 Then
+                If fromForm.MapDisplayDataType(MapID) = DisplayDataType.Image Then
                     If fromForm.RasterMaps(mapIndex).DisplayName = "" Then
                         g.DrawString(fromForm.RasterMaps(mapIndex).FileNameRef, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(MapID).UL_Y + 5)
                     Else
@@ -128,7 +128,7 @@ Partial Module GraphicFuncsFree
                         End With
                     Next
                     legendPosY += fromForm.Legend(MapID).Height + 30
-                ElseIf fromForm.MapDisplayDataType(MapID) = 2 Then
+                ElseIf fromForm.MapDisplayDataType(MapID) = DisplayDataType.VectorMap Then
                     If fromForm.VectorMaps(mapIndex).DisplayName = "" Then
                         g.DrawString(fromForm.VectorMaps(mapIndex).FileNameRef, fromForm.LegendFont, blackBrush, fromForm.ZoomParameters.AvailableWidth + 3, fromForm.Legend(MapID).UL_Y + 5)
                     Else
@@ -254,7 +254,7 @@ Partial Module GraphicFuncsFree
         ReDim Preserve fromform.MapIsHidden(fromform.TotalNumberOfMaps + 1)
         ReDim Preserve fromform.MapDisplayDataType(fromform.TotalNumberOfMaps + 1)
         fromform.MapDisplayIndex(fromform.MapDisplayIndex.GetUpperBound(0)) = newmapindex
-        fromform.MapDisplayDataType(fromform.MapDisplayDataType.GetUpperBound(0)) = 1
+        fromform.MapDisplayDataType(fromform.MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.Image
         fromform.TotalNumberOfMaps += 1
         fromform.NumberOfImageMaps += 1
         ' This runs after the new layer is recorded as type 1 at the last display position, since

@@ -156,11 +156,11 @@ Partial Module GraphicFuncsFree
             ReDim Preserve adisplay.MapDisplayIndex(adisplay.TotalNumberOfMaps + 1)
             ReDim Preserve adisplay.MapDisplayDataType(adisplay.TotalNumberOfMaps + 1)
             adisplay.MapDisplayIndex(adisplay.MapDisplayIndex.GetUpperBound(0)) = adisplay.NumberOfVectorMaps
-            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = 2
+            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.VectorMap
             MoveLayerToTopOfLegend(adisplay, adisplay.MapDisplayIndex.GetUpperBound(0))
             For loopindex = 1 To adisplay.VectorMaps.GetUpperBound(0)
                 adisplay.MapDisplayIndex(loopindex) = loopindex
-                adisplay.MapDisplayDataType(loopindex) = 2
+                adisplay.MapDisplayDataType(loopindex) = DisplayDataType.VectorMap
             Next
         End If
 
@@ -169,7 +169,7 @@ Partial Module GraphicFuncsFree
         ' loopindex is left one past the last vector map by the loop above, so the raster (index
         ' 1, data type 1) takes the last legend slot, below all boundary layers.
         adisplay.MapDisplayIndex(loopindex) = 1
-        adisplay.MapDisplayDataType(loopindex) = 1
+        adisplay.MapDisplayDataType(loopindex) = DisplayDataType.Image
         ' The last four characters are dropped, so "tmax.bil" becomes "tmax.png" in the same
         ' folder. An existing file of that name is overwritten.
         filenameforImage = Left(imageFileToDisplay, Len(imageFileToDisplay) - 4) & ".png"
@@ -363,12 +363,12 @@ Partial Module GraphicFuncsFree
             ReDim Preserve adisplay.MapIsHidden(adisplay.TotalNumberOfMaps + 1)
             ReDim Preserve adisplay.ShowLabel(adisplay.NumberOfVectorMaps)
             adisplay.MapDisplayIndex(adisplay.MapDisplayIndex.GetUpperBound(0)) = adisplay.NumberOfVectorMaps
-            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = 2
+            adisplay.MapDisplayDataType(adisplay.MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.VectorMap
 
             MoveLayerToTopOfLegend(adisplay, adisplay.MapDisplayIndex.GetUpperBound(0))
             For loopindex = 1 To adisplay.VectorMaps.GetUpperBound(0)
                 adisplay.MapDisplayIndex(loopindex) = loopindex
-                adisplay.MapDisplayDataType(loopindex) = 2
+                adisplay.MapDisplayDataType(loopindex) = DisplayDataType.VectorMap
             Next
         End If
 
@@ -377,7 +377,7 @@ Partial Module GraphicFuncsFree
         ' loopindex is left one past the last vector map by the loop above, so the raster (index
         ' 1, data type 1) takes the last legend slot, below all boundary layers.
         adisplay.MapDisplayIndex(loopindex) = 1
-        adisplay.MapDisplayDataType(loopindex) = 1
+        adisplay.MapDisplayDataType(loopindex) = DisplayDataType.Image
         ' The last four characters are dropped, so "tmax.bil" becomes "tmax.png" in the same
         ' folder. An existing file of that name is overwritten.
         filenameforImage = Left(imageFileToDisplay, Len(imageFileToDisplay) - 4) & ".png"
@@ -472,7 +472,7 @@ Partial Module GraphicFuncsFree
         With fromForm
             If .TotalNumberOfMaps > 1 Then
                 For rasteridx = 1 To .TotalNumberOfMaps
-                    If .MapDisplayDataType(rasteridx) = 1 Then
+                    If .MapDisplayDataType(rasteridx) = DisplayDataType.Image Then
                         firstRasterIdx = rasteridx
                         Exit For
                     End If

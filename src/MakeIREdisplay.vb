@@ -188,7 +188,7 @@ Module MakeIREdisplay
             ' The top slot points at the last vector layer, which is the station layer when one
             ' was added. Type 2 marks a vector entry and type 1 the raster, as used below.
             sdvDroughtResponse.MapDisplayIndex(sdvDroughtResponse.MapDisplayIndex.GetUpperBound(0)) = sdvDroughtResponse.NumberOfVectorMaps
-            sdvDroughtResponse.MapDisplayDataType(sdvDroughtResponse.MapDisplayDataType.GetUpperBound(0)) = 2
+            sdvDroughtResponse.MapDisplayDataType(sdvDroughtResponse.MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.VectorMap
             Call GraphicFuncsFree.MoveLayerToTopOfLegend(sdvDroughtResponse, sdvDroughtResponse.MapDisplayIndex.GetUpperBound(0))
 
             'Set the rest to on 
@@ -196,7 +196,7 @@ Module MakeIREdisplay
 
                 ' This runs after the legend move and rewrites slots 1 to N in plain order.
                 sdvDroughtResponse.MapDisplayIndex(i) = i
-                sdvDroughtResponse.MapDisplayDataType(i) = 2
+                sdvDroughtResponse.MapDisplayDataType(i) = DisplayDataType.VectorMap
 
             Next
 
@@ -208,7 +208,7 @@ Module MakeIREdisplay
         ' Example: 3 user layers plus stations give upper bound 4, arrays 0 To 5 and i = 5. With
         ' no vector layers, i keeps the value left by the earlier loops.
         sdvDroughtResponse.MapDisplayIndex(i) = 1
-        sdvDroughtResponse.MapDisplayDataType(i) = 1
+        sdvDroughtResponse.MapDisplayDataType(i) = DisplayDataType.Image
 
         ' The PNG goes beside the bil file with the same stem, as with the shapefile above.
         screenshotfilename = Left(outputfile, Len(outputfile) - 4) & ".png"
@@ -409,14 +409,14 @@ Module MakeIREdisplay
             ReDim Preserve sdvDroughtResponse.ShowLabel(0 To sdvDroughtResponse.NumberOfVectorMaps)
 
             sdvDroughtResponse.MapDisplayIndex(sdvDroughtResponse.MapDisplayIndex.GetUpperBound(0)) = sdvDroughtResponse.NumberOfVectorMaps
-            sdvDroughtResponse.MapDisplayDataType(sdvDroughtResponse.MapDisplayDataType.GetUpperBound(0)) = 2
+            sdvDroughtResponse.MapDisplayDataType(sdvDroughtResponse.MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.VectorMap
             Call GraphicFuncsFree.MoveLayerToTopOfLegend(sdvDroughtResponse, sdvDroughtResponse.MapDisplayIndex.GetUpperBound(0))
 
             'Set the rest to on 
             For i = 1 To sdvDroughtResponse.VectorMaps.GetUpperBound(0)
 
                 sdvDroughtResponse.MapDisplayIndex(i) = i
-                sdvDroughtResponse.MapDisplayDataType(i) = 2
+                sdvDroughtResponse.MapDisplayDataType(i) = DisplayDataType.VectorMap
 
             Next
 
@@ -426,7 +426,7 @@ Module MakeIREdisplay
         ' As in the other overload, i is the vector upper bound plus one after the loop above, the
         ' last slot of the resized arrays.
         sdvDroughtResponse.MapDisplayIndex(i) = 1
-        sdvDroughtResponse.MapDisplayDataType(i) = 1
+        sdvDroughtResponse.MapDisplayDataType(i) = DisplayDataType.Image
 
         ' The PNG takes the shapefile's stem, so "stns.shp" gives "stns.png". The same
         ' four-character cut applies.

@@ -26,7 +26,7 @@ Partial Public Class frmSpatialDataViewer
         Dim sngl() As Single
         Dim dbl() As Double
         If IsEditingRaster Then
-            If Me.MapDisplayDataType(SelectedMap) = 1 Then
+            If Me.MapDisplayDataType(SelectedMap) = DisplayDataType.Image Then
                 bilFileName = RasterMaps(MapDisplayIndex(SelectedMap)).MapFile
                 hdr = Me.RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr
                 Select Case Me.RasterMaps(MapDisplayIndex(SelectedMap)).RasterDataType
@@ -81,7 +81,7 @@ Partial Public Class frmSpatialDataViewer
         Dim imageHeader As BilHeader
 
         If IsEditingRaster Then
-            If Me.MapDisplayDataType(SelectedMap) = 1 Then
+            If Me.MapDisplayDataType(SelectedMap) = DisplayDataType.Image Then
                 newFileName = RasterMaps(MapDisplayIndex(SelectedMap)).MapFile
                 path = System.IO.Path.GetDirectoryName(newFileName)
                 ' GetDirectoryName returns a trailing separator only for a root such as C:\, so
@@ -376,13 +376,13 @@ Partial Public Class frmSpatialDataViewer
             ReDim Preserve MapIsHidden(TotalNumberOfMaps)
             ReDim Preserve MapDisplayDataType(TotalNumberOfMaps)
             MapDisplayIndex(MapDisplayIndex.GetUpperBound(0)) = NumberOfVectorMaps 'index is 1 smaller than number
-            MapDisplayDataType(MapDisplayDataType.GetUpperBound(0)) = 2 ' vector
+            MapDisplayDataType(MapDisplayDataType.GetUpperBound(0)) = DisplayDataType.VectorMap ' vector
             MoveLayerToTopOfLegend(Me, MapDisplayIndex.GetUpperBound(0))
             ' Rewrites display slots 1 to the vector count as vector layers in load order, so slot
             ' i shows VectorMaps(i). This overwrites whatever those slots held.
             For I = 1 To VectorMaps.GetUpperBound(0)
                 MapDisplayIndex(I) = I 'index is 1 smaller than number
-                MapDisplayDataType(I) = 2 ' vector
+                MapDisplayDataType(I) = DisplayDataType.VectorMap ' vector
             Next I
         End If
 
@@ -400,7 +400,7 @@ Partial Public Class frmSpatialDataViewer
         Dim frm As frmDefineLabels
         Dim pt As MapPoint
 
-        If Me.MapDisplayDataType(ClickedMap) = 2 Then ' vector layer
+        If Me.MapDisplayDataType(ClickedMap) = DisplayDataType.VectorMap Then ' vector layer
             If ShowLabel(MapDisplayIndex(ClickedMap)) Then 'stop showing
                 ShowLabel(MapDisplayIndex(ClickedMap)) = False
                 VectorMaps(MapDisplayIndex(ClickedMap)).LabelGraphicsInfo.ShowLabel = False
@@ -507,7 +507,7 @@ Partial Public Class frmSpatialDataViewer
             If ClickedMap <> 0 Then
                 Me.SelectedMap = Me.ClickedMap
             End If
-            If Me.MapDisplayDataType(SelectedMap) = 2 Then
+            If Me.MapDisplayDataType(SelectedMap) = DisplayDataType.VectorMap Then
                 Me.IdentifyForm.ActiveMapSet = VectorMaps(MapDisplayIndex(SelectedMap))
                 Me.IdentifyForm.CallingForm = Me
                 Me.VectorMapIndexBeingEdited = MapDisplayIndex(SelectedMap)

@@ -53,7 +53,7 @@ Partial Public Class frmSpatialDataViewer
                             SelectedMap = ClickedMap
                         End If
                         ' Display type 2 layers are looked up in VectorMaps.
-                        If MapDisplayDataType(SelectedMap) = 2 Then
+                        If MapDisplayDataType(SelectedMap) = DisplayDataType.VectorMap Then
                             IdentifyForm.ActiveMapSet = VectorMaps(MapDisplayIndex(SelectedMap))
                             IdentifyForm.CallingForm = Me
                             If ToolStripButtonEditNew.Checked = True Then
@@ -92,7 +92,7 @@ Partial Public Class frmSpatialDataViewer
                                 ToolStripMenuItemHideMap.Text = "Hide Map"
                             End If
                             ' The label and editing items are updated only for vector layers.
-                            If MapDisplayDataType(ClickedMap) = 2 Then
+                            If MapDisplayDataType(ClickedMap) = DisplayDataType.VectorMap Then
                                 If ShowLabel(MapDisplayIndex(ClickedMap)) = True Then
                                     ToolStripMenuItemShowLabels.Text = "Hide Labels"
                                 Else
@@ -155,7 +155,7 @@ Partial Public Class frmSpatialDataViewer
             ' The tools are tested in order: Identify, then Photo, then new-feature digitising,
             ' then table editing, then vertex selection. Only the first checked one runs.
             If ToolStripButtonIdentify.Checked = True Then
-                If MapDisplayDataType(SelectedMap) = 2 Then
+                If MapDisplayDataType(SelectedMap) = DisplayDataType.VectorMap Then
 
                     Dim ColumnEntries(1) As String
                     If NumberOfVectorMaps > 0 Then
@@ -292,7 +292,7 @@ Partial Public Class frmSpatialDataViewer
                     IdentifyForm.Show()
                 End If
             ElseIf ToolStripButtonViewPhoto.Checked = True Then
-                If MapDisplayDataType(SelectedMap) = 2 Then
+                If MapDisplayDataType(SelectedMap) = DisplayDataType.VectorMap Then
                     Dim ColumnEntries(1) As String
 
                     If NumberOfVectorMaps > 0 Then
@@ -955,7 +955,7 @@ Partial Public Class frmSpatialDataViewer
                 StatusLabel_Longitude.Text = "Long: " & X
                 ' Only layers of display type 1, which are looked up in RasterMaps, can be
                 ' painted.
-                If MapDisplayDataType(SelectedMap) = 1 Then
+                If MapDisplayDataType(SelectedMap) = DisplayDataType.Image Then
                     Dim zoomULx, zoomULy As Double
                     Dim zoomCol, zoomRow As Integer
                     Dim zoomfact As Double
@@ -1225,7 +1225,7 @@ Partial Public Class frmSpatialDataViewer
     ''' </summary>
     Private Function IsDisplayedVectorMap(ByVal vectorIndex As Integer) As Boolean
         For d As Integer = 0 To MapDisplayDataType.GetUpperBound(0)
-            If MapDisplayDataType(d) = 2 AndAlso MapDisplayIndex(d) = vectorIndex Then
+            If MapDisplayDataType(d) = DisplayDataType.VectorMap AndAlso MapDisplayIndex(d) = vectorIndex Then
                 Return True
             End If
         Next d

@@ -329,7 +329,7 @@ Partial Public Class frmSpatialDataViewer
             ToolStripButtonEditVertex.Checked = False
 
             'if we are editing a vector maps; we want to add features to it
-            If MapDisplayDataType(SelectedMap) = 2 Then 'vector map
+            If MapDisplayDataType(SelectedMap) = DisplayDataType.VectorMap Then 'vector map
                 VectorMapIndexBeingEdited = MapDisplayIndex(SelectedMap)
 
                 Dim NumberOfFeatures As Integer = VectorMaps(VectorMapIndexBeingEdited).NumFeatures
@@ -357,7 +357,7 @@ Partial Public Class frmSpatialDataViewer
 
     Private Sub ChangeLegendToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChangeLegendToolStripMenuItem.Click
 
-        If MapDisplayDataType(ClickedMap) = 1 Then 'then a raster map, not vector
+        If MapDisplayDataType(ClickedMap) = DisplayDataType.Image Then 'then a raster map, not vector
             Dim frmRasteropen As New frmSelectRasterImageForDisplay
             frmRasteropen.txtRasterFile.Text = RasterMaps(MapDisplayIndex(ClickedMap)).MapFile
             frmRasteropen.ColorTableName = RasterMaps(MapDisplayIndex(ClickedMap)).ColourTableFile
@@ -616,7 +616,7 @@ Partial Public Class frmSpatialDataViewer
     Private Sub ToolButtonRasterStartEditingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolButtonRasterStartEditingToolStripMenuItem.Click
 
         ' SelectedMap = 0 means no layer is selected; data type 1 is a raster.
-        If SelectedMap <> 0 AndAlso MapDisplayDataType(SelectedMap) = 1 Then 'raster map
+        If SelectedMap <> 0 AndAlso MapDisplayDataType(SelectedMap) = DisplayDataType.Image Then 'raster map
             ' The editing state is held in the menu text, so both strings must match exactly or
             ' the toggle stops working.
             If ToolButtonRasterStartEditingToolStripMenuItem.Text = "Start Editing Raster" Then
