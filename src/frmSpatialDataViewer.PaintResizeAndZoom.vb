@@ -215,19 +215,18 @@ Partial Public Class frmSpatialDataViewer
         Dim loadvectortrue As Boolean
         vmres = FormSelectMapSet.ShowDialog
         loadvectortrue = False
-        ' 1 is DialogResult.OK (single-class map). 6 is DialogResult.Yes, which opens the
-        ' multi-class dialog.
-        If vmres = 1 Then
+        ' OK means a single-class map. Yes opens the multi-class dialog.
+        If vmres = Windows.Forms.DialogResult.OK Then
             loadvectortrue = LoadUniClassVectorMap(Me, FormSelectMapSet.MapName, FormSelectMapSet)
 
-        ElseIf vmres = 6 Then
+        ElseIf vmres = Windows.Forms.DialogResult.Yes Then
             If FormSelectMapSet.txtVectorFile.Text <> "" Then
 
                 ' Carry the chosen file over so it does not have to be picked again.
                 frmvm.txtVectorFile.Text = FormSelectMapSet.txtVectorFile.Text
             End If
             vmres = frmvm.ShowDialog
-            If vmres = 1 Then
+            If vmres = Windows.Forms.DialogResult.OK Then
                 loadvectortrue = LoadMultiClassVectorMap(Me, frmvm.theMapset)
 
 

@@ -46,18 +46,17 @@ Partial Public Class frmSpatialDataViewer
         Dim frmVectorMopen As New frmSelectVectorMapForDisplay
         Dim frmVectorClass As New frmViewVectorClassesMap
         ' ShowDialog returns a DialogResult, compared here as an Integer under Option Strict Off.
-        ' 1 is DialogResult.OK and 6 is DialogResult.Yes.
         Dim DialogResult As Integer = frmVectorMopen.ShowDialog
         Dim LoadedOK As Boolean = False
 
-        If DialogResult = 1 Then
+        If DialogResult = Windows.Forms.DialogResult.OK Then
             LoadedOK = LoadUniClassVectorMap(Me, frmVectorMopen.MapName, frmVectorMopen)
-        ElseIf DialogResult = 6 Then 'imported multiclass from text file
+        ElseIf DialogResult = Windows.Forms.DialogResult.Yes Then 'imported multiclass from text file
             If frmVectorMopen.txtVectorFile.Text <> "" Then 'user had the choice to enter a text file directly
                 frmVectorClass.txtVectorFile.Text = frmVectorMopen.txtVectorFile.Text
             End If
             Dim ClassDialogResult As Integer = frmVectorClass.ShowDialog
-            If ClassDialogResult = 1 Then
+            If ClassDialogResult = Windows.Forms.DialogResult.OK Then
                 LoadedOK = LoadMultiClassVectorMap(Me, frmVectorClass.theMapset)
             End If
         End If
