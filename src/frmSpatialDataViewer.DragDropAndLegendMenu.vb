@@ -272,16 +272,16 @@ Partial Public Class frmSpatialDataViewer
     ''' </summary>
     Private Sub ToolStripMenuItemDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDelete.Click
         Dim ClkMap As Integer
-        Dim notUsed, notUsed2 As Integer
+        Dim tempIndex, tempDataType As Integer
         ClkMap = ClickedMap
         With Me
             If ClkMap > 1 Then
-                notUsed = .MapDisplayIndex(ClkMap - 1)
-                notUsed2 = .MapDisplayDataType(ClkMap - 1)
+                tempIndex = .MapDisplayIndex(ClkMap - 1)
+                tempDataType = .MapDisplayDataType(ClkMap - 1)
                 .MapDisplayIndex(ClkMap - 1) = .MapDisplayIndex(ClkMap)
                 .MapDisplayDataType(ClkMap - 1) = .MapDisplayDataType(ClkMap)
-                .MapDisplayIndex(ClkMap) = notUsed
-                .MapDisplayDataType(ClkMap) = notUsed2
+                .MapDisplayIndex(ClkMap) = tempIndex
+                .MapDisplayDataType(ClkMap) = tempDataType
                 .PictureBox1.Refresh()
             End If
         End With
