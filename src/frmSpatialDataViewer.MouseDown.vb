@@ -1081,7 +1081,7 @@ Partial Public Class frmSpatialDataViewer
                                                     If (EditRowIndex + xx <= RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.ncols - 1) And (EditRowIndex + xx >= 0) Then
                                                         If (EditColIndex + yy <= RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.nrows - 1) And (EditColIndex + yy >= 0) Then
                                                             Dim brushsize As Integer = CInt(RasterEditBrushSize * 2 * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
-                                                            RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(EditRowIndex + xx, EditColIndex + yy) = CType(RasterEditValue, Integer)
+                                                            RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(EditRowIndex + xx, EditColIndex + yy) = RasterEditValue
                                                             Dim UpperX As Single = CSng(e.X - 0.5 * brushsize)
                                                             Dim UpperY As Single = CSng(e.Y - 0.5 * brushsize)
                                                             g.FillRectangle(RasterEditBrush, UpperX, UpperY, brushsize, brushsize)
@@ -1090,7 +1090,7 @@ Partial Public Class frmSpatialDataViewer
                                                 Next xx
                                             Next yy
                                         Else
-                                            RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(EditRowIndex, EditColIndex) = CType(RasterEditValue, Integer)
+                                            RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(EditRowIndex, EditColIndex) = RasterEditValue
                                             Dim brushsize As Integer = CInt(RasterEditBrushSize * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
                                             Dim UpperX As Single = CSng(e.X - 0.5 * brushsize)
                                             Dim UpperY As Single = CSng(e.Y - 0.5 * brushsize)
