@@ -271,7 +271,7 @@ Partial Module GraphicFuncsFree
         fromform.NumberOfImageMaps += 1
         ' The legend move happens while the new RasterMaps entry is still empty; its file, header
         ' and pixels are filled in below.
-        MoveRasterLayerToFirstRasterInLegend(fromform, CInt(fromform.MapDisplayIndex.GetUpperBound(0)))
+        MoveRasterLayerToFirstRasterInLegend(fromform, fromform.MapDisplayIndex.GetUpperBound(0))
 
 
 
@@ -454,7 +454,7 @@ Partial Module GraphicFuncsFree
         fromform.TotalNumberOfMaps += 1
         fromform.NumberOfImageMaps += 1
         ' The legend move runs before the new RasterMaps entry is filled.
-        MoveRasterLayerToFirstRasterInLegend(fromform, CInt(fromform.MapDisplayIndex.GetUpperBound(0)))
+        MoveRasterLayerToFirstRasterInLegend(fromform, fromform.MapDisplayIndex.GetUpperBound(0))
 
 
         fromform.RasterMaps(numberRasterMaps).MapFile = imagename
