@@ -59,33 +59,33 @@ Partial Module GraphicFuncsFree
                 .ScreenPixelSizeGeoY = (.ZoomParameters.WindowZoomULyGeo - .ZoomParameters.WindowZoomLRyGeo) / .ZoomParameters.AvailableHeight
                 .ScreenPixelSizeGeoX = (.ZoomParameters.WindowZoomLRxGeo - .ZoomParameters.WindowZoomULxGeo) / .ZoomParameters.AvailableWidth
 
-                If CDbl(.ZoomParameters.ZoomYulGeo) <= CDbl(.RasterMaps(i).ImageHdr.ulymap) Then
+                If CDbl(.ZoomParameters.ZoomYulGeo) <= .RasterMaps(i).ImageHdr.ulymap Then
                     .RasterMaps(i).ZoomParams.ImageZoomULyGeo = CDbl(.ZoomParameters.ZoomYulGeo)
                 Else
-                    .RasterMaps(i).ZoomParams.ImageZoomULyGeo = CDbl(.RasterMaps(i).ImageHdr.ulymap)
+                    .RasterMaps(i).ZoomParams.ImageZoomULyGeo = .RasterMaps(i).ImageHdr.ulymap
                 End If
-                If CDbl(.ZoomParameters.ZoomXulGeo) <= CDbl(.RasterMaps(i).ImageHdr.ulxmap) Then
-                    .RasterMaps(i).ZoomParams.ImageZoomULxGeo = CDbl(.RasterMaps(i).ImageHdr.ulxmap)
+                If CDbl(.ZoomParameters.ZoomXulGeo) <= .RasterMaps(i).ImageHdr.ulxmap Then
+                    .RasterMaps(i).ZoomParams.ImageZoomULxGeo = .RasterMaps(i).ImageHdr.ulxmap
                 Else
                     .RasterMaps(i).ZoomParams.ImageZoomULxGeo = CDbl(.ZoomParameters.ZoomXulGeo)
                 End If
 
-                If CDbl(.ZoomParameters.ZoomYlrGeo) >= CDbl(.RasterMaps(i).ImageHdr.ulymap) - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim) Then
+                If CDbl(.ZoomParameters.ZoomYlrGeo) >= .RasterMaps(i).ImageHdr.ulymap - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim) Then
                     .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = CDbl(.ZoomParameters.ZoomYlrGeo)
                 Else
-                    .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = CDbl(.RasterMaps(i).ImageHdr.ulymap) - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim)
+                    .RasterMaps(i).ZoomParams.ImageZoomLRyGeo = .RasterMaps(i).ImageHdr.ulymap - ((.RasterMaps(i).ImageHdr.nrows - 1) * .RasterMaps(i).ImageHdr.ydim)
                 End If
-                If CDbl(.ZoomParameters.ZoomXlrGeo) <= CDbl(.RasterMaps(i).ImageHdr.ulxmap) + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim) Then
+                If CDbl(.ZoomParameters.ZoomXlrGeo) <= .RasterMaps(i).ImageHdr.ulxmap + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim) Then
                     .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = CDbl(.ZoomParameters.ZoomXlrGeo)
                 Else
-                    .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = CDbl(.RasterMaps(i).ImageHdr.ulxmap) + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim)
+                    .RasterMaps(i).ZoomParams.ImageZoomLRxGeo = .RasterMaps(i).ImageHdr.ulxmap + ((.RasterMaps(i).ImageHdr.ncols - 1) * .RasterMaps(i).ImageHdr.xdim)
                 End If
 
                 ' These convert the clipped extent to canvas pixels measured from the window's top
                 ' left corner. Y is window top minus value because screen rows grow downwards
                 ' while map Y grows upwards.
-                .RasterMaps(i).ZoomParams.ImageZoomULy = (.ZoomParameters.WindowZoomULyGeo - CDbl(.RasterMaps(i).ZoomParams.ImageZoomULyGeo)) * CDbl(.ZoomParameters.ZoomFactor)
-                .RasterMaps(i).ZoomParams.ImageZoomLRy = (.ZoomParameters.WindowZoomULyGeo - CDbl(.RasterMaps(i).ZoomParams.ImageZoomLRyGeo)) * CDbl(.ZoomParameters.ZoomFactor)
+                .RasterMaps(i).ZoomParams.ImageZoomULy = (.ZoomParameters.WindowZoomULyGeo - .RasterMaps(i).ZoomParams.ImageZoomULyGeo) * CDbl(.ZoomParameters.ZoomFactor)
+                .RasterMaps(i).ZoomParams.ImageZoomLRy = (.ZoomParameters.WindowZoomULyGeo - .RasterMaps(i).ZoomParams.ImageZoomLRyGeo) * CDbl(.ZoomParameters.ZoomFactor)
                 .RasterMaps(i).ZoomParams.ImageZoomULx = (.RasterMaps(i).ZoomParams.ImageZoomULxGeo - .ZoomParameters.WindowZoomULxGeo) * CDbl(.ZoomParameters.ZoomFactor)
                 .RasterMaps(i).ZoomParams.ImageZoomLRx = (.RasterMaps(i).ZoomParams.ImageZoomLRxGeo - .ZoomParameters.WindowZoomULxGeo) * CDbl(.ZoomParameters.ZoomFactor)
 
@@ -107,30 +107,30 @@ Partial Module GraphicFuncsFree
                 ' raster with the same result. When NumberOfImageMaps is 0 the mask parameters
                 ' keep their earlier values.
                 If .UseMask And System.IO.File.Exists(.MaskImageName) And .MaskMapset.ImageHdr.ncols <> 0 Then
-                    If CDbl(.ZoomParameters.ZoomYulGeo) <= CDbl(.MaskMapset.ImageHdr.ulymap) Then
+                    If CDbl(.ZoomParameters.ZoomYulGeo) <= .MaskMapset.ImageHdr.ulymap Then
                         .MaskMapset.ZoomParams.ImageZoomULyGeo = CDbl(.ZoomParameters.ZoomYulGeo)
                     Else
-                        .MaskMapset.ZoomParams.ImageZoomULyGeo = CDbl(.MaskMapset.ImageHdr.ulymap)
+                        .MaskMapset.ZoomParams.ImageZoomULyGeo = .MaskMapset.ImageHdr.ulymap
                     End If
-                    If CDbl(.ZoomParameters.ZoomXulGeo) <= CDbl(.MaskMapset.ImageHdr.ulxmap) Then
-                        .MaskMapset.ZoomParams.ImageZoomULxGeo = CDbl(.MaskMapset.ImageHdr.ulxmap)
+                    If CDbl(.ZoomParameters.ZoomXulGeo) <= .MaskMapset.ImageHdr.ulxmap Then
+                        .MaskMapset.ZoomParams.ImageZoomULxGeo = .MaskMapset.ImageHdr.ulxmap
                     Else
                         .MaskMapset.ZoomParams.ImageZoomULxGeo = CDbl(.ZoomParameters.ZoomXulGeo)
                     End If
 
-                    If CDbl(.ZoomParameters.ZoomYlrGeo) >= CDbl(.MaskMapset.ImageHdr.ulymap) - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim) Then
+                    If CDbl(.ZoomParameters.ZoomYlrGeo) >= .MaskMapset.ImageHdr.ulymap - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim) Then
                         .MaskMapset.ZoomParams.ImageZoomLRyGeo = CDbl(.ZoomParameters.ZoomYlrGeo)
                     Else
-                        .MaskMapset.ZoomParams.ImageZoomLRyGeo = CDbl(.MaskMapset.ImageHdr.ulymap) - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim)
+                        .MaskMapset.ZoomParams.ImageZoomLRyGeo = .MaskMapset.ImageHdr.ulymap - ((.MaskMapset.ImageHdr.nrows - 1) * .MaskMapset.ImageHdr.ydim)
                     End If
-                    If CDbl(.ZoomParameters.ZoomXlrGeo) <= CDbl(.MaskMapset.ImageHdr.ulxmap) + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim) Then
+                    If CDbl(.ZoomParameters.ZoomXlrGeo) <= .MaskMapset.ImageHdr.ulxmap + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim) Then
                         .MaskMapset.ZoomParams.ImageZoomLRxGeo = CDbl(.ZoomParameters.ZoomXlrGeo)
                     Else
-                        .MaskMapset.ZoomParams.ImageZoomLRxGeo = CDbl(.MaskMapset.ImageHdr.ulxmap) + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim)
+                        .MaskMapset.ZoomParams.ImageZoomLRxGeo = .MaskMapset.ImageHdr.ulxmap + ((.MaskMapset.ImageHdr.ncols - 1) * .MaskMapset.ImageHdr.xdim)
                     End If
 
-                    .MaskMapset.ZoomParams.ImageZoomULy = (.ZoomParameters.WindowZoomULyGeo - CDbl(.MaskMapset.ZoomParams.ImageZoomULyGeo)) * CDbl(.ZoomParameters.ZoomFactor)
-                    .MaskMapset.ZoomParams.ImageZoomLRy = (.ZoomParameters.WindowZoomULyGeo - CDbl(.MaskMapset.ZoomParams.ImageZoomLRyGeo)) * CDbl(.ZoomParameters.ZoomFactor)
+                    .MaskMapset.ZoomParams.ImageZoomULy = (.ZoomParameters.WindowZoomULyGeo - .MaskMapset.ZoomParams.ImageZoomULyGeo) * CDbl(.ZoomParameters.ZoomFactor)
+                    .MaskMapset.ZoomParams.ImageZoomLRy = (.ZoomParameters.WindowZoomULyGeo - .MaskMapset.ZoomParams.ImageZoomLRyGeo) * CDbl(.ZoomParameters.ZoomFactor)
                     .MaskMapset.ZoomParams.ImageZoomULx = (.MaskMapset.ZoomParams.ImageZoomULxGeo - .ZoomParameters.WindowZoomULxGeo) * CDbl(.ZoomParameters.ZoomFactor)
                     .MaskMapset.ZoomParams.ImageZoomLRx = (.MaskMapset.ZoomParams.ImageZoomLRxGeo - .ZoomParameters.WindowZoomULxGeo) * CDbl(.ZoomParameters.ZoomFactor)
 
@@ -219,7 +219,7 @@ Partial Module GraphicFuncsFree
                 ucZoom_dy_geo = .ZoomParameters.ZoomYulGeo - .ZoomParameters.ZoomYlrGeo
 
                 'deal with zooom image >= WindowSize
-                ZoomFactorX = CDbl(.ZoomParameters.AvailableWidth / ucZoom_dx_geo)
+                ZoomFactorX = .ZoomParameters.AvailableWidth / ucZoom_dx_geo
                 ZoomFactorY = .ZoomParameters.AvailableHeight / ucZoom_dy_geo
 
                 RS_y = ZoomFactorX * ucZoom_dy_geo
@@ -260,19 +260,19 @@ Partial Module GraphicFuncsFree
                 ZoomRatiogeo = Min(ZoomFactorX, ZoomFactorY)
 
                 'just in case!!!!!
-                If .ZoomParameters.ZoomXlrGeo > CDbl(fromForm.MaskMapset.ZoomParams.ImageZoomLRxGeo) Then
-                    RT_X = (CDbl(fromForm.MaskMapset.ZoomParams.ImageZoomLRxGeo) - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
+                If .ZoomParameters.ZoomXlrGeo > fromForm.MaskMapset.ZoomParams.ImageZoomLRxGeo Then
+                    RT_X = (fromForm.MaskMapset.ZoomParams.ImageZoomLRxGeo - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
                 End If
 
-                If .ZoomParameters.ZoomYlrGeo < CDbl(fromForm.MaskMapset.ZoomParams.ImageZoomLRyGeo) Then
+                If .ZoomParameters.ZoomYlrGeo < fromForm.MaskMapset.ZoomParams.ImageZoomLRyGeo Then
                     RT_Y = (.ZoomParameters.ZoomYulGeo - (fromForm.MaskMapset.ZoomParams.ImageZoomLRyGeo)) * ucZoomRatio
                 End If
 
-                If .ZoomParameters.ZoomXulGeo < CDbl(fromForm.MaskMapset.ZoomParams.ImageZoomULxGeo) Then
-                    RS_X1 = (CDbl(fromForm.MaskMapset.ZoomParams.ImageZoomULxGeo) - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
+                If .ZoomParameters.ZoomXulGeo < fromForm.MaskMapset.ZoomParams.ImageZoomULxGeo Then
+                    RS_X1 = (fromForm.MaskMapset.ZoomParams.ImageZoomULxGeo - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
                 End If
 
-                If .ZoomParameters.ZoomYulGeo > CDbl(fromForm.MaskMapset.ZoomParams.ImageZoomULyGeo) Then
+                If .ZoomParameters.ZoomYulGeo > fromForm.MaskMapset.ZoomParams.ImageZoomULyGeo Then
                     RS_Y1 = (.ZoomParameters.ZoomYulGeo - (fromForm.MaskMapset.ZoomParams.ImageZoomULyGeo)) * ucZoomRatio
                 End If
 
@@ -343,7 +343,7 @@ Partial Module GraphicFuncsFree
             ucZoom_dy_geo = .ZoomParameters.ZoomYulGeo - .ZoomParameters.ZoomYlrGeo
 
             'deal with zooom image >= WindowSize
-            ZoomFactorX = CDbl(.ZoomParameters.AvailableWidth / ucZoom_dx_geo)
+            ZoomFactorX = .ZoomParameters.AvailableWidth / ucZoom_dx_geo
             ZoomFactorY = .ZoomParameters.AvailableHeight / ucZoom_dy_geo
 
             RS_y = ZoomFactorX * ucZoom_dy_geo
@@ -382,19 +382,19 @@ Partial Module GraphicFuncsFree
             ZoomRatiogeo = Min(ZoomFactorX, ZoomFactorY)
 
             'just in case!!!!!
-            If .ZoomParameters.ZoomXlrGeo > CDbl(aMapSet.ZoomParams.ImageZoomLRxGeo) Then
-                RT_X = (CDbl(aMapSet.ZoomParams.ImageZoomLRxGeo) - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
+            If .ZoomParameters.ZoomXlrGeo > aMapSet.ZoomParams.ImageZoomLRxGeo Then
+                RT_X = (aMapSet.ZoomParams.ImageZoomLRxGeo - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
             End If
 
-            If .ZoomParameters.ZoomYlrGeo < CDbl(aMapSet.ZoomParams.ImageZoomLRyGeo) Then
+            If .ZoomParameters.ZoomYlrGeo < aMapSet.ZoomParams.ImageZoomLRyGeo Then
                 RT_Y = (.ZoomParameters.ZoomYulGeo - (aMapSet.ZoomParams.ImageZoomLRyGeo)) * ucZoomRatio
             End If
 
-            If .ZoomParameters.ZoomXulGeo < CDbl(aMapSet.ZoomParams.ImageZoomULxGeo) Then
-                RS_X1 = (CDbl(aMapSet.ZoomParams.ImageZoomULxGeo) - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
+            If .ZoomParameters.ZoomXulGeo < aMapSet.ZoomParams.ImageZoomULxGeo Then
+                RS_X1 = (aMapSet.ZoomParams.ImageZoomULxGeo - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
             End If
 
-            If .ZoomParameters.ZoomYulGeo > CDbl(aMapSet.ZoomParams.ImageZoomULyGeo) Then
+            If .ZoomParameters.ZoomYulGeo > aMapSet.ZoomParams.ImageZoomULyGeo Then
                 RS_Y1 = (.ZoomParameters.ZoomYulGeo - (aMapSet.ZoomParams.ImageZoomULyGeo)) * ucZoomRatio
             End If
 
@@ -481,7 +481,7 @@ Partial Module GraphicFuncsFree
             ucZoom_dy_geo = .ZoomParameters.ZoomYulGeo - .ZoomParameters.ZoomYlrGeo
 
             'deal with zooom image >= WindowSize
-            ZoomFactorX = CDbl(.ZoomParameters.AvailableWidth / ucZoom_dx_geo)
+            ZoomFactorX = .ZoomParameters.AvailableWidth / ucZoom_dx_geo
             ZoomFactorY = .ZoomParameters.AvailableHeight / ucZoom_dy_geo
 
             RS_y = ZoomFactorX * ucZoom_dy_geo
@@ -520,19 +520,19 @@ Partial Module GraphicFuncsFree
             ZoomRatiogeo = Min(ZoomFactorX, ZoomFactorY)
 
             'just in case!!!!!
-            If .ZoomParameters.ZoomXlrGeo > CDbl(aMapSet.ZoomParams.ImageZoomLRxGeo) Then
-                RT_X = (CDbl(aMapSet.ZoomParams.ImageZoomLRxGeo) - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
+            If .ZoomParameters.ZoomXlrGeo > aMapSet.ZoomParams.ImageZoomLRxGeo Then
+                RT_X = (aMapSet.ZoomParams.ImageZoomLRxGeo - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
             End If
 
-            If .ZoomParameters.ZoomYlrGeo < CDbl(aMapSet.ZoomParams.ImageZoomLRyGeo) Then
+            If .ZoomParameters.ZoomYlrGeo < aMapSet.ZoomParams.ImageZoomLRyGeo Then
                 RT_Y = (.ZoomParameters.ZoomYulGeo - (aMapSet.ZoomParams.ImageZoomLRyGeo)) * ucZoomRatio
             End If
 
-            If .ZoomParameters.ZoomXulGeo < CDbl(aMapSet.ZoomParams.ImageZoomULxGeo) Then
-                RS_X1 = (CDbl(aMapSet.ZoomParams.ImageZoomULxGeo) - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
+            If .ZoomParameters.ZoomXulGeo < aMapSet.ZoomParams.ImageZoomULxGeo Then
+                RS_X1 = (aMapSet.ZoomParams.ImageZoomULxGeo - .ZoomParameters.ZoomXulGeo) * ucZoomRatio
             End If
 
-            If .ZoomParameters.ZoomYulGeo > CDbl(aMapSet.ZoomParams.ImageZoomULyGeo) Then
+            If .ZoomParameters.ZoomYulGeo > aMapSet.ZoomParams.ImageZoomULyGeo Then
                 RS_Y1 = (.ZoomParameters.ZoomYulGeo - (aMapSet.ZoomParams.ImageZoomULyGeo)) * ucZoomRatio
             End If
 
