@@ -226,7 +226,7 @@ Partial Module GraphicFuncsFree
                 RS_x = ZoomFactorY * ucZoom_dx_geo
 
                 If RS_y >= .ZoomParameters.AvailableHeight Then
-                    rect_target.Height = CInt(.ZoomParameters.AvailableHeight)
+                    rect_target.Height = .ZoomParameters.AvailableHeight
                     'proportional to the height
 
                     rect_target.Width = CInt(z1 * .ZoomParameters.AvailableHeight / z2)
@@ -350,7 +350,7 @@ Partial Module GraphicFuncsFree
             RS_x = ZoomFactorY * ucZoom_dx_geo
 
             If RS_y >= .ZoomParameters.AvailableHeight Then
-                rect_target.Height = CInt(.ZoomParameters.AvailableHeight)
+                rect_target.Height = .ZoomParameters.AvailableHeight
                 'proportional to the height
 
                 rect_target.Width = CInt(z1 * .ZoomParameters.AvailableHeight / z2)
@@ -488,7 +488,7 @@ Partial Module GraphicFuncsFree
             RS_x = ZoomFactorY * ucZoom_dx_geo
 
             If RS_y >= .ZoomParameters.AvailableHeight Then
-                rect_target.Height = CInt(.ZoomParameters.AvailableHeight)
+                rect_target.Height = .ZoomParameters.AvailableHeight
                 'proportional to the height
 
                 rect_target.Width = CInt(z1 * .ZoomParameters.AvailableHeight / z2)
