@@ -117,18 +117,18 @@ Partial Module GraphicFuncsFree
         If fromForm.ShowLegend = True Then
             ' The legend takes its width out of the picture box, so the map is fitted to the
             ' remainder.
-            fromForm.ZoomParameters.AvailableWidth = CInt(fromForm.PictureBox1.Width - (fromForm.LegendWidth))
+            fromForm.ZoomParameters.AvailableWidth = fromForm.PictureBox1.Width - (fromForm.LegendWidth)
         Else
-            fromForm.ZoomParameters.AvailableWidth = CInt(fromForm.PictureBox1.Width)
+            fromForm.ZoomParameters.AvailableWidth = fromForm.PictureBox1.Width
         End If
 
         If fromForm.ShowMapTitle Then
             ' The title height is recomputed on every load rather than reused, and then subtracted
             ' from the box height.
             fromForm.MapTitleHeight = GetMapTitleHeight(fromForm)
-            fromForm.ZoomParameters.AvailableHeight = CInt(fromForm.PictureBox1.Height - fromForm.MapTitleHeight)
+            fromForm.ZoomParameters.AvailableHeight = fromForm.PictureBox1.Height - fromForm.MapTitleHeight
         Else
-            fromForm.ZoomParameters.AvailableHeight = CInt(fromForm.PictureBox1.Height)
+            fromForm.ZoomParameters.AvailableHeight = fromForm.PictureBox1.Height
         End If
 
 
@@ -320,16 +320,16 @@ Partial Module GraphicFuncsFree
         ' essentially compressing the image into a pictureboximage
 
         If fromform.ShowLegend = True Then
-            fromform.ZoomParameters.AvailableWidth = CInt(fromform.PictureBox1.Width - (fromform.LegendWidth))
+            fromform.ZoomParameters.AvailableWidth = fromform.PictureBox1.Width - (fromform.LegendWidth)
         Else
-            fromform.ZoomParameters.AvailableWidth = CInt(fromform.PictureBox1.Width)
+            fromform.ZoomParameters.AvailableWidth = fromform.PictureBox1.Width
         End If
 
         If fromform.ShowMapTitle Then
             fromform.MapTitleHeight = GetMapTitleHeight(fromform)
-            fromform.ZoomParameters.AvailableHeight = CInt(fromform.PictureBox1.Height - fromform.MapTitleHeight)
+            fromform.ZoomParameters.AvailableHeight = fromform.PictureBox1.Height - fromform.MapTitleHeight
         Else
-            fromform.ZoomParameters.AvailableHeight = CInt(fromform.PictureBox1.Height)
+            fromform.ZoomParameters.AvailableHeight = fromform.PictureBox1.Height
         End If
 
 
@@ -499,16 +499,16 @@ Partial Module GraphicFuncsFree
         ' essentially compressing the image into a pictureboximage
 
         If fromform.ShowLegend = True Then
-            fromform.ZoomParameters.AvailableWidth = CInt(fromform.PictureBox1.Width - (fromform.LegendWidth))
+            fromform.ZoomParameters.AvailableWidth = fromform.PictureBox1.Width - (fromform.LegendWidth)
         Else
-            fromform.ZoomParameters.AvailableWidth = CInt(fromform.PictureBox1.Width)
+            fromform.ZoomParameters.AvailableWidth = fromform.PictureBox1.Width
         End If
 
         If fromform.ShowMapTitle Then
             fromform.MapTitleHeight = GetMapTitleHeight(fromform)
-            fromform.ZoomParameters.AvailableHeight = CInt(fromform.PictureBox1.Height - fromform.MapTitleHeight)
+            fromform.ZoomParameters.AvailableHeight = fromform.PictureBox1.Height - fromform.MapTitleHeight
         Else
-            fromform.ZoomParameters.AvailableHeight = CInt(fromform.PictureBox1.Height)
+            fromform.ZoomParameters.AvailableHeight = fromform.PictureBox1.Height
         End If
 
 
