@@ -323,7 +323,7 @@ Partial Class frmSpatialDataViewer
                                                             Dim mX As Single
                                                             Dim mY As Single
                                                             BS = CInt(RasterEditBrushSize * 2 * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
-                                                            RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(ix + iix, iy + iiy) = CInt(RasterEditValue)
+                                                            RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(ix + iix, iy + iiy) = RasterEditValue
                                                             mX = CSng(e.X - 0.5 * BS)
                                                             mY = CSng(e.Y - 0.5 * BS)
                                                             gr.FillRectangle(RasterEditBrush, mX, mY, BS, BS)
@@ -331,7 +331,7 @@ Partial Class frmSpatialDataViewer
                                                     Next
                                                 Next
                                             Else
-                                                RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(ix, iy) = CInt(RasterEditValue)
+                                                RasterMaps(MapDisplayIndex(SelectedMap)).IntegerArray(ix, iy) = RasterEditValue
                                                 Dim BS As Integer
                                                 BS = CInt(RasterEditBrushSize * ZoomParameters.ZoomFactor * RasterMaps(MapDisplayIndex(SelectedMap)).ImageHdr.xdim)
                                                 Dim mX As Single
