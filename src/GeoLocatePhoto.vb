@@ -477,8 +477,7 @@ Public Class GeoLocatePhoto
     ''' No offset is applied here. All time correction is applied to the track side.
     ''' </summary>
     Public Shared Function GetPhotoDateTimeTickSeconds(filename As String) As Long
-        Dim ans As Long = CLng(GetDateTimeOriginal(filename).Ticks / (10 ^ 7))
-        Return ans
+        Return CLng(GetDateTimeOriginal(filename).Ticks / (10 ^ 7))
     End Function
 
     ''' <summary>
