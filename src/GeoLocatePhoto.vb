@@ -490,7 +490,7 @@ Public Class GeoLocatePhoto
         photodate.Month.ToString & "/" & _
         photodate.Year.ToString & " " & _
         photodate.TimeOfDay.ToString
-        Return ans.ToString
+        Return ans
     End Function
 
     Function GetPhotoDateTimeOld() As String
