@@ -174,7 +174,7 @@ Partial Module GraphicFuncsFree
         cCats.LineBlue = 0
         cCats.LineThickness = 0
         cCats.PointSize = 5
-        cCats.PointSymbol_Type = 1
+        cCats.PointSymbol_Type = PointSymbolType.Square
 
 
         Dim VectorMapCount As Integer 'keeps track of how many vector graphics we had before the function call
@@ -321,7 +321,7 @@ Partial Module GraphicFuncsFree
         cCats.LineBlue = 0
         cCats.LineThickness = 2
         cCats.PointSize = 5
-        cCats.PointSymbol_Type = 1
+        cCats.PointSymbol_Type = PointSymbolType.Square
 
         Dim results As Boolean = False
 
@@ -439,7 +439,7 @@ Partial Module GraphicFuncsFree
         cCats.LineBlue = 0
         cCats.LineThickness = 0
         cCats.PointSize = 5
-        cCats.PointSymbol_Type = 1
+        cCats.PointSymbol_Type = PointSymbolType.Square
 
 
         ' -9 means keep the default. The colour is applied only when all three components are
@@ -654,7 +654,7 @@ Partial Module GraphicFuncsFree
         cCats.LineBlue = 0
         cCats.LineThickness = 0
         cCats.PointSize = 5
-        cCats.PointSymbol_Type = 1
+        cCats.PointSymbol_Type = PointSymbolType.Square
 
 
         If MapLineThickness <> -9 Then

@@ -89,12 +89,12 @@ Partial Module GraphicFuncsFree
 
                         ' Only symbol types 1 (square) and 2 (circle) draw anything; other values
                         ' leave the point invisible.
-                        If pntSymbolType = 1 Then
+                        If pntSymbolType = PointSymbolType.Square Then
                             PointBrush = GetFeatureBrush(aMapSet, i, aMapSet.FeatureValuesOfInterest(i))
                             g1.FillRectangle(PointBrush, pixelRect)
                             CurrLinePen = GetFeaturePen(aMapSet, i, aMapSet.FeatureValuesOfInterest(i))
                             g1.DrawRectangle(CurrLinePen, pixelRect)
-                        ElseIf pntSymbolType = 2 Then
+                        ElseIf pntSymbolType = PointSymbolType.Circle Then
                             PointBrush = GetFeatureBrush(aMapSet, i, aMapSet.FeatureValuesOfInterest(i))
                             g1.FillEllipse(PointBrush, pixelRect)
                             CurrLinePen = GetFeaturePen(aMapSet, i, aMapSet.FeatureValuesOfInterest(i))

@@ -93,7 +93,7 @@ Partial Module GraphicFuncsFree
         aColumnGraphic.LineBlue = 0
         aColumnGraphic.LineThickness = 0.0
         aColumnGraphic.PointSize = 5
-        aColumnGraphic.PointSymbol_Type = 1
+        aColumnGraphic.PointSymbol_Type = gisTypes.PointSymbolType.Square
         If Not MapLineThickness = -9 Then
             aColumnGraphic.LineThickness = MapLineThickness
         End If
@@ -297,7 +297,7 @@ Partial Module GraphicFuncsFree
         aColumnGraphic.LineBlue = 0
         aColumnGraphic.LineThickness = 0.0
         aColumnGraphic.PointSize = 5
-        aColumnGraphic.PointSymbol_Type = 1
+        aColumnGraphic.PointSymbol_Type = gisTypes.PointSymbolType.Square
         If Not MapLineThickness = -9 Then
             aColumnGraphic.LineThickness = MapLineThickness
         End If

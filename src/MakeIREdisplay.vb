@@ -66,7 +66,7 @@ Module MakeIREdisplay
         SelectedCategory.LineBlue = 0
         SelectedCategory.LineThickness = 0.0!
         SelectedCategory.PointSize = 5!
-        SelectedCategory.PointSymbol_Type = 1
+        SelectedCategory.PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
         
 
 
@@ -118,7 +118,7 @@ Module MakeIREdisplay
             SelectedCategory.LineBlue = 0
             SelectedCategory.LineThickness = 2.0!
             SelectedCategory.PointSize = 5!
-            SelectedCategory.PointSymbol_Type = 1
+            SelectedCategory.PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
 
 
             Dim fieldname As String = "Station"
@@ -130,7 +130,7 @@ Module MakeIREdisplay
             LineColor = Color.FromArgb(255, 0, 0, 0)
             LineThickness = 2
             PointSize = 7
-            PointSymbol_Type = 1
+            PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
 
             ReadColortableToMapSetGraphics(stnMaps, colortable)
 
@@ -303,7 +303,7 @@ Module MakeIREdisplay
         SelectedCategoryy.LineBlue = 0
         SelectedCategoryy.LineThickness = 0.0!
         SelectedCategoryy.PointSize = 5!
-        SelectedCategoryy.PointSymbol_Type = 1
+        SelectedCategoryy.PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
 
         Dim numuserlayers As Integer
         numuserlayers = GISfuncs.userMaps.GetUpperBound(0)
@@ -347,7 +347,7 @@ Module MakeIREdisplay
             SelectedCategoryy.LineBlue = 0
             SelectedCategoryy.LineThickness = 2.0!
             SelectedCategoryy.PointSize = 5!
-            SelectedCategoryy.PointSymbol_Type = 1
+            SelectedCategoryy.PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
 
 
             Dim fieldname As String = "Station"
@@ -359,7 +359,7 @@ Module MakeIREdisplay
             LineColor = Color.FromArgb(255, 0, 0, 0)
             LineThickness = 2
             PointSize = 7
-            PointSymbol_Type = 1
+            PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
 
             ReadColortableToMapSetGraphics(stnMaps, colortable)
 

@@ -280,7 +280,7 @@ Partial Public Class frmSpatialDataViewer
         ' The single category covers only the value 1, which is the first edit value given below.
         VectorInitMapset.MapGraphics(1).FromValue = 1
         VectorInitMapset.MapGraphics(1).ToValue = 1
-        VectorInitMapset.MapGraphics(1).PointSymbol_Type = 1
+        VectorInitMapset.MapGraphics(1).PointSymbol_Type = PointSymbolType.Square
 
         EditingVectorMap = True
         ToolStripButtonStartEditing.Checked = True
