@@ -258,7 +258,7 @@ Module MakeIREdisplay
         Dim PointSize As Single
         Dim PointSymbol_Type As Integer
 
-        Dim SelectedCategoryy As gisfunctions.gisTypes.CategoryGraphics
+        Dim SelectedCategory As gisfunctions.gisTypes.CategoryGraphics
 
         If UseStationExtent = True Then
 
@@ -291,19 +291,19 @@ Module MakeIREdisplay
         Dim colortable As String = colorTableFiles(3, 2)       'set to drought-response.ct
         LoadImage2(sdvDroughtResponse, outputfile, 1, colortable, mapview_llx, mapview_ury, mapview_urx, mapview_lly)
 
-        SelectedCategoryy.FromValue = 1
-        SelectedCategoryy.ToValue = 1
-        SelectedCategoryy.FillAlpha = 0
-        SelectedCategoryy.FillRed = 255
-        SelectedCategoryy.FillGreen = 255
-        SelectedCategoryy.FillBlue = 255
-        SelectedCategoryy.LineAlpha = 255
-        SelectedCategoryy.LineRed = 0
-        SelectedCategoryy.LineGreen = 0
-        SelectedCategoryy.LineBlue = 0
-        SelectedCategoryy.LineThickness = 0.0!
-        SelectedCategoryy.PointSize = 5!
-        SelectedCategoryy.PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
+        SelectedCategory.FromValue = 1
+        SelectedCategory.ToValue = 1
+        SelectedCategory.FillAlpha = 0
+        SelectedCategory.FillRed = 255
+        SelectedCategory.FillGreen = 255
+        SelectedCategory.FillBlue = 255
+        SelectedCategory.LineAlpha = 255
+        SelectedCategory.LineRed = 0
+        SelectedCategory.LineGreen = 0
+        SelectedCategory.LineBlue = 0
+        SelectedCategory.LineThickness = 0.0!
+        SelectedCategory.PointSize = 5!
+        SelectedCategory.PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
 
         Dim numuserlayers As Integer
         numuserlayers = GISfuncs.userMaps.GetUpperBound(0)
@@ -323,7 +323,7 @@ Module MakeIREdisplay
 
 
         For i = 1 To sdvDroughtResponse.VectorMaps.GetUpperBound(0)
-            GiveMapSetUniColor(sdvDroughtResponse.VectorMaps(i), SelectedCategoryy)
+            GiveMapSetUniColor(sdvDroughtResponse.VectorMaps(i), SelectedCategory)
         Next
 
         'If an stations shapefile have been created, then add it to the graphic
@@ -335,19 +335,19 @@ Module MakeIREdisplay
             gisfunctions.MapIO.ReadShapefile(stnMaps, shapefile)
 
             'color stations - lines black, fill white, and stn name
-            SelectedCategoryy.FromValue = 1
-            SelectedCategoryy.ToValue = 1
-            SelectedCategoryy.FillAlpha = 255
-            SelectedCategoryy.FillRed = 255
-            SelectedCategoryy.FillGreen = 255
-            SelectedCategoryy.FillBlue = 255
-            SelectedCategoryy.LineAlpha = 255
-            SelectedCategoryy.LineRed = 0
-            SelectedCategoryy.LineGreen = 0
-            SelectedCategoryy.LineBlue = 0
-            SelectedCategoryy.LineThickness = 2.0!
-            SelectedCategoryy.PointSize = 5!
-            SelectedCategoryy.PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
+            SelectedCategory.FromValue = 1
+            SelectedCategory.ToValue = 1
+            SelectedCategory.FillAlpha = 255
+            SelectedCategory.FillRed = 255
+            SelectedCategory.FillGreen = 255
+            SelectedCategory.FillBlue = 255
+            SelectedCategory.LineAlpha = 255
+            SelectedCategory.LineRed = 0
+            SelectedCategory.LineGreen = 0
+            SelectedCategory.LineBlue = 0
+            SelectedCategory.LineThickness = 2.0!
+            SelectedCategory.PointSize = 5!
+            SelectedCategory.PointSymbol_Type = gisfunctions.gisTypes.PointSymbolType.Square
 
 
             Dim fieldname As String = "Station"
