@@ -298,20 +298,20 @@ Partial Public Class frmSpatialDataViewer
 
     Private Sub SetImageListToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetImageListToolStripMenuItem.Click
 
-        Dim GraphImagessListForm As New frmListBuilder
+        Dim GraphImagesListForm As New frmListBuilder
         ' A list already held in memory takes precedence; the file is used only when no array
         ' exists and the file is present.
         If Not IsNothing(GraphImagesListArray) Then
-            GraphImagessListForm.OpenWithArray = GraphImagesListArray
+            GraphImagesListForm.OpenWithArray = GraphImagesListArray
         Else
             If File.Exists(GraphImagesListFile) Then
-                GraphImagessListForm.OpenWithFile = GraphImagesListFile
+                GraphImagesListForm.OpenWithFile = GraphImagesListFile
             End If
         End If
-        GraphImagessListForm.ShowDialog()
+        GraphImagesListForm.ShowDialog()
         ' The file name and list are read back however the dialog was closed.
-        GraphImagesListFile = GraphImagessListForm.filename
-        GraphImagesListArray = GraphImagessListForm.listarray
+        GraphImagesListFile = GraphImagesListForm.filename
+        GraphImagesListArray = GraphImagesListForm.listarray
     End Sub
 
     Private Sub ToolStripButtonEditVertex_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonEditVertex.Click
