@@ -93,8 +93,8 @@ Module WindispFuncs
             ' Worked example: ulymap 40, nrows 801 and ydim 0.1 give a LatCenter of 40 - 40.05
             ' = -0.05. ulxmap -20, ncols 751 and xdim 0.1 give a LongCenter of -20 + 37.55 =
             ' 17.55.
-            .LatCenter = myBilheader.ulymap - CType((myBilheader.nrows / 2) * myBilheader.ydim, Double)
-            .LongCenter = myBilheader.ulxmap + CType((myBilheader.ncols / 2) * myBilheader.xdim, Double)
+            .LatCenter = myBilheader.ulymap - (myBilheader.nrows / 2) * myBilheader.ydim
+            .LongCenter = myBilheader.ulxmap + (myBilheader.ncols / 2) * myBilheader.xdim
             .ImageType = 200
             .Projection = 3
             .Missing = 255
