@@ -289,8 +289,6 @@ Partial Module GraphicFuncsFree
     ''' </summary>
     Public Function checkFreeZoomParams(ByVal fromForm As frmSpatialDataViewer) As GraphicsClass.WindowZoomParams
 
-        Dim params As New GraphicsClass.WindowZoomParams
-
         ' The sizes are read from PictureBox1 on every call, so a resized form is picked up on the
         ' next recalculation.
         fromForm.ZoomParameters.WindowWidth = fromForm.PictureBox1.Width
@@ -430,8 +428,7 @@ Partial Module GraphicFuncsFree
         End With
 
 
-        params = fromForm.ZoomParameters
-        Return params
+        Return fromForm.ZoomParameters
 
     End Function
 
