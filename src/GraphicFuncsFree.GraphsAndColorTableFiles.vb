@@ -171,24 +171,24 @@ Partial Module GraphicFuncsFree
     ''' </summary>
     Public Function GetColorFromEnum(ByVal colorEnum As Integer) As Color
         Select Case colorEnum
-            Case 1
+            Case ColoursEnum.red
 
                 Return Color.Red
-            Case 2
+            Case ColoursEnum.green
                 Return Color.Green
-            Case 3
+            Case ColoursEnum.blue
                 Return Color.Blue
-            Case 4
+            Case ColoursEnum.cyan
                 Return Color.Cyan
-            Case 6
+            Case ColoursEnum.magenta
                 Return Color.Magenta
 
-            Case 5
+            Case ColoursEnum.yellow
                 Return Color.Yellow
-            Case 7
+            Case ColoursEnum.black
                 Return Color.Black
 
-            Case 8
+            Case ColoursEnum.white
                 Return Color.White
 
         End Select
