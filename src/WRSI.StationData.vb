@@ -26,7 +26,7 @@ Partial Module WRSI
         Dim line As String
         Dim dtct As Integer
         Dim dek1start As ADate
-        Dim omdek1start As MonthDate
+        Dim earliestmonth As MonthDate
         Dim curmonth As MonthDate
         Dim latestmonth As MonthDate
         Dim rawmindek, rawmaxdek As Integer
@@ -163,14 +163,14 @@ Partial Module WRSI
                 Next
             End While
             'Find the earliest and the latest month in the data
-            omdek1start.Month = 12
-            omdek1start.Year = 30000
+            earliestmonth.Month = 12
+            earliestmonth.Year = 30000
             latestmonth.Month = 1
             latestmonth.Year = 1800
             ' The minimum starts at a month far in the future and the maximum at one far in the
             ' past, so the first real month replaces both. A month is counted as year*12+month, so
             ' March 2020 is 2020*12+3 = 24243.
-            rawmindek = omdek1start.Year * 12 + omdek1start.Month
+            rawmindek = earliestmonth.Year * 12 + earliestmonth.Month
             rawmaxdek = latestmonth.Year * 12 + latestmonth.Month
             For i = 1 To rainfall_numstations
                 rawcurmonth = curmonth.Year * 12 + curmonth.Month
@@ -182,10 +182,10 @@ Partial Module WRSI
                     latestmonth.Month = curmonth.Month
                 End If
                 If rawcurmonth < rawmindek Then
-                    omdek1start.Year = curmonth.Year
-                    omdek1start.Month = curmonth.Month
+                    earliestmonth.Year = curmonth.Year
+                    earliestmonth.Month = curmonth.Month
                 End If
-                rawmindek = omdek1start.Year * 12 + omdek1start.Month
+                rawmindek = earliestmonth.Year * 12 + earliestmonth.Month
                 rawmaxdek = latestmonth.Year * 12 + latestmonth.Month
             Next i
             ' Both ends are counted. January to March of one year gives 3 months.
@@ -207,7 +207,7 @@ Partial Module WRSI
             '****Push values into rainy data array.
             k = 1
             For row = 1 To totmonths
-                tempmonthnumberMonthDate = AddMonths(omdek1start, row - 1)
+                tempmonthnumberMonthDate = AddMonths(earliestmonth, row - 1)
                 For ifld = 1 To numcolnfields 'for each station
                     ' Rows are grouped month by month, with the stations in column order inside
                     ' each month. Month 2, station 3 of 4 lands in row (2-1)*4+3 = 7.
