@@ -78,10 +78,10 @@ Public Class frmGraphDisplay
             ' Point index 0 is never read. A point is skipped when either coordinate equals
             ' MissingValue, and its xyplot2 entry stays 0.
             If xydata(2, i) <> MissingValue And xydata(1, i) <> MissingValue Then
-                If xydata(2, i) < xmin_data Then xmin_data = xydata(2, i)
-                If xydata(2, i) > xmax_data Then xmax_data = xydata(2, i)
-                If xydata(1, i) < ymin_data Then ymin_data = xydata(1, i)
-                If xydata(1, i) > ymax_data Then ymax_data = xydata(1, i)
+                If xydata(1, i) < xmin_data Then xmin_data = xydata(1, i)
+                If xydata(1, i) > xmax_data Then xmax_data = xydata(1, i)
+                If xydata(2, i) < ymin_data Then ymin_data = xydata(2, i)
+                If xydata(2, i) > ymax_data Then ymax_data = xydata(2, i)
             End If
         Next
         ' Equal extremes would give a zero span, so Log10 would return negative infinity and the
@@ -537,19 +537,19 @@ Public Class frmGraphDisplay
         If rowcol_order Then
             For i = 1 To xyzdata.GetUpperBound(1)
                 If xyzdata(ycol, i) <> MissingValue And xyzdata(xcol, i) <> MissingValue Then
-                    If xyzdata(ycol, i) < xmin_data Then xmin_data = xyzdata(ycol, i)
-                    If xyzdata(ycol, i) > xmax_data Then xmax_data = xyzdata(ycol, i)
-                    If xyzdata(xcol, i) < ymin_data Then ymin_data = xyzdata(xcol, i)
-                    If xyzdata(xcol, i) > ymax_data Then ymax_data = xyzdata(xcol, i)
+                    If xyzdata(xcol, i) < xmin_data Then xmin_data = xyzdata(xcol, i)
+                    If xyzdata(xcol, i) > xmax_data Then xmax_data = xyzdata(xcol, i)
+                    If xyzdata(ycol, i) < ymin_data Then ymin_data = xyzdata(ycol, i)
+                    If xyzdata(ycol, i) > ymax_data Then ymax_data = xyzdata(ycol, i)
                 End If
             Next
         Else
             For i = 1 To xyzdata.GetUpperBound(0)
                 If xyzdata(i, ycol) <> MissingValue And xyzdata(i, xcol) <> MissingValue Then
-                    If xyzdata(i, ycol) < xmin_data Then xmin_data = xyzdata(i, ycol)
-                    If xyzdata(i, ycol) > xmax_data Then xmax_data = xyzdata(i, ycol)
-                    If xyzdata(i, xcol) < ymin_data Then ymin_data = xyzdata(i, xcol)
-                    If xyzdata(i, xcol) > ymax_data Then ymax_data = xyzdata(i, xcol)
+                    If xyzdata(i, xcol) < xmin_data Then xmin_data = xyzdata(i, xcol)
+                    If xyzdata(i, xcol) > xmax_data Then xmax_data = xyzdata(i, xcol)
+                    If xyzdata(i, ycol) < ymin_data Then ymin_data = xyzdata(i, ycol)
+                    If xyzdata(i, ycol) > ymax_data Then ymax_data = xyzdata(i, ycol)
                 End If
             Next
         End If

@@ -328,4 +328,23 @@ Public Class FormsTests
         Assert.Contains("Obs_wet, 0,0,2,2", lines)
         Assert.Contains("Hit Skill Score: 100", lines)
     End Sub
+
+    <Fact>
+    Public Sub GraphDisplay_ScatterGraph_TakesEachAxisFromItsOwnValues()
+        ' Stations 12 to 47 against grid values 300 to 800: x ticks 10 to 50, y ticks 300 to 800.
+        Dim x() As Double = {12, 30, 47}, y() As Double = {300, 500, 800}
+        Dim rows(2, 3) As Double, columns(3, 2) As Double
+        For i As Integer = 1 To 3
+            rows(1, i) = x(i - 1) : rows(2, i) = y(i - 1)
+            columns(i, 1) = x(i - 1) : columns(i, 2) = y(i - 1)
+        Next
+        Dim graphs() As frmGraphDisplay = {New frmGraphDisplay, New frmGraphDisplay, New frmGraphDisplay}
+        graphs(0).MakeGraphFromArray(rows)
+        graphs(1).MakeGraphFromArray(rows, 1, 2, True)
+        graphs(2).MakeGraphFromArray(columns, 1, 2, False)
+        For Each graph As frmGraphDisplay In graphs
+            Assert.Equal({10.0, 50.0, 300.0, 800.0}, {graph.xval_min, graph.xval_max, graph.yval_min, graph.yval_max})
+        Next
+    End Sub
+
 End Class
