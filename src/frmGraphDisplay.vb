@@ -346,9 +346,9 @@ Public Class frmGraphDisplay
             End If
             For i = 1 To xyzdata.GetUpperBound(1)
                 For j = 1 To graph_y_columns.GetUpperBound(0)
-                    If xyzdata(graph_y_columns(j), i) <> MissingValue And x_graph(j) <> MissingValue Then
-                        If x_graph(j) < xmin_data Then xmin_data = x_graph(j)
-                        If x_graph(j) > xmax_data Then xmax_data = x_graph(j)
+                    If xyzdata(graph_y_columns(j), i) <> MissingValue And x_graph(i) <> MissingValue Then
+                        If x_graph(i) < xmin_data Then xmin_data = x_graph(i)
+                        If x_graph(i) > xmax_data Then xmax_data = x_graph(i)
                         If xyzdata(graph_y_columns(j), i) < ymin_data Then ymin_data = xyzdata(graph_y_columns(j), i)
                         If xyzdata(graph_y_columns(j), i) > ymax_data Then ymax_data = xyzdata(graph_y_columns(j), i)
                     End If
@@ -370,9 +370,9 @@ Public Class frmGraphDisplay
             End If
             For i = 1 To xyzdata.GetUpperBound(0)
                 For j = 1 To graph_y_columns.GetUpperBound(0)
-                    If xyzdata(i, graph_y_columns(j)) <> MissingValue And x_graph(j) <> MissingValue Then
-                        If x_graph(j) < xmin_data Then xmin_data = x_graph(j)
-                        If x_graph(j) > xmax_data Then xmax_data = x_graph(j)
+                    If xyzdata(i, graph_y_columns(j)) <> MissingValue And x_graph(i) <> MissingValue Then
+                        If x_graph(i) < xmin_data Then xmin_data = x_graph(i)
+                        If x_graph(i) > xmax_data Then xmax_data = x_graph(i)
                         If xyzdata(i, graph_y_columns(j)) < ymin_data Then ymin_data = xyzdata(i, graph_y_columns(j))
                         If xyzdata(i, graph_y_columns(j)) > ymax_data Then ymax_data = xyzdata(i, graph_y_columns(j))
                     End If

@@ -347,4 +347,19 @@ Public Class FormsTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub GraphDisplay_LineGraphs_TakeTheXAxisFromEveryObservation()
+        ' One line over x 12, 30 and 47 from column 1, y from column 2: x ticks 10 to 50.
+        Dim byObservation(,) As Double = {{0, 0, 0}, {0, 12, 300}, {0, 30, 500}, {0, 47, 800}}
+        Dim byVariable(2, 3) As Double
+        For i As Integer = 1 To 3
+            byVariable(1, i) = byObservation(i, 1) : byVariable(2, i) = byObservation(i, 2)
+        Next
+        Dim graph As New frmGraphDisplay
+        graph.MakeLineGraphsFromArray(byObservation, 1, False, Nothing, 1, {0, 2})
+        Dim rowcol As New frmGraphDisplay
+        rowcol.MakeLineGraphsFromArray(byVariable, 1, True, Nothing, 1, {0, 2})
+        Assert.Equal({10.0, 50.0}, {graph.xval_min, graph.xval_max})
+        Assert.Equal({10.0, 50.0}, {rowcol.xval_min, rowcol.xval_max})
+    End Sub
 End Class
