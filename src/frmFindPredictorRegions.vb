@@ -115,8 +115,7 @@ Public Class frmFindPredictorRegions
 
         If Not Path.GetExtension(ClimateZMap).ToLower = ".csv" Then
 
-            ' From here on this is the number of predictant files. The predictor path copy after
-            ' the branches uses the same count.
+            ' In this branch it is the number of predictant files.
             predictorcols = Me.PredictantListArray.GetUpperBound(1) + 1
             Dim zonedata() As Short
             ReadAnyBilImageTo1D_ShortArray(ClimateZMap, zonedata)
@@ -233,6 +232,7 @@ Public Class frmFindPredictorRegions
             sr.Close()
         End If
         ' Slot 0 is left empty and the paths fill 1..predictorcols.
+        predictorcols = Me.PredictorListArray.GetUpperBound(1) + 1
         part2Form.PredictorListArray = New String(predictorcols) {}
         For i As Integer = 0 To predictorcols - 1
             ' Row 2 of a list array holds the raster path, and the second index selects the file.
@@ -257,9 +257,8 @@ Public Class frmFindPredictorRegions
             part2Form.CurrentPredictorMissingTo = -9999
         End Try
         part2Form.StartPosition = FormStartPosition.CenterScreen
-        part2Form.ShowDialog()
-
         part2Form.climatezonesmap = txtClimateZonesFile.Text
+        part2Form.ShowDialog()
 
     End Sub
 

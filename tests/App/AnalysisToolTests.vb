@@ -245,4 +245,27 @@ Public Class AnalysisToolTests
         Answering(Sub(f) f.Close(), Sub() Run(frm, "btnOK_Click"))
         Assert.Equal(New Single() {75, -9999}, ReadGrid(Dir & "o202001.bil"))
     End Sub
+
+    <Fact>
+    Public Sub FindPredictorRegions_Find_HandsOnEveryPredictorAndTheZoneMap()
+        ' Zones 1 and 2 of a two-cell map, two years of predictant grids and three predictor grids.
+        Dim zones As String = WriteGrid("zones.bil", New Short() {1, 2}, 2)
+        File.WriteAllLines(Dir & "predictants.lst", {"2001," & WriteGrid("rain01.bil", New Short() {10, 20}, 2), "2002," & WriteGrid("rain02.bil", New Short() {30, 40}, 2)})
+        File.WriteAllLines(Dir & "predictors.lst", {"2000," & WriteGrid("sst00.bil", New Short() {1, 1}, 2), "2001," & WriteGrid("sst01.bil", New Short() {2, 2}, 2),
+                                                    "2002," & WriteGrid("sst02.bil", New Short() {3, 3}, 2)})
+        Dim frm As New frmFindPredictorRegions
+        frm.txtClimateZonesFile.Text = zones
+        frm.txtPredictant.Text = Dir & "predictants.lst"
+        frm.txtPredictor.Text = Dir & "predictors.lst"
+        Dim predictors() As String = Nothing, zoneMap As String = Nothing
+        Answering(Sub(f)
+                      If TypeOf f Is frmFindPredictorRegions_Part2 Then
+                          predictors = CType(f, frmFindPredictorRegions_Part2).PredictorListArray
+                          zoneMap = CType(f, frmFindPredictorRegions_Part2).climatezonesmap
+                      End If
+                      f.Close()
+                  End Sub, Sub() Run(frm, "btnFindRegions_Click"))
+        Assert.Equal({Nothing, Dir & "sst00.bil", Dir & "sst01.bil", Dir & "sst02.bil"}, predictors)
+        Assert.Equal(zones, zoneMap)
+    End Sub
 End Class
