@@ -38,6 +38,8 @@ Partial Module GraphicFuncsFree
                 Return MakeColorRamp(255, 50, 50, 50, 50, 255, classbreaks)
             Case 2 & 1
                 Return MakeColorRamp(50, 255, 50, 255, 50, 50, classbreaks)
+            Case 2 & 3
+                Return MakeColorRamp(50, 255, 50, 50, 50, 255, classbreaks)
             Case 3 & 1
                 Return MakeColorRamp(50, 50, 255, 255, 50, 50, classbreaks)
 

@@ -262,7 +262,7 @@ Partial Module GraphicFuncsFree
 
     End Function
     ''' <summary>
-    ''' Same code table as the _OLD Double overload.
+    ''' Same code table as the _OLD Double overload, plus 23 for green to blue.
     ''' </summary>
     Public Function ReadColorRampToColorTableInfo(ByVal ColorRamp As Integer, ByVal classbreaks() As Double) As ColorTableInfo
         Select Case ColorRamp
@@ -284,6 +284,8 @@ Partial Module GraphicFuncsFree
                 Return MakeColorRamp(255, 50, 50, 50, 50, 255, classbreaks)
             Case (2 & 1)
                 Return MakeColorRamp(50, 255, 50, 255, 50, 50, classbreaks)
+            Case (2 & 3)
+                Return MakeColorRamp(50, 255, 50, 50, 50, 255, classbreaks)
             Case (3 & 1)
                 Return MakeColorRamp(50, 50, 255, 255, 50, 50, classbreaks)
             Case (2 & 5 & 9)
@@ -294,8 +296,8 @@ Partial Module GraphicFuncsFree
 
     End Function
     ''' <summary>
-    ''' Same name table as the _OLD Double overload, including both random ramps. The Integer-break
-    ''' overload does not include them.
+    ''' Same name table as the _OLD Double overload, including both random ramps, plus green to
+    ''' blue. The Integer-break overload does not include the random ramps.
     ''' </summary>
     Public Function ReadColorRampToColorTableInfo(ByVal ColorRamp As String, ByVal classbreaks() As Double) As ColorTableInfo
         Select Case ColorRamp.ToLower
@@ -317,6 +319,8 @@ Partial Module GraphicFuncsFree
                 Return MakeColorRamp(255, 50, 50, 50, 50, 255, classbreaks)
             Case "green to red"
                 Return MakeColorRamp(50, 255, 50, 255, 50, 50, classbreaks)
+            Case "green to blue"
+                Return MakeColorRamp(50, 255, 50, 50, 50, 255, classbreaks)
             Case "blue to red"
                 Return MakeColorRamp(50, 50, 255, 255, 50, 50, classbreaks)
             Case "green to yellow to brown"

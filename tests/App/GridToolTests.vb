@@ -49,6 +49,24 @@ Public Class GridToolTests
     End Sub
 
     <Fact>
+    Public Sub ColorTableEditor_GreenToBlueRamp_ColoursTheRowsFromGreenToBlue()
+        File.WriteAllLines(Dir & "three.clr", {"0" & vbTab & "1" & vbTab & "10" & vbTab & "11" & vbTab & "12" & vbTab & "a",
+                                               "1" & vbTab & "2" & vbTab & "20" & vbTab & "21" & vbTab & "22" & vbTab & "b",
+                                               "2" & vbTab & "3" & vbTab & "30" & vbTab & "31" & vbTab & "32" & vbTab & "c"})
+        Dim frm As New frmColorTableEditor With {.OpenWithFile = Dir & "three.clr"}
+        Run(frm, "frmColorTableEditor_Load")
+        frm.cmbSelectColorRamp.SelectedItem = "Green to Blue"
+        Run(frm, "btnColorRamp_Click")
+        Assert.Equal(Color.FromArgb(255, 50, 255, 50), frm.ListView1.Items(0).SubItems(6).BackColor)
+        Assert.Equal({"50", "50", "255"}, {2, 3, 4}.Select(Function(c) frm.ListView1.Items(2).SubItems(c).Text).ToArray())
+        ' The same ramp by its number, as ConvertColorRampTextToInteger gives it.
+        Dim code As Integer = GraphicFuncsFree.ConvertColorRampTextToInteger("Green to Blue")
+        For Each ramp As ColorTableInfo In {GraphicFuncsFree.ReadColorRampToColorTableInfo(code, New Double(3) {}), GraphicFuncsFree.ReadColorRampToColorTableInfo(code, New Integer(3) {})}
+            Assert.Equal({Color.FromArgb(255, 50, 255, 50), Color.FromArgb(255, 50, 50, 255)}, {ramp.ColorTableBrushes(1).Color, ramp.ColorTableBrushes(3).Color})
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ResampleGrids_KeepsTheLastColumnAndRow()
         Dim frm As New frmResampleGrids
         frm.ImageListArray = New String(2, 0) {}
