@@ -45,7 +45,7 @@ Partial Module GraphicFuncsFree
             MapDataConversion.ConvertWindispHeader2BilHeader(WindispHdr, BilHdr)
         End If
 
-        numberRasterMaps = fromForm.RasterMaps.GetUpperBound(0)
+        If Not IsNothing(fromForm.RasterMaps) Then numberRasterMaps = fromForm.RasterMaps.GetUpperBound(0)
         fromForm.MaskMapset.MapFile = mapname
         fromForm.MaskMapset.FileNameRef = System.IO.Path.GetFileNameWithoutExtension(mapname)
         fromForm.MaskMapset.ImageHdr = BilHdr

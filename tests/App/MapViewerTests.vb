@@ -204,6 +204,25 @@ Public Class MapViewerTests
     End Sub
 
     <Fact>
+    Public Sub UseMask_OverVectorsOnly_LoadsTheMaskAndDrawsIt()
+        File.WriteAllLines(Dir & "squares.bna", {"""1"",""inside"",5", "5,5", "5,10", "10,10", "10,5", "5,5"})
+        Dim cells(399) As Byte
+        For k As Integer = 0 To 399
+            cells(k) = CByte(If(k Mod 20 < 10, 1, 0))
+        Next
+        MapIO.writeArrayToBilFile(Dir & "mask.bil", cells, New BilHeader With {.ncols = 20, .nrows = 20, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 19.5})
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        GraphicFuncsFree.LoadUniClassVectorMap(frm, Dir & "squares.bna")
+        frm.MaskImageName = Dir & "mask.bil"
+        frm.UseMask = True
+        Using bmp As New Bitmap(frm.PictureBox1.Width, frm.PictureBox1.Height), g As Graphics = Graphics.FromImage(bmp)
+            Run(frm, "PictureBox1_Paint", New PaintEventArgs(g, New Rectangle(0, 0, bmp.Width, bmp.Height)))
+        End Using
+        Assert.Equal(20, frm.MaskMapset.ImageHdr.ncols)
+        Assert.NotNull(frm.MaskMapset.MapGraphics)
+    End Sub
+
+    <Fact>
     Public Sub PercentileBreaks_GridWithManyEqualHighValues_StayInOrderFromMinimumToMaximum()
         ' A WRSI-like grid: 40 cells 0..39 and 60 cells at 100, classified into 4 percentile classes.
         Dim cells As Single() = Enumerable.Range(0, 100).Select(Function(x) CSng(If(x < 40, x, 100))).ToArray()
