@@ -297,6 +297,7 @@ Partial Module GraphicFuncsFree
 
 
                 g.DrawImage(iImage, rect_target, rect_source, GraphicsUnit.Pixel)
+                iImage.Dispose()
             End With
 
         End With
@@ -413,6 +414,7 @@ Partial Module GraphicFuncsFree
             g.InterpolationMode = InterpolationMode.NearestNeighbor 'nearest neightbour interpolation
 
             g.DrawImage(iImage, rect_target, rect_source, GraphicsUnit.Pixel)
+            iImage.Dispose()
 
         End With
 
@@ -441,6 +443,7 @@ Partial Module GraphicFuncsFree
         g.InterpolationMode = InterpolationMode.NearestNeighbor 'nearest neightbour interpolation
 
         g.DrawImage(iImage, rect_target, rect_source, GraphicsUnit.Pixel)
+        iImage.Dispose()
 
     End Sub
 
