@@ -183,12 +183,10 @@ Partial Module WRSI
         WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Gambie Extent" & vbCrLf)
-        ' These four bounds repeat those written for Cameroon above. A change to either block does
-        ' not carry over to the other.
-        Print(User_File1, "minLat, 1" & vbCrLf)
-        Print(User_File1, "maxLat, 13.7" & vbCrLf)
-        Print(User_File1, "minLon, 8.1" & vbCrLf)
-        Print(User_File1, "maxLon, 16.6" & vbCrLf)
+        Print(User_File1, "minLat, 12.85" & vbCrLf)
+        Print(User_File1, "maxLat, 14.05" & vbCrLf)
+        Print(User_File1, "minLon, -17.05" & vbCrLf)
+        Print(User_File1, "maxLon, -13.55" & vbCrLf)
         Print(User_File1, "PixelLat, 0.05" & vbCrLf)
         Print(User_File1, "PixelLon, 0.05" & vbCrLf)
         Print(User_File1, "initialDekad, 19" & vbCrLf)
@@ -339,10 +337,10 @@ Partial Module WRSI
         WRSIbj.WRSIDataFolder = ProgramApplicationDataDirectory & "data"
 
         Print(User_File1, "Description, Nigeria Extent" & vbCrLf)
-        Print(User_File1, "minLat, 4" & vbCrLf)
-        Print(User_File1, "maxLat, 11.1" & vbCrLf)
-        Print(User_File1, "minLon, -8.9" & vbCrLf)
-        Print(User_File1, "maxLon, -2.15" & vbCrLf)
+        Print(User_File1, "minLat, 3.9" & vbCrLf)
+        Print(User_File1, "maxLat, 14.3" & vbCrLf)
+        Print(User_File1, "minLon, 2.3" & vbCrLf)
+        Print(User_File1, "maxLon, 15.1" & vbCrLf)
         Print(User_File1, "PixelLat, 0.05" & vbCrLf)
         Print(User_File1, "PixelLon, 0.05" & vbCrLf)
         Print(User_File1, "initialDekad, 19" & vbCrLf)

@@ -52,6 +52,20 @@ Public Class WorkspaceFileTests
     End Sub
 
     <Fact>
+    Public Sub AddRegions_WestAfrica_EachCountryExtentHoldsItsTowns()
+        WRSI.MakeDefaultRegions("West Africa")
+        WRSI.readRegions()
+        ' Towns near the ends of each country, as longitude, latitude.
+        For Each country In {Tuple.Create("Gambie", {-16.58, 13.45, -13.8, 13.5}), Tuple.Create("Nigeria", {3.38, 6.45, 13.15, 11.85, 5.24, 13.06, 8.32, 4.95})}
+            Dim extent As RegionSet = WRSI.ReadARegion(country.Item1)
+            For i As Integer = 0 To country.Item2.Length - 1 Step 2
+                Assert.InRange(country.Item2(i), extent.minLon, extent.maxLon)
+                Assert.InRange(country.Item2(i + 1), extent.minLat, extent.maxLat)
+            Next
+        Next
+    End Sub
+
+    <Fact>
     Public Sub WRSIMask_TheShippedMaskIsInTheAfricaRegionOnACommaDecimalMachine()
         WRSI.MakeDefaultRegions("EAC")
         WRSI.readRegions()
