@@ -103,10 +103,13 @@ Public Class WrapGISfunctions
         ThreadComplete = False
         mainargs.CointerpolateAndWrite(stnsfilename, delimiter, minstns, maxstns, maxdist, maxeffectivedist, forcedlongRangeValue, maxRatio, fuzz_factor, pow_wt, missingvalue_from, missingvalue_to, bgfile, outputfile, cointerptype, int_algorithm, WriteCoInterpStats, stngridarray, outputstatsfile, appendtoexistingfile, crossvalarray, stncrossvalarray, ulx, uly, lrx, lry, interpolationdate, outpixelsize, epsilon, minpermissiblevalue, maxpermissiblevalue, MinCrossValDist)
 
-        ' After an error the method returns with ThreadComplete still False and EndTime
-        ' unchanged. A caller waiting on ThreadComplete must also watch ErrorMessage.
+        ' After an error only ErrorMessage tells the failure from success; completion is
+        ' flagged and the library's message cleared either way.
         If Not mainargs.ErrorMessage = "" Then
             ErrorMessage = mainargs.ErrorMessage
+            mainargs.ErrorMessage = ""
+            ThreadComplete = True
+            EndTime = Now
         Else
             If WriteCoInterpStats = True Then
                 ' When stngridarray is Nothing, no graphs are drawn and a .txt note is written
@@ -163,6 +166,9 @@ Public Class WrapGISfunctions
         mainargs.ValidateRFEAndWrite(stnsfilename, delimiter, missingvalue_from, missingvalue_to, bgfile, outputfile, stngridarray, outputstatsfile, appendtoexistingfile, ulx, uly, lrx, lry, 0, 0, 0)
         If Not mainargs.ErrorMessage = "" Then
             ErrorMessage = mainargs.ErrorMessage
+            mainargs.ErrorMessage = ""
+            ThreadComplete = True
+            EndTime = Now
         Else
             ' As in cointerpolate, when stngridarray is Nothing only a .txt note is written.
             If Not IsNothing(stngridarray) Then

@@ -92,6 +92,20 @@ Public Class BatchBlockTests
     End Sub
 
     <Fact>
+    Public Sub BatchIre_AfterADekadWithoutStationValues_CoInterpolatesTheNextDekad()
+        ' Dekad 1 has a station file with only its header; dekad 2 has values.
+        File.WriteAllLines(Dir & "stn202001.csv", {"id,x,y,rain"})
+        File.WriteAllLines(Dir & "stn202002.csv", {"a,0.6,1.4,25", "b,1.4,1.4,45", "c,0.6,0.6,35", "d,1.4,0.6,55"})
+        MapIO.writeArrayToBilFile(Dir & "rain202002.bil", {20S, 40S, 30S, 50S}, New BilHeader With {.ncols = 2, .nrows = 2, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 1.5})
+        File.WriteAllLines(Dir & "two.gbl", IreBlock("IRE", "FROM 2020/01/1 TO 2020/01/2", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX ire", "  OUTPUTDATEFORMAT YYYYEK", "  OUTPUTSUFFIX .bil"))
+
+        Dim console As ConsoleWindow = BatchPathCaseTests.RunBatch(Dir & "two.gbl")
+
+        Assert.Contains("Co-interpolation complete", console.wrapper.ConsoleMessageLog)
+        Assert.True(File.Exists(Output & "ire202002.png"))
+    End Sub
+
+    <Fact>
     Public Sub BatchIreDekadThenMonthToDekadThenDekad_RunsAllThreeBlocks()
         Dim grid As New BilHeader With {.ncols = 2, .nrows = 2, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 1.5}
         MapIO.writeArrayToBilFile(Dir & "rain202002.bil", {20S, 40S, 30S, 50S}, grid)
