@@ -198,6 +198,11 @@ Module WRSI_Specific_GraphicFuncs
                     data1file = data1file & awbset.aRegionSet.RegionName & "_WRSI_Index_EOS_" & awbset.StartPentad.Year - 1 & ".bil"
                     
                 End If
+                ' The previous season's crop type is the CropType line of the .des file written
+                ' beside that grid; without one it stays unspecified.
+                If File.Exists(Path.ChangeExtension(data1file, ".des")) Then
+                    data2file = File.ReadAllLines(Path.ChangeExtension(data1file, ".des")).Where(Function(l) l.StartsWith("CropType ")).Select(Function(l) l.Substring(9).Trim(""""c)).FirstOrDefault()
+                End If
 
                 If data2file = "" Then
                     estr = UserModelSettings.AnalysisRegion & " WRSI anomaly (previous) was not computed because the crop type of the Previous Season WRSI was not specified. Pease specify the crop type of the Previous Season WRSI"

@@ -102,6 +102,23 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
+    Public Sub WBTitle_SamePeriodLastSeason_NamesThePreviousSeasonsCropType()
+        ' Last season's end-of-season WRSI of the region, with the description a WRSI run writes beside it.
+        Directory.CreateDirectory(Path.Combine(Dir, "Previous", "Dekad"))
+        File.WriteAllLines(Path.Combine(Dir, "Previous", "Dekad", "tiny_WRSI_Index_EOS_2019.des"), {"CropType ""Maize""", "TimeInterval ""Dekad"""})
+        Dim wb As New WRSI.WaterBalanceGridDataSet With {.IsDekadalRun = True, .AllPPTdataAreCurrent = True,
+            .StartDekad = New DekDate With {.Dekad = 1, .Month = 10, .Year = 2020}, .EndDekad = New DekDate With {.Dekad = 3, .Month = 12, .Year = 2020},
+            .aRegionSet = New RegionSet With {.RegionName = "tiny", .WRSIDataFolder = Dir}}
+        Dim asOf As New DekDate With {.Dekad = 2, .Month = 11, .Year = 2020}
+        Dim found As String = WRSI.UserModelSettings.CropType
+        WRSI.UserModelSettings.CropType = "Maize"
+        Assert.Contains("WRSI anomaly (compared to previous year) for Maize", GetWBTitle(WBoutputType.WRSI_SameperiodLastSeason, wb, asOf))
+        WRSI.UserModelSettings.CropType = "Sorghum"
+        Assert.Contains("while the WRSI Previous is for Maize", GetWBTitle(WBoutputType.WRSI_SameperiodLastSeason, wb, asOf))
+        WRSI.UserModelSettings.CropType = found
+    End Sub
+
+    <Fact>
     Public Sub DrySpells_ViewSpells_WithTheThresholdLeftEmpty_AsksForANumber()
         ' A region valid all year round, so the default dates pass the date checks.
         File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region",
