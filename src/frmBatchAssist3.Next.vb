@@ -424,9 +424,10 @@ Partial Public Class frmBatchAssist3
             strWholeBatchProcess += "  GRIDSUFFIX " & BatchAssistStep3.txtGridSuffix.Text & vbCrLf
         End If
 
-        ' This line is written in every mode and always uses the grid missing value box, with a
-        ' trailing space.
-        strWholeBatchProcess += "  MISSING DATA VALUE " & BatchAssistStep3.txtGridMissingValFrom.Text & " " & vbCrLf
+        ' This line is written in every mode as a range of the one value: the station missing
+        ' value when interpolating, the grid missing value otherwise.
+        Dim missingvalue As String = If(BatchAssistStep1.optIDWinterpolation.Checked, BatchAssistStep3.txtMissingValue.Text, BatchAssistStep3.txtGridMissingValFrom.Text)
+        strWholeBatchProcess += "  MISSINGVALUERANGE " & missingvalue & " " & missingvalue & vbCrLf
 
         ' Written as FROM year/month/period TO year/month/period, using the selected items of the
         ' six date combos on BatchAssistStep2b.

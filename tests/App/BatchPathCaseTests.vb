@@ -166,6 +166,49 @@ Public Class BatchPathCaseTests
     End Sub
 
     <Fact>
+    Public Sub BatchAssistantIdw_TheStationMissingValueReachesTheRun()
+        ' Station b is missing, written as -99; the others lie between 25 and 55.
+        File.WriteAllLines(Dir & "stn202001.csv", {"a,0.6,1.4,25", "b,1.4,1.4,-99", "c,0.6,0.6,35", "d,1.4,0.6,55"})
+        WRSI.ClimateParamDatasetOptions = New ClimateDataset(0) {}
+        Dim step2 As frmBatchAssist2b = WRSI.BatchAssistStep2b
+        Dim step3 As frmBatchAssist3 = WRSI.BatchAssistStep3
+        WRSI.BatchAssistStep1.optIDWinterpolation.Checked = True
+        Run(WRSI.BatchAssistStep1, "cmdNext_Click")
+        step2.cmbTimeInterval.SelectedIndex = 2
+        For Each pick As ComboBox In {step2.cmbYearFrom, step2.cmbYearTo}
+            pick.SelectedItem = "2020"
+        Next
+        step2.cmbMonthTo.SelectedIndex = 0
+        step2.cmbDekadTo.SelectedIndex = 0
+        Run(step2, "cmdNext_Click")
+        step3.chkst1file.Checked = False
+        step3.txtStationFolder.Text = Dir
+        step3.txtMissingValue.Text = "-99"
+        step3.txtStationPrefix.Text = "stn"
+        step3.cmbStationDateFormat.SelectedIndex = 1
+        step3.txtStationSuffix.Text = ".csv"
+        step3.chkiregeoclim.Checked = False
+        step3.chkDIAGNOSTICOUTPUTS.Checked = False
+        step3.txtOutputFolder.Text = Output
+        step3.txtOutputPrefix.Text = "idw"
+        step3.cmbOutputDateFormat.SelectedIndex = 1
+        step3.txtOutputSuffix.Text = ".bil"
+        step3.txtMinStns.Text = "2"
+        step3.chkSampleGrid.Checked = True
+        step3.txtSampleGridFile.Text = Rain & "rain202001.bil"
+        Dim script As String = ""
+        Answering(Sub(f)
+                      If TypeOf f Is frmTextEditor Then script = CType(f, frmTextEditor).RichTextBox1.Text : CType(f, frmTextEditor).ExitNow = True
+                      f.Close()
+                  End Sub, Sub() Run(step3, "cmdNext_Click"))
+        File.WriteAllText(Dir & "idw.gbl", script)
+
+        RunBatch(Dir & "idw.gbl")
+
+        Assert.All(ReadGrid(Output & "idw202001.bil"), Sub(cell) Assert.InRange(cell, 25, 55))
+    End Sub
+
+    <Fact>
     Public Sub CalcAnomaliesDialog_ReadsBackItsMixedCaseFolders()
         File.WriteAllLines(Dir & "calcanomalies.ini", {"BEGIN CALCANOMALIES", "OUTFOLDER False """ & Output & """", "CURRFOLDER """ & Rain & """",
                                                        "AVGFOLDER """ & Rain & """", "END CALCANOMALIES"})
