@@ -572,7 +572,8 @@ Public Class frmExtractStats
         If PerformGridOperations Then
             ' GetDirectoryName returns the parent, so when the output is a folder, it is the
             ' parent of that folder that must exist.
-            If txtOutput.Text <> "" AndAlso IO.Directory.Exists(Path.GetDirectoryName(txtOutput.Text)) AndAlso cmbStatistic.SelectedIndex <> -1 AndAlso ListView1.Items.Count > 0 Then
+            If txtOutput.Text <> "" AndAlso IO.Directory.Exists(Path.GetDirectoryName(txtOutput.Text)) AndAlso cmbStatistic.SelectedIndex <> -1 AndAlso ListView1.Items.Count > 0 AndAlso IsNumeric(txtMissingFrom.Text) AndAlso
+                 (cmbStatistic.Text <> "Percentiles" OrElse Me.PercentilesAdvancedInput OrElse IsNumeric(txtPrefix.Text)) Then
                 Dim cw As New ConsoleWindow
                 cw.processfunction = "performgridlistoperationswitharray"
                 cw.wrapper.theProcess = "performgridlistoperationswitharray"
@@ -626,7 +627,7 @@ Public Class frmExtractStats
                    MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Missing Parameters")
             End If
         ElseIf PerformClustering Then
-            If txtOutput.Text <> "" AndAlso IO.Directory.Exists(Path.GetDirectoryName(txtOutput.Text)) AndAlso txtPrefix.Text <> "" AndAlso txtNumRecursions.Text <> "" AndAlso ListView1.Items.Count > 0 Then
+            If txtOutput.Text <> "" AndAlso IO.Directory.Exists(Path.GetDirectoryName(txtOutput.Text)) AndAlso txtPrefix.Text <> "" AndAlso txtNumRecursions.Text <> "" AndAlso ListView1.Items.Count > 0 AndAlso IsNumeric(txtMissingFrom.Text) Then
                 Dim cw As New ConsoleWindow
                 cw.processfunction = "performclusteringwitharray"
                 cw.wrapper.theProcess = "performclusteringwitharray"
@@ -706,7 +707,7 @@ Public Class frmExtractStats
             End If
         Else ' It is the extract stats process
             If cmbField.SelectedIndex <> -1 AndAlso txtOutput.Text <> "" AndAlso IO.Directory.Exists(Path.GetDirectoryName(txtOutput.Text)) AndAlso cmbStatistic.SelectedIndex <> -1 And
-                 IO.File.Exists(txtVectorFile.Text) AndAlso ListView1.Items.Count > 0 Then
+                 IO.File.Exists(txtVectorFile.Text) AndAlso ListView1.Items.Count > 0 AndAlso IsNumeric(txtMissingFrom.Text) Then
                 Dim cw As New ConsoleWindow
                 cw.processfunction = "extractgridstatswitharray"
 
@@ -861,7 +862,7 @@ Public Class frmExtractStats
 
     Private Sub btnPercentilesMore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPercentilesMore.Click
         Dim pf As New frmPercentiles
-        If pf.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        If pf.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso (pf.chkUseGrid.Checked OrElse IsNumeric(pf.txtInput.Text)) Then
             PercentilesAdvancedInput = True
             CalculatePercentileNotQuantity = pf.rdoCalcPercentiles.Checked
             PercentilesUseGrid = pf.chkUseGrid.Checked

@@ -236,6 +236,39 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
+    Public Sub ExtractStatsOK_WithoutAMissingValueOrPercentile_AsksForTheMissingParameters()
+        File.WriteAllLines(Dir & "all.bna", {"""7"",""all"",5", "0,0", "2,0", "2,1", "0,1", "0,0"})
+        Dim grid As String = WriteGrid("g.bil", New Short() {0, -4}, 2)
+        Dim extract As New frmExtractStats
+        extract.txtVectorFile.Text = Dir & "all.bna"
+        extract.cmbField.SelectedIndex = 0
+        extract.cmbStatistic.SelectedIndex = 0
+        extract.txtOutput.Text = Dir & "stats.csv"
+        extract.txtMissingFrom.Text = ""
+        Dim clustering As New frmExtractStats With {.PerformClustering = True}
+        clustering.txtPrefix.Text = "2"
+        clustering.txtNumRecursions.Text = "5"
+        clustering.txtOutput.Text = Dir & "clusters.bil"
+        clustering.txtMissingFrom.Text = ""
+        ' The percentile box is left empty, and More... is not used.
+        Dim percentiles As New frmExtractStats With {.PerformGridOperations = True}
+        Run(percentiles, "frmExtractStats_Load")
+        percentiles.cmbStatistic.SelectedItem = "Percentiles"
+        percentiles.txtOutput.Text = Dir & "pctl.bil"
+        Dim asked As New List(Of String)
+
+        For Each frm As frmExtractStats In {extract, clustering, percentiles}
+            frm.ListView1.Items.Add("2020").SubItems.Add(grid)
+            Answering(Sub(f)
+                          asked.Add(f.Text)
+                          f.Close()
+                      End Sub, Sub() Run(frm, "btnOK_Click"), answerMessageBoxes:=True)
+        Next
+
+        Assert.Equal({"Missing Parameters", "Missing Parameters", "Missing Parameters"}, asked)
+    End Sub
+
+    <Fact>
     Public Sub CalcAnomalies_PercentOfAverage_WritesAZeroAverageAsMissing()
         ' January 2020 against its average: 30 over 40 is 75 percent; 5 over an average of 0 has none.
         WriteGrid("r202001.bil", New Short() {30, 5}, 2)
