@@ -30,6 +30,9 @@ Public Class frmEditSOSLGPWHC
         Dim linkedTimeInterval As TimeInterval
         region = WRSI.ReadARegion(UserSettingsCopy.UserRegionSet.RegionName)
         bh = WRSI.GetHeaderFromRegionSet(region)
+        ' The mask of these settings, on the region's grid, limits the edited SOS, LGP and WHC.
+        modelDataSet.aRegionSet = region
+        WRSI.ReadMask(True, modelDataSet, UserSettingsCopy)
         Dim framesdlg As New frmSpatialDataViewer
         directoryName = WRSI.Settings4Outputs.OutputFolder & "\"
         framesdlg.ToolButtonRasterSaveEditsToolStripMenuItem.Enabled = False

@@ -185,6 +185,31 @@ Public Class FormsTests
         Assert.Equal(New Single() {1, -9999, 3, -9999}, ReadGrid(Dir & "masked.bil"))
     End Sub
 
+    <Fact>
+    Public Sub EditWhc_Constant_WritesTheValueInsideTheMask()
+        ' A region of Grid's four cells whose mask keeps the first and the last.
+        Directory.CreateDirectory(Dir & "regions")
+        MapIO.writeArrayToBilFile(Dir & "mask.bil", New Byte() {1, 0, 0, 1}, Grid)
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "square.region", {"minLat, 0.5", "maxLat, 1.5", "minLon, 0.5", "maxLon, 1.5",
+                                                                                            "PixelLat, 1", "PixelLon, 1", "MaskName, " & Dir & "mask.bil"})
+        WRSI.readRegions()
+        Dim settings As UserSetting = WRSI.CopyUserSettings(WRSI.UserModelSettings)
+        settings.UserRegionSet = WRSI.ReadARegion("square")
+        settings.UseDefaultMask = True
+        Dim foundFolder As String = WRSI.Settings4Outputs.OutputFolder
+        WRSI.Settings4Outputs.OutputFolder = Dir.TrimEnd(Path.DirectorySeparatorChar)
+        Try
+            Dim frm As New frmEditSOSLGPWHC With {.EditWHC = True, .UseLocalUserSettings = True, .UserSettingsCopy = settings}
+            frm.radioSOSdekad.Checked = True
+            frm.txtSOSdekad.Text = "100"
+            ' The grid is shown in the map viewer, which the user closes without saving.
+            Answering(Sub(f) f.Close(), Sub() Run(frm, "btnEdit_Click"))
+            Assert.Equal(New Single() {100, 0, 0, 100}, ReadGrid(Dir & "WHCmm100_Modified.bil"))
+        Finally
+            WRSI.Settings4Outputs.OutputFolder = foundFolder
+        End Try
+    End Sub
+
     Private Function WriteStations() As String
         File.WriteAllLines(Dir & "stations.csv", {"0.5,0.5,10", "1.5,0.5,20", "0.5,1.5,30", "1.5,1.5,40"})
         Return Dir & "stations.csv"
