@@ -231,8 +231,9 @@ Partial Public Class frmClimatologicalAnalysis
                         SelectedYears(i) = CInt(lstYears.SelectedItems.Item(i).ToString)
                     Next
 
-                    ' When the data folder does not exist, the proposed name is left unchanged.
-                    If System.IO.Directory.Exists(ActiveDataPath) = True Then
+                    ' When the data folder or the output folder does not exist, the proposed name
+                    ' is left unchanged.
+                    If System.IO.Directory.Exists(ActiveDataPath) = True AndAlso System.IO.Directory.Exists(txtOutputFolder.Text) Then
                         Dim infodata As String
                         infodata = txtOutputFolder.Text & "\" & "output_info"
 
@@ -245,6 +246,7 @@ Partial Public Class frmClimatologicalAnalysis
                         End If
                         Dim fileStreamDescription As New System.IO.FileStream(infodata, IO.FileMode.Create)
                         Dim fserror As New System.IO.StreamWriter(fileStreamDescription)
+                        fserror.Close()
 
                         Dim OutputBilHdr As gisfunctions.gisTypes.BilHeader = GetHeaderFromRegionSet(RegionSettings)
                         Dim TotalNumFiles As Integer

@@ -269,6 +269,42 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
+    Public Sub ClimatologicalAnalysis_PickingAMonthAndYears_KeepsNoInfoFileOpen_AndTakesAnEmptyOutputFolder()
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region",
+                           {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1",
+                            "MaskName, " & WriteGrid("mask.bil", New Byte() {1, 1}, 2)})
+        WRSI.readRegions()
+        WRSI.UserModelSettings.AnalysisRegion = "tiny"
+        Directory.CreateDirectory(Dir & "rain")
+        WriteGrid("rain/rain202001.bil", New Short() {10, 20}, 2)
+        WriteGrid("rain/rain202101.bil", New Short() {30, 40}, 2)
+        Dim found As ClimateDataset = WRSI.PPTdataset
+        WRSI.PPTdataset = New ClimateDataset With {.DatasetName = "rain", .DataType = ClimateDataType.ppt, .DataFolder = Dir & "rain", .DataPrefix = "rain",
+                                                   .DataDateFormat = "YYYYMM", .DataSuffix = ".bil", .DataMissingFrom = -9999, .DataMissingTo = -9999}
+        Try
+            Dim frm As New frmClimatologicalAnalysis With {.DataType = frmClimatologicalAnalysis.ClimDataType.Rainfall}
+            Run(frm, "frmWRSIclimatologicalAnalysis_Load")
+            frm.txtOutputFolder.Text = Dir.TrimEnd(Path.DirectorySeparatorChar)
+            ' Each pick proposes an output name; the info file that makes is not left open.
+            frm.ListBox1.SetSelected(0, True)
+            frm.lstYears.SetSelected(0, True)
+            frm.lstYears.SetSelected(1, True)
+            Dim infoFiles() As String = Directory.GetFiles(Dir, "output_info*")
+            Assert.NotEmpty(infoFiles)
+            For Each info As String In infoFiles
+                Using New FileStream(info, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                End Using
+            Next
+            ' The user empties the output folder box and picks another month.
+            frm.txtOutputFolder.Text = ""
+            frm.ListBox1.SetSelected(0, False)
+            frm.ListBox1.SetSelected(1, True)
+        Finally
+            WRSI.PPTdataset = found
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CalcAnomalies_PercentOfAverage_WritesAZeroAverageAsMissing()
         ' January 2020 against its average: 30 over 40 is 75 percent; 5 over an average of 0 has none.
         WriteGrid("r202001.bil", New Short() {30, 5}, 2)
