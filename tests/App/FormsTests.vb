@@ -193,6 +193,8 @@ Public Class FormsTests
         File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "square.region", {"minLat, 0.5", "maxLat, 1.5", "minLon, 0.5", "maxLon, 1.5",
                                                                                             "PixelLat, 1", "PixelLon, 1", "MaskName, " & Dir & "mask.bil"})
         WRSI.readRegions()
+        ' The colour tables the start loads.
+        GISfuncs.readParamColorTables()
         Dim settings As UserSetting = WRSI.CopyUserSettings(WRSI.UserModelSettings)
         settings.UserRegionSet = WRSI.ReadARegion("square")
         settings.UseDefaultMask = True
