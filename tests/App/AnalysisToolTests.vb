@@ -111,11 +111,14 @@ Public Class AnalysisToolTests
             .aRegionSet = New RegionSet With {.RegionName = "tiny", .WRSIDataFolder = Dir}}
         Dim asOf As New DekDate With {.Dekad = 2, .Month = 11, .Year = 2020}
         Dim found As String = WRSI.UserModelSettings.CropType
-        WRSI.UserModelSettings.CropType = "Maize"
-        Assert.Contains("WRSI anomaly (compared to previous year) for Maize", GetWBTitle(WBoutputType.WRSI_SameperiodLastSeason, wb, asOf))
-        WRSI.UserModelSettings.CropType = "Sorghum"
-        Assert.Contains("while the WRSI Previous is for Maize", GetWBTitle(WBoutputType.WRSI_SameperiodLastSeason, wb, asOf))
-        WRSI.UserModelSettings.CropType = found
+        Try
+            WRSI.UserModelSettings.CropType = "Maize"
+            Assert.Contains("WRSI anomaly (compared to previous year) for Maize", GetWBTitle(WBoutputType.WRSI_SameperiodLastSeason, wb, asOf))
+            WRSI.UserModelSettings.CropType = "Sorghum"
+            Assert.Contains("while the WRSI Previous is for Maize", GetWBTitle(WBoutputType.WRSI_SameperiodLastSeason, wb, asOf))
+        Finally
+            WRSI.UserModelSettings.CropType = found
+        End Try
     End Sub
 
     <Fact>
