@@ -153,9 +153,6 @@ Partial Module GraphicFuncsFree
         ' conversion to Integer throws.
         AdjustedQuotient = Math.Round(RunningSum / (NumClasses - TiedBlockCount))
 
-        ' Example with no repeated limits, 100 values and 4 classes: one slot covers positions 1
-        ' to 3. Its span is 99 - 1 = 98, AdjustedQuotient is Round(98 / 3) = 33, and the interior
-        ' limits are taken at sorted indices 33, 66 and 99.
         For i = 1 To TiedBlockStarts.GetUpperBound(0) - 1
             If (TiedBlockNum > 0 And i > TiedBlockNum) Or TiedValIndices(i) = 0 Then Exit For
             NewIndex(TiedBlockStarts(i)) = ValDownArray(TiedBlockStarts(i))
@@ -168,6 +165,8 @@ Partial Module GraphicFuncsFree
                 NewIndex(j) = TempIndex(TiedValIndices(i) - 1) + AdjustedQuotient * (j - FirstIndex + 1)
             Next
         Next
+        ' With no repeated limits the tentative indices already hold equal counts, and they stand.
+        If TiedBlockNum = 0 Then NewIndex = TempIndex
         ' Only positions 1 to NumClasses - 1 are read back, so the outer limits stay the minimum
         ' and maximum set at the start.
         NewIndex(NumClasses) = ValuesArray.GetUpperBound(0)
@@ -308,6 +307,7 @@ Partial Module GraphicFuncsFree
                 NewIndex(j) = TempIndex(TiedValIndices(i) - 1) + AdjustedQuotient * (j - FirstIndex + 1)
             Next
         Next
+        If TiedBlockNum = 0 Then NewIndex = TempIndex
         NewIndex(NumClasses) = ValuesArray.GetUpperBound(0)
         For icol = 1 To NumClasses - 1
             ClassLimits(icol) = ValuesArray(NewIndex(icol))

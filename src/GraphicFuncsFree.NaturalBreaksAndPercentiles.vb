@@ -252,6 +252,8 @@ Partial Module GraphicFuncsFree
                 BreakIndx(indx2) = LastPercentileIndx(MoreClassesIndx(indx) - 1) + MeanC * (indx2 - PStart + 1)
             Next
         Next
+        ' With no class flagged, the first break indices already hold equal counts, and they stand.
+        If Count1 = 0 Then BreakIndx = LastPercentileIndx
         ' last percentile value is max value
         BreakIndx(NumClasses) = ValuesArray.GetUpperBound(0)
         ' final values of classes breaks
@@ -411,6 +413,7 @@ Partial Module GraphicFuncsFree
                 BreakIndx(indx2) = LastPercentileIndx(MoreClassesIndx(indx) - 1) + MeanC * (indx2 - PStart + 1)
             Next
         Next
+        If Count1 = 0 Then BreakIndx = LastPercentileIndx
         ' last percentile value is max value
         BreakIndx(NumClasses) = ValuesArray.GetUpperBound(0)
         ' final values of classes breaks
@@ -563,6 +566,7 @@ Partial Module GraphicFuncsFree
                 BreakIndx(indx2) = LastPercentileIndx(MoreClassesIndx(indx) - 1) + MeanC * (indx2 - PStart + 1)
             Next
         Next
+        If Count1 = 0 Then BreakIndx = LastPercentileIndx
         ' last percentile value is max value
         BreakIndx(NumClasses) = ValuesArray.GetUpperBound(0)
         ' final values of classes breaks
@@ -720,6 +724,7 @@ Partial Module GraphicFuncsFree
                 BreakIndx(indx2) = LastPercentileIndx(MoreClassesIndx(indx) - 1) + MeanC * (indx2 - PStart + 1)
             Next
         Next
+        If Count1 = 0 Then BreakIndx = LastPercentileIndx
         ' last percentile value is max value
         BreakIndx(NumClasses) = ValuesArray.GetUpperBound(0)
         ' final values of classes breaks

@@ -235,4 +235,20 @@ Public Class MapViewerTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub DisplayRaster_Percentiles_PutsAQuarterOfTheCellsInEachOfFourClasses()
+        ' A float grid holding each of 0..99 once, opened with a colour ramp in 4 percentile classes.
+        Dim cells As Single() = Enumerable.Range(0, 100).Select(Function(x) CSng(x)).ToArray()
+        MapIO.writeArrayToBilFile(Dir & "even.bil", cells, New BilHeader With {.ncols = 10, .nrows = 10, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 9.5})
+        Dim frm As frmSpatialDataViewer = NewViewer()
+        Answering(Sub(f)
+                      Dim open As frmSelectRasterImageForDisplay = CType(f, frmSelectRasterImageForDisplay)
+                      open.txtRasterFile.Text = Dir & "even.bil"
+                      open.cmbClassification.SelectedIndex = 1
+                      open.numClasses.Value = 4
+                      open.btnOK.PerformClick()
+                  End Sub, Sub() Run(frm, "ToolStripButtonDisplayRaster_Click"))
+        Assert.Equal({24.0, 49.0, 74.0, 99.0}, frm.RasterMaps(1).MapGraphics.Skip(1).Select(Function(c) c.ToValue).ToArray())
+    End Sub
+
 End Class
