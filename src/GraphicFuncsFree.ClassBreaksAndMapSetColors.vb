@@ -365,6 +365,8 @@ Partial Module GraphicFuncsFree
                 amap.FeatureValuesOfInterest(n + 1) = CInt(amap.MapDataTable.Rows(n).Item(uniquefieldname))
 
             End If
+            ' A null field has no value to give a category.
+            If IsDBNull(amap.MapDataTable.Rows(n).Item(uniquefieldname)) Then Continue For
             If n = 0 Then
                 c += 1
                 ReDim Preserve uvals(c)
@@ -374,7 +376,7 @@ Partial Module GraphicFuncsFree
                 ' Not 0 is -1 (True) and Not -1 is 0 (False), so the test below still reads
                 ' correctly.
                 found = 0
-                For n1 = 0 To uvals.GetUpperBound(0)
+                For n1 = 1 To uvals.GetUpperBound(0)
                     If Not IsDBNull(amap.MapDataTable.Rows(n).Item(uniquefieldname)) Then
                         If CInt(amap.MapDataTable.Rows(n).Item(uniquefieldname)) = uvals(n1) Then
                             found = -1

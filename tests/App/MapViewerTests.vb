@@ -251,4 +251,20 @@ Public Class MapViewerTests
         Assert.Equal({24.0, 49.0, 74.0, 99.0}, frm.RasterMaps(1).MapGraphics.Skip(1).Select(Function(c) c.ToValue).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub UniqueRandomColors_ShapefileFieldWithBlanksAndZero_GivesEachValueOneCategory()
+        File.WriteAllLines(Dir & "squares.bna", Enumerable.Range(0, 4).SelectMany(Function(k) {"""" & k & """,""sq"",5", k * 10 & ",0", k * 10 & ",5", k * 10 + 5 & ",5", k * 10 + 5 & ",0", k * 10 & ",0"}))
+        Dim squares As VectorMapSet
+        MapIO.ReadBNAandSplitHoles(squares, Dir & "squares.bna")
+        ' CODE is left blank for the first and last squares.
+        squares.MapDataTable.Columns.Add("CODE", GetType(Double))
+        squares.MapDataTable.Rows(1)("CODE") = 5
+        squares.MapDataTable.Rows(2)("CODE") = 0
+        MapIO.WriteShapefile(squares, Dir & "codes.shp")
+        Dim map As VectorMapSet
+        MapIO.ReadVectorFileForDisplay(map, Dir & "codes.shp")
+        GraphicFuncsFree.GiveMapSetUniqueRandomColors(map, "CODE", 255, 255, 0, 0, 0, 1, 4, 1)
+        Assert.Equal({5.0, 0.0}, map.MapGraphics.Skip(1).Select(Function(c) c.FromValue).ToArray())
+    End Sub
+
 End Class
