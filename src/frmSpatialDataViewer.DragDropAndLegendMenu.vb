@@ -91,8 +91,8 @@ Partial Public Class frmSpatialDataViewer
                 End If
                 OnlyName = System.IO.Path.GetFileNameWithoutExtension(newFileName)
                 ' Takes the last three characters as a sequence number. For example, "rain005"
-                ' gives base "rain" and seq 5.
-                FileNameOnly = Strings.Left(OnlyName, Len(OnlyName) - 3)
+                ' gives base "rain" and seq 5. A name of three characters or fewer gives an empty base.
+                FileNameOnly = Strings.Left(OnlyName, Math.Max(Len(OnlyName) - 3, 0))
                 Extension = System.IO.Path.GetExtension(RasterMaps(MapDisplayIndex(SelectedMap)).MapFile)
                 'for cases where the file name has no sequence number
                 Try

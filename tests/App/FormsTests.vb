@@ -389,4 +389,22 @@ Public Class FormsTests
         Assert.Equal({10.0, 50.0}, {graph.xval_min, graph.xval_max})
         Assert.Equal({10.0, 50.0}, {rowcol.xval_min, rowcol.xval_max})
     End Sub
+
+    <Fact>
+    Public Sub SpatialDataViewer_SaveEditsAs_NumbersAGridOfAShortName()
+        MapIO.writeArrayToBilFile(Dir & "ab.bil", New Short() {1, 2, 3, 4}, Grid)
+        File.WriteAllLines(Dir & "ab.clr", {"From" & vbTab & "To" & vbTab & "Red" & vbTab & "Green" & vbTab & "Blue" & vbTab & "Label",
+                                           "0" & vbTab & "9" & vbTab & "0" & vbTab & "0" & vbTab & "255" & vbTab & "all"})
+        Dim frm As New frmSpatialDataViewer
+        Run(frm, "frmFreeImageMapDisplay_Load")
+        GraphicFuncsFree.LoadImage2(frm, Dir & "ab.bil", 1, Dir & "ab.clr")
+        frm.SelectedMap = 1
+        frm.IsEditingRaster = True
+        ' The user takes the offered name; the question whether to add the file is closed.
+        Answering(Sub(f)
+                      Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                      CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(frm.SaveFileDialog1), Button).PerformClick()
+                  End Sub, Sub() Run(frm, "ToolButtonRasterSaveEditsAsToolStripMenuItem_Click"))
+        Assert.Equal(New Single() {1, 2, 3, 4}, ReadGrid(Dir & "ab001.bil"))
+    End Sub
 End Class
