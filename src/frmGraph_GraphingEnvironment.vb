@@ -160,8 +160,8 @@ Public Class frmGraph_GraphingEnvironment
     End Sub
 
     ''' <summary>
-    ''' Checking this repeats the region fill done in Load. Unchecking only re-enables the controls
-    ''' and keeps the region values already shown.
+    ''' Checking this repeats the region fill done in Load. Unchecking turns the setting off and
+    ''' re-enables the controls, keeping the region values already shown.
     ''' </summary>
     Private Sub chkUseRegionSettings_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseRegionSettings.CheckedChanged
         If chkUseRegionSettings.Checked = True Then
@@ -211,6 +211,7 @@ Public Class frmGraph_GraphingEnvironment
             txtOutputDir.Enabled = False
             btnBrowseOutputDir.Enabled = False
         Else
+            GraphingEnvironment.UseActiveRegionSettings = False
             chkUseRegionMap.Enabled = True
             btnBrowseVectorMap.Enabled = True
             txtVectorMap.Enabled = True

@@ -407,4 +407,20 @@ Public Class FormsTests
                   End Sub, Sub() Run(frm, "ToolButtonRasterSaveEditsAsToolStripMenuItem_Click"))
         Assert.Equal(New Single() {1, 2, 3, 4}, ReadGrid(Dir & "ab001.bil"))
     End Sub
+
+    <Fact>
+    Public Sub GraphingEnvironment_Save_KeepsTheRegionSettingsTheUserUnticked()
+        File.WriteAllLines(Dir & "GraphingEnvironment.txt", {"UseActiveRegionSettings True", "VectorMapName " & Dir & "none.shp", "OutputDir " & Dir})
+        Dim foundRegion As RegionSet = WRSI.UserModelSettings.UserRegionSet
+        WRSI.UserModelSettings.UserRegionSet = New RegionSet With {.defaultMapFile = New VectorMapSet(0) {}}
+        Try
+            Dim frm As New frmGraph_GraphingEnvironment
+            Run(frm, "frmGraph_GraphingEnvironment_Load")
+            frm.chkUseRegionSettings.Checked = False
+            Run(frm, "btnSaveEnvironment_Click")
+            Assert.False(WRSI.ReadGraphingEnvironment("").UseActiveRegionSettings)
+        Finally
+            WRSI.UserModelSettings.UserRegionSet = foundRegion
+        End Try
+    End Sub
 End Class
