@@ -208,7 +208,7 @@ Public Class frmFindPredictorRegions
                     ' The header row sets the zone count, and zones are numbered 1..N by column.
                     ' For a header "North,South", uniquezones is {1,2} and the list shows North
                     ' and South.
-                    ReDim Preserve PredictantAverages(maxcolumns - 1, 0)
+                    ReDim PredictantAverages(maxcolumns - 1, 0)
                     ReDim Preserve uniquezones(maxcolumns - 1)
                     For i As Integer = 0 To maxcolumns - 1
                         uniquezones(i) = i + 1

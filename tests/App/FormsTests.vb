@@ -423,4 +423,18 @@ Public Class FormsTests
             WRSI.UserModelSettings.UserRegionSet = foundRegion
         End Try
     End Sub
+
+    <Fact>
+    Public Sub FindPredictorRegions_FindAgain_TakesTheZonesOfTheNewCsv()
+        File.WriteAllLines(Dir & "three.csv", {"a,b,c", "1,2,3"})
+        File.WriteAllLines(Dir & "two.csv", {"d,e", "4,5", "6,7"})
+        Dim frm As New frmFindPredictorRegions With {.PredictorListArray = New String(2, 0) {}}
+        For Each zones As String In {"three.csv", "two.csv"}
+            frm.txtClimateZonesFile.Text = Dir & zones
+            ' The second part of the job opens; the user closes it.
+            Answering(Sub(f) f.Close(), Sub() Run(frm, "btnFindRegions_Click"))
+        Next
+        Assert.Equal(New Double(,) {{4, 6}, {5, 7}}, frm.PredictantAverages)
+        Assert.Equal({1, 2}, frm.uniquezones)
+    End Sub
 End Class
