@@ -67,6 +67,7 @@ Partial Class frmSaveMapAsGraphic
         '
         'BtnCancel
         '
+        Me.BtnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.BtnCancel.Location = New System.Drawing.Point(195, 210)
         Me.BtnCancel.Name = "BtnCancel"
         Me.BtnCancel.Size = New System.Drawing.Size(87, 25)

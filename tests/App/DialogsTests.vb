@@ -208,4 +208,13 @@ Public Class DialogsTests
         Assert.Equal(30.25, hdr.ulxmap)
         Assert.Equal(4.75, hdr.ulymap)
     End Sub
+
+    <Fact>
+    Public Sub SaveMapAsGraphic_CancelClosesTheDialog()
+        Dim graphic As New frmSaveMapAsGraphic With {.WidthPixels = 400, .HeightPixels = 300}
+        Answering(Sub(f)
+                      Click(f, "BtnCancel")
+                      Assert.Equal(DialogResult.Cancel, f.DialogResult)
+                  End Sub, Sub() graphic.ShowDialog())
+    End Sub
 End Class
