@@ -238,8 +238,8 @@ Partial Public Class frmClimatologicalAnalysis
 
             ' The statistic, masking, mapping and logging steps run only when every selected year
             ' was summed, that is, when existsCounter equals the number of years. If even one year
-            ' is incomplete, the method ends after the yearly sums with no statistic and no
-            ' completion message.
+            ' is incomplete, the method ends after the yearly sums with no statistic, listing the
+            ' missing files when there are any.
             If existsCounter - 1 = outputFilesList.GetUpperBound(0) Then
                 'All data exist and were summed
                 ''Now iterate through all the multiyear sums to fill-in the array for year.
@@ -703,6 +703,8 @@ Partial Public Class frmClimatologicalAnalysis
 
                 MsgBox("Process complete. See log file" + (strOutputInfoFile), MsgBoxStyle.Information, "GeoCLIM: Process complete")
 
+            ElseIf doesNotExistCounter > 0 Then
+                MsgBox("Some files that were specified were missing and the calculation cannot be completed." & vbCrLf & "The following files were missing:" & vbCrLf & vbCrLf & String.Join(vbCrLf, listOfFilesNotExist) & vbCrLf & vbCrLf & "Please specify dates for files that exist in your calculation.")
             End If
             Finally
                 infoHeaderWriter.Close()

@@ -308,6 +308,32 @@ Public Class AnalysisToolTests
     End Sub
 
     <Fact>
+    Public Sub ClimatologicalAnalysis_SeasonalTotalsOfTheRegionData_WithAFileMissing_ListsIt()
+        ' The first dekad of January in 2020 and 2021; the 2021 grid is missing.
+        File.WriteAllLines(Dir & "regions" & Path.DirectorySeparatorChar & "tiny.region",
+                           {"minLat, 0.5", "maxLat, 0.5", "minLon, 0.5", "maxLon, 1.5", "PixelLat, 1", "PixelLon, 1", "WRSIDataDir, " & Dir})
+        WRSI.readRegions()
+        Directory.CreateDirectory(Dir & "PPT")
+        WriteGrid("PPT/ppt202001.bil", New Short() {10, 20}, 2)
+        Dim frm As New frmClimatologicalAnalysis
+        Dim values As New Dictionary(Of String, Object) From {
+            {"lstYearsSelectedItems", New String() {"2020", "2021"}}, {"lstYearsSelectedItemsCount", 2}, {"ListBox1SelectedItems", New String() {"Jan_Dek1"}},
+            {"ListBox1SelectedItemsCount", 1}, {"cmbRegionText", "tiny"}, {"cmbTimeIntervalText", "Dekad"}, {"cmbAnalysisParameterText", "Rainfall"},
+            {"cmbAnalysisMethodText", "Average"}, {"txtOutputFolderText", Dir.TrimEnd(Path.DirectorySeparatorChar)}}
+        For Each value As KeyValuePair(Of String, Object) In values
+            GetType(frmClimatologicalAnalysis).GetField(value.Key, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, value.Value)
+        Next
+        Dim told As String = Nothing
+        Answering(Sub(f)
+                      told = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                      f.Close()
+                  End Sub, Sub() GetType(frmClimatologicalAnalysis).GetMethod("Analyze_RainfallSeasonalsWithDefaultDatasets", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing),
+                  answerMessageBoxes:=True)
+        Assert.StartsWith("Some files that were specified were missing", told)
+        Assert.Contains("ppt202101.bil", told)
+    End Sub
+
+    <Fact>
     Public Sub CalcAnomalies_PercentOfAverage_WritesAZeroAverageAsMissing()
         ' January 2020 against its average: 30 over 40 is 75 percent; 5 over an average of 0 has none.
         WriteGrid("r202001.bil", New Short() {30, 5}, 2)
