@@ -314,7 +314,7 @@ Partial Module WRSI
         Dim inmisstoInt16 As Int16
         Dim outmissInt16 As Int16
         Dim inputdataInt16() As Int16
-        Dim outputdataint16() As Int16
+        Dim outputdataint16() As Integer
         Dim inmissfromSingle As Single
         Dim inmisstoSingle As Single
         Dim outmissSingle As Single
@@ -333,7 +333,8 @@ Partial Module WRSI
                 If BilHeader.nbits <> 33 And BilHeader.nbits <> 65 Then
                     ' These values are only read when the strings are not blank. When they are
                     ' blank, the range test is bypassed anyway.
-                    If inmissingfrom <> "" Then inmissfromInt16 = CInt(inmissingfrom)
+                    If inmissingfrom <> "" And inmissingfrom <> "minvalue" Then inmissfromInt16 = CInt(inmissingfrom)
+                    If inmissingfrom = "minvalue" Then inmissfromInt16 = Int16.MinValue
                     If inmissingto <> "" Then inmisstoInt16 = CInt(inmissingto)
                     If outmissing <> "" Then outmissInt16 = CInt(outmissing)
                     gisfunctions.MapIO.ReadAnyBilImageTo1D_ShortArray(inFile, inputdataInt16)
@@ -346,17 +347,17 @@ Partial Module WRSI
                         If inputdataInt16(numpts) < inmissfromInt16 Or inputdataInt16(numpts) > inmisstoInt16 Or inmissingfrom = "" Or inmissingto = "" Or outmissing = "" Then
                             Select Case currentMonthnew.Month
                                 Case 1, 3, 5, 7, 8, 10, 12
-                                    ' The rate is multiplied in Integer arithmetic, so CShort
-                                    ' throws OverflowException when the total leaves the Int16
-                                    ' range, e.g. a rate of 1100 in a 31-day month gives 34100.
-                                    outputdataint16(numpts) = CShort(inputdataInt16(numpts) * 31)
+                                    ' The total is kept as an Integer, so one beyond the Int16
+                                    ' range, e.g. a rate of 1100 in a 31-day month giving 34100,
+                                    ' is written in a 32-bit grid.
+                                    outputdataint16(numpts) = CInt(inputdataInt16(numpts) * 31)
                                 Case 4, 6, 9, 11
-                                    outputdataint16(numpts) = CShort(inputdataInt16(numpts) * 30)
+                                    outputdataint16(numpts) = CInt(inputdataInt16(numpts) * 30)
                                 Case 2
                                     If DateFunctions.IsLeapYear(currentMonthnew.Year) = True Then
-                                        outputdataint16(numpts) = CShort(inputdataInt16(numpts) * 29)
+                                        outputdataint16(numpts) = CInt(inputdataInt16(numpts) * 29)
                                     Else
-                                        outputdataint16(numpts) = CShort(inputdataInt16(numpts) * 28)
+                                        outputdataint16(numpts) = CInt(inputdataInt16(numpts) * 28)
                                     End If
                             End Select
                         Else
@@ -366,8 +367,7 @@ Partial Module WRSI
                     gisfunctions.MapIO.WriteArrayToOptimumIntBilFile(outFile, outputdataint16, BilHeader)
                     counter += 1
                 Else
-                    ' The float path accepts the keyword "minvalue" for the lower missing bound;
-                    ' the integer path has no such keyword.
+                    ' Both paths accept the keyword "minvalue" for the lower missing bound.
                     If inmissingfrom <> "" And inmissingfrom <> "minvalue" Then inmissfromSingle = CSng(inmissingfrom)
                     ' With the keyword "minvalue" no value can fall below the lower bound, so
                     ' every cell at or below inmissingto is treated as missing.

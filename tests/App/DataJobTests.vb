@@ -127,6 +127,31 @@ Public Class DataJobTests
     End Sub
 
     <Fact>
+    Public Sub ConvertMonthlyRainRate_16BitGrid_WithTheOfferedMissingValues_WritesTotalsBeyondTheInt16Range()
+        ' 1100 mm/day over January's 31 days is 34100; -1 lies in the offered missing range "minvalue" to -1.
+        WriteGrid("rate202001.bil", {1100S, -1S})
+        Dim frm As New frmConvertMonthlyRainRateToRainTotals
+        Run(frm, "frmConvertMonthlyRainRateToRainTotals_Load")
+        frm.txtGridFolder.Text = Dir
+        frm.txtGridPrefix.Text = "rate"
+        frm.txtGridSuffix.Text = ".bil"
+        frm.cmbGridDateFormat.SelectedIndex = 0
+        frm.txtOutputFolder.Text = Dir
+        frm.txtOutputPrefix.Text = "total"
+        frm.txtOutputSuffix.Text = ".bil"
+        frm.cmbOutputDateFormat.SelectedIndex = 0
+        frm.txtMissingValueOut.Text = "-9999"
+        For Each month As ComboBox In {frm.cmbMonthFrom, frm.cmbMonthTo}
+            month.SelectedItem = "01"
+        Next
+        For Each year As ComboBox In {frm.cmbYearFrom, frm.cmbYearTo}
+            year.SelectedItem = "2020"
+        Next
+        TestUi.Answering(Sub(f) f.Close(), Sub() Run(frm, "btnOK_Click"))
+        Assert.Equal(New Single() {34100, -9999}, ReadGrid(Dir & "total202001.bil"))
+    End Sub
+
+    <Fact>
     Public Sub EditAutoRunSettings_Twice_KeepsOneRunPerScheduleEntry()
         File.WriteAllLines(Dir & "GeoCLIM_AutoBatchSettings.txt", {"BEGIN AUTOBATCH", "    PROCESSTITLE Download_Data",
                                                                   "    BATCHFILE """ & Dir & "autodownload.gbl""", "    RUNTIME 07:00",
