@@ -341,7 +341,7 @@ Public Class FTPClient
                     fdetail(CurrentField).Year_ = Date.Today.Year ' assuming it is the same year
                 Else
                     fdetail(CurrentField).Time_ = "00:00"
-                    fdetail(CurrentField).Year_ = CurrentFields(CurrentField, FieldCount - 1)
+                    fdetail(CurrentField).Year_ = Val(CurrentFields(CurrentField, FieldCount - 1))
                 End If
                 ' Val returns 0 when a field has no leading digits, so Day_ and Size become 0
                 ' rather than throwing.

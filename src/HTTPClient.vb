@@ -313,9 +313,8 @@ Public Class HTTPClient
                     FileDetails(cnt1).Year_ = Date.Today.Year
                 Else ' otherwise it is year of creation
                     FileDetails(cnt1).Time_ = "00:00"
-                    ' A string is converted to Integer here, so a cell that is not numeric throws.
-                    ' The Val calls below give 0 instead.
-                    FileDetails(cnt1).Year_ = FileMatrix(cnt1, Col_cnt - 1)
+                    ' As with the Val calls below, a cell that is not numeric gives 0.
+                    FileDetails(cnt1).Year_ = Val(FileMatrix(cnt1, Col_cnt - 1))
                 End If
                 FileDetails(cnt1).Day_ = Val(FileMatrix(cnt1, Col_cnt - 2))
                 FileDetails(cnt1).Month_ = FileMatrix(cnt1, Col_cnt - 3)

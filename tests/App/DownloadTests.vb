@@ -97,6 +97,21 @@ Public Class DownloadTests
     End Sub
 
     <Fact>
+    Public Sub OneDekadFromFtpServer_ListedAsALink_EndsInTheDatasetFile()
+        ' The served name links to the archive, so its listing line ends "rain202401.zip -> real/rain202401.zip".
+        ServeGrid("rain", "rain202401", {1S, 2S})
+        Dim served As String = Path.Combine(Dir, "served", "rain")
+        Directory.CreateDirectory(Path.Combine(served, "real"))
+        File.Move(Path.Combine(served, "rain202401.zip"), Path.Combine(served, "real", "rain202401.zip"))
+        Process.Start(New ProcessStartInfo("ln", "-s real/rain202401.zip rain202401.zip") With {.WorkingDirectory = served, .UseShellExecute = False}).WaitForExit()
+        WriteDataRegion(StartServer("ftp", Path.Combine(Dir, "served"), Server), "rain", "Rainfall", "ppt")
+
+        Download("Rainfall", 1, 0)
+
+        Assert.Equal(New Short() {1, 2}, FinalGrid("ppt202401.bil"))
+    End Sub
+
+    <Fact>
     Public Sub OneDekadFromHttpServer_EndsInTheDatasetFile()
         ServeGrid("pet", "pet202403", {5S, 6S})
         WriteDataRegion(StartServer("http", Path.Combine(Dir, "served"), Server), "pet", "PET", "pet")
