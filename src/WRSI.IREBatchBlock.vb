@@ -1210,12 +1210,12 @@ Partial Module WRSI
 
             ElseIf CurParam = "missingvaluerange" Then
                 CurVal = GetParamValue("missingvaluerange", CurMainParamLine, "ire")
-                CurVal2 = Get2ndParamValue("missingvaluerange", CurMainParamLine, "ire")
+                ' A single value is a range of that one value, so the second is asked for only
+                ' when the line has one.
+                CurVal2 = If(CurMainParamLine.Length > 2, Get2ndParamValue("missingvaluerange", CurMainParamLine, "ire"), Nothing)
                 If CurVal <> Nothing Then
                     Try
-                        ' When there is no second value, the first value is replaced before
-                        ' conversion.
-                        If CurVal2 = Nothing Then CurVal = CurVal2
+                        If CurVal2 = Nothing Then CurVal2 = CurVal
                         ' The two bounds are stored in ascending order whatever order they were
                         ' written in. Both "-9999 -999" and "-999 -9999" give FROM = -9999 and TO
                         ' = -999.
