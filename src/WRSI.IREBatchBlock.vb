@@ -681,9 +681,9 @@ Partial Module WRSI
                                             anIREstr.IRE_DAY = False
                                             anIREstr.IRE_DEKAD = False
                                             anIREstr.IRE_MONTH = False
-                                            anIREstr.IRE_PENTAD = False
+                                            anIREstr.IRE_PENTAD = True
                                             For i = 1 To 36
-                                                anIREstr.MULTISTATIONFILEDETAILS.Dekad_Column(i) = CInt(CurVal) + i - 1
+                                                anIREstr.MULTISTATIONFILEDETAILS.Pentad_Columns(i) = CInt(CurVal) + i - 1
                                             Next
                                         Else
                                             ErrorMessage += "stationfiledetails Error" & vbCrLf
@@ -713,7 +713,7 @@ Partial Module WRSI
                                             anIREstr.IRE_MONTH = False
                                             anIREstr.IRE_PENTAD = True
                                             For i = 37 To 72
-                                                anIREstr.MULTISTATIONFILEDETAILS.Dekad_Column(i) = CInt(CurVal) + i - 1
+                                                anIREstr.MULTISTATIONFILEDETAILS.Pentad_Columns(i) = CInt(CurVal) + i - 37
                                             Next
                                         Else
                                             ErrorMessage += "stationfiledetails Error" & vbCrLf
@@ -779,7 +779,7 @@ Partial Module WRSI
                                             anIREstr.IRE_MONTH = False
                                             anIREstr.IRE_PENTAD = False
                                             For i = 19 To 36
-                                                anIREstr.MULTISTATIONFILEDETAILS.Dekad_Column(i) = CInt(CurVal) + i - 1
+                                                anIREstr.MULTISTATIONFILEDETAILS.Dekad_Column(i) = CInt(CurVal) + i - 19
                                             Next
                                         Else
                                             ErrorMessage += "stationfiledetails Error" & vbCrLf

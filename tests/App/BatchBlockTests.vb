@@ -123,4 +123,44 @@ Public Class BatchBlockTests
         Assert.Equal(4, ReadGrid(Output & "last202001.bil").Length)
     End Sub
 
+    ''' <summary>The lines of the station file that the split of the multistation file wrote for the period named.</summary>
+    Private Function SplitStations(ByVal dateName As String) As String()
+        Return File.ReadAllLines(Path.Combine(Dir & "Temp", "RainStations", "raingauge" & dateName & ".csv"))
+    End Function
+
+    <Fact>
+    Public Sub BatchIreMultistationFile_PentadAndSecondHalfDekadColumns_SplitEachPeriodFromItsColumn()
+        ' One row per station and year: id, x, y, year, and from column 5 on a value equal to its column number.
+        Dim values As String = String.Join(",", Enumerable.Range(5, 72))
+        File.WriteAllLines(Dir & "multi.csv", {"a,0.6,1.4,2020," & values, "b,1.4,1.4,2020," & values, "c,0.6,0.6,2020," & values, "d,1.4,0.6,2020," & values})
+        Dim grid As New BilHeader With {.ncols = 2, .nrows = 2, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 1.5}
+        For Each name As String In {"rain202036.bil", "rain202037.bil", "rain202019.bil"}
+            MapIO.writeArrayToBilFile(Dir & name, {20S, 40S, 30S, 50S}, grid)
+        Next
+        ' A single missing value, and the station columns given in two halves.
+        Dim pentads As String() = IreBlock("IRE", "FROM 2020/06/6 TO 2020/07/1", "  MISSINGVALUERANGE -9999", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX pentad", "  OUTPUTDATEFORMAT YYYYPT", "  OUTPUTSUFFIX .bil",
+                                           "  MULTISTATIONFILE """ & Dir & "multi.csv""", "  BEGIN FILEDETAILS", "    DELIMITER comma", "    MISSINGVAL -9999", "    STNIDCOL 1", "    LONGCOL 2", "    LATCOL 3", "    YEARCOL 4",
+                                           "    PENTAD01TO36COLS 5 40", "    PENTAD37TO72COLS 41 76", "  END FILEDETAILS")
+        pentads(7) = "  GRIDDATEFORMAT YYYYPT"
+        File.WriteAllLines(Dir & "pentads.gbl", pentads)
+        File.WriteAllLines(Dir & "dekads.gbl", IreBlock("IRE", "FROM 2020/07/1 TO 2020/07/1", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX dekad", "  OUTPUTDATEFORMAT YYYYEK", "  OUTPUTSUFFIX .bil",
+                                           "  MULTISTATIONFILE """ & Dir & "multi.csv""", "  BEGIN FILEDETAILS", "    DELIMITER comma", "    MISSINGVAL -9999", "    STNIDCOL 1", "    LONGCOL 2", "    LATCOL 3", "    YEARCOL 4",
+                                           "    DEK01TO18COLS 5 22", "    DEK19TO36COLS 23 40", "  END FILEDETAILS"))
+
+        BatchPathCaseTests.RunBatch(Dir & "pentads.gbl")
+
+        ' Pentads 36 and 37 are the last of June and the first of July.
+        Assert.Equal({"a,0.6,1.4,40", "b,1.4,1.4,40", "c,0.6,0.6,40", "d,1.4,0.6,40"}, SplitStations("2020066"))
+        Assert.Equal({"a,0.6,1.4,41", "b,1.4,1.4,41", "c,0.6,0.6,41", "d,1.4,0.6,41"}, SplitStations("2020071"))
+        Assert.Equal(4, ReadGrid(Output & "pentad202036.bil").Length)
+        Assert.Equal(4, ReadGrid(Output & "pentad202037.bil").Length)
+        Assert.Contains("  MISSINGVALUERANGE -9999 -9999", File.ReadAllLines(Output & "pentad202037.des"))
+
+        BatchPathCaseTests.RunBatch(Dir & "dekads.gbl")
+
+        ' Dekad 19, the first of July.
+        Assert.Equal({"a,0.6,1.4,23", "b,1.4,1.4,23", "c,0.6,0.6,23", "d,1.4,0.6,23"}, SplitStations("2020071"))
+        Assert.Equal(4, ReadGrid(Output & "dekad202019.bil").Length)
+    End Sub
+
 End Class
