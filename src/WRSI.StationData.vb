@@ -159,7 +159,7 @@ Partial Module WRSI
                 rawyear_array(rainfall_numstations) = yearval
                 'Create  rainfall_array
                 For j = 1 To numcolnfields
-                    rainfall_data(j, rainfall_numstations) = rainDataMiniArray(rs.StationDataFirst_Column + j - 1)
+                    rainfall_data(j, rainfall_numstations) = rainDataMiniArray(rs.StationDataFirst_Column + j - 2)
                 Next
             End While
             'Find the earliest and the latest month in the data
@@ -236,17 +236,39 @@ Partial Module WRSI
                     Next d
                 Next ifld
             Next row
+            ' The header row names the stations, and their locations are read from the station
+            ' location file, as for files with one station per row below.
+            Dim numlocations As Integer = 0
+            If IO.File.Exists(rs.StationLocationFile) Then
+                sr_stnloc = New IO.StreamReader(rs.StationLocationFile)
+                For k = 1 To rs.StnLocnNumHdrLines
+                    line = sr_stnloc.ReadLine
+                Next
+                While Not sr_stnloc.EndOfStream
+                    Dim rstnlocnfieldarray() As String = FixLineArguments(sr_stnloc.ReadLine, rs.StnLocnDelimiter)
+                    numlocations += 1
+                    ReDim Preserve stationnames_array(numlocations)
+                    ReDim Preserve longitude_array(3, numlocations)
+                    stationnames_array(numlocations) = rstnlocnfieldarray(rs.StationLocationFileID_Column - 1)
+                    longitude_array(1, numlocations) = rstnlocnfieldarray(rs.Longitude_Column - 1)
+                    longitude_array(2, numlocations) = rstnlocnfieldarray(rs.Latitude_Column - 1)
+                    If rs.Altitude_Column > 0 Then longitude_array(3, numlocations) = rstnlocnfieldarray(rs.Altitude_Column - 1)
+                End While
+                sr_stnloc.Close()
+            End If
+            ' The station files are written with the delimiter of the station data file.
+            delim_char = delimiter
             For i = 1 To lenrainydataarray
                 blnRainDataforstnavailable = False
-                For xj = 1 To numcolnfields
+                For xj = 1 To numlocations
                     If rs.IgnoreCase Then
-                        If stationnames_array(xj).ToLower = fieldarray(rs.StationID_Column).ToLower Then
+                        If stationnames_array(xj).ToLower = stationid_array(i).ToLower Then
                             blnRainDataforstnavailable = True
                             sOneStn = xj
                             Exit For
                         End If
                     Else
-                        If stationnames_array(xj) = fieldarray(rs.StationID_Column) Then
+                        If stationnames_array(xj) = stationid_array(i) Then
                             blnRainDataforstnavailable = True
                             sOneStn = xj
                             Exit For

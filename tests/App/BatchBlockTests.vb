@@ -163,4 +163,29 @@ Public Class BatchBlockTests
         Assert.Equal(4, ReadGrid(Output & "dekad202019.bil").Length)
     End Sub
 
+    <Fact>
+    Public Sub BatchIreMultistationFile_WithStationNamesInTheHeaderRow_SplitsEachStationAtItsLocation()
+        File.WriteAllLines(Dir & "names.csv", {"date,a,b,c,d", "05/01/2020,25,45,35,55"})
+        ' The location file also lists a station without data, and lists the stations in another order.
+        File.WriteAllLines(Dir & "locations.csv", {"e,2.4,2.4", "d,1.4,0.6", "c,0.6,0.6", "b,1.4,1.4", "a,0.6,1.4"})
+        MapIO.writeArrayToBilFile(Dir & "rain20200105.bil", {20S, 40S, 30S, 50S}, New BilHeader With {.ncols = 2, .nrows = 2, .xdim = 1, .ydim = 1, .ulxmap = 0.5, .ulymap = 1.5})
+        Dim daily As String() = IreBlock("IRE", "FROM 2020/01/5 TO 2020/01/5", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX ire", "  OUTPUTDATEFORMAT YYYYMMDD", "  OUTPUTSUFFIX .bil",
+                                         "  MULTISTATIONFILE """ & Dir & "names.csv""", "  BEGIN FILEDETAILS", "    DELIMITER comma", "    MISSINGVAL -9999", "    NUMHDRLINES 1", "    HEADERROW 1",
+                                         "    NAMESINHEADERROW TRUE", "    STNCOLSRANGE 2 5", "    DMYDATECOL 1", "    STNLOCNFILE """ & Dir & "locations.csv""", "    STNLOCNIDCOL 1", "    LONGCOL 2", "    LATCOL 3", "  END FILEDETAILS")
+        daily(3) = "  STATIONDATEFORMAT YYYYMMDD"
+        daily(7) = "  GRIDDATEFORMAT YYYYMMDD"
+        File.WriteAllLines(Dir & "daily.gbl", daily)
+
+        Try
+            BatchPathCaseTests.RunBatch(Dir & "daily.gbl")
+
+            Assert.Equal({"a,0.6,1.4,25", "b,1.4,1.4,45", "c,0.6,0.6,35", "d,1.4,0.6,55"}, SplitStations("20200105"))
+            Assert.Equal(4, ReadGrid(Output & "ire20200105.bil").Length)
+        Finally
+            ' Settings that the next batch command does not clear.
+            WRSI.anIREstr.MULTISTATIONFILEDETAILS.StationNamesInHeaderRow = False
+            WRSI.anIREstr.MULTISTATIONFILEDETAILS.ComboDMYdate_Column = 0
+        End Try
+    End Sub
+
 End Class
