@@ -235,6 +235,13 @@ Partial Public Class ConsoleWindow
             anIREstr.MULTISTATIONFILEDETAILS.StnLocnDelimiter = ","
             anIREstr.MULTISTATIONFILEDETAILS.StnLocnMissingVal = 0
             anIREstr.MULTISTATIONFILEDETAILS.StnLocnNumHdrLines = 0
+            anIREstr.MULTISTATIONFILEDETAILS.StationNamesInHeaderRow = False
+            anIREstr.MULTISTATIONFILEDETAILS.YearsInHeaderRow = False
+            anIREstr.MULTISTATIONFILEDETAILS.HeaderRow = 0
+            anIREstr.MULTISTATIONFILEDETAILS.StationDataFirst_Column = 0
+            anIREstr.MULTISTATIONFILEDETAILS.StationDataLast_Column = 0
+            anIREstr.MULTISTATIONFILEDETAILS.JulianDay_Column = 0
+            anIREstr.MULTISTATIONFILEDETAILS.ComboDMYdate_Column = 0
 
             anIREstr.STATIONFOLDER = ""
             anIREstr.STATIONPREFIX = ""

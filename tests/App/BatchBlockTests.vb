@@ -175,17 +175,21 @@ Public Class BatchBlockTests
         daily(3) = "  STATIONDATEFORMAT YYYYMMDD"
         daily(7) = "  GRIDDATEFORMAT YYYYMMDD"
         File.WriteAllLines(Dir & "daily.gbl", daily)
+        ' The next command's file has one station per row, and none of the header row's settings.
+        Dim dekads As String = String.Join(",", Enumerable.Range(5, 18))
+        File.WriteAllLines(Dir & "rows.csv", {"a,0.6,1.4,2020," & dekads, "b,1.4,1.4,2020," & dekads, "c,0.6,0.6,2020," & dekads, "d,1.4,0.6,2020," & dekads})
+        File.WriteAllLines(Dir & "rows.gbl", IreBlock("IRE", "FROM 2020/01/1 TO 2020/01/1", "  OUTPUTFOLDER """ & Output & """", "  OUTPUTPREFIX dekad", "  OUTPUTDATEFORMAT YYYYEK", "  OUTPUTSUFFIX .bil",
+                                         "  MULTISTATIONFILE """ & Dir & "rows.csv""", "  BEGIN FILEDETAILS", "    DELIMITER comma", "    MISSINGVAL -9999", "    STNIDCOL 1", "    LONGCOL 2", "    LATCOL 3", "    YEARCOL 4", "    DEK01TO18COLS 5 22", "  END FILEDETAILS"))
 
-        Try
-            BatchPathCaseTests.RunBatch(Dir & "daily.gbl")
+        BatchPathCaseTests.RunBatch(Dir & "daily.gbl")
 
-            Assert.Equal({"a,0.6,1.4,25", "b,1.4,1.4,45", "c,0.6,0.6,35", "d,1.4,0.6,55"}, SplitStations("20200105"))
-            Assert.Equal(4, ReadGrid(Output & "ire20200105.bil").Length)
-        Finally
-            ' Settings that the next batch command does not clear.
-            WRSI.anIREstr.MULTISTATIONFILEDETAILS.StationNamesInHeaderRow = False
-            WRSI.anIREstr.MULTISTATIONFILEDETAILS.ComboDMYdate_Column = 0
-        End Try
+        Assert.Equal({"a,0.6,1.4,25", "b,1.4,1.4,45", "c,0.6,0.6,35", "d,1.4,0.6,55"}, SplitStations("20200105"))
+        Assert.Equal(4, ReadGrid(Output & "ire20200105.bil").Length)
+
+        BatchPathCaseTests.RunBatch(Dir & "rows.gbl")
+
+        Assert.Equal({"a,0.6,1.4,5", "b,1.4,1.4,5", "c,0.6,0.6,5", "d,1.4,0.6,5"}, SplitStations("2020011"))
+        Assert.Equal(4, ReadGrid(Output & "dekad202001.bil").Length)
     End Sub
 
 End Class
