@@ -125,6 +125,22 @@ Public Class BatchPathCaseTests
         AssertNoLowerCaseCopy()
     End Sub
 
+    ''' <summary>Fills step 3 of the batch assistant for one file per dekad, stn*.csv in the test folder, and idw*.bil outputs.</summary>
+    Private Sub FillStationAndOutputBoxes(ByVal step3 As frmBatchAssist3, ByVal missingValue As String)
+        step3.chkst1file.Checked = False
+        step3.txtStationFolder.Text = Dir
+        step3.txtMissingValue.Text = missingValue
+        step3.txtStationPrefix.Text = "stn"
+        step3.cmbStationDateFormat.SelectedIndex = 1
+        step3.txtStationSuffix.Text = ".csv"
+        step3.chkiregeoclim.Checked = False
+        step3.chkDIAGNOSTICOUTPUTS.Checked = False
+        step3.txtOutputFolder.Text = Output
+        step3.txtOutputPrefix.Text = "idw"
+        step3.cmbOutputDateFormat.SelectedIndex = 1
+        step3.txtOutputSuffix.Text = ".bil"
+    End Sub
+
     <Fact>
     Public Sub BatchAssistantIdw_FinishWithTheStationMinimumEmptied_AsksForIt()
         WRSI.ClimateParamDatasetOptions = New ClimateDataset(0) {}
@@ -136,18 +152,7 @@ Public Class BatchPathCaseTests
         ' among them, which is set under Advanced Options.
         Run(step3, "cmdPrevious_Click")
         Run(WRSI.BatchAssistStep2b, "cmdNext_Click")
-        step3.chkst1file.Checked = False
-        step3.txtStationFolder.Text = Dir
-        step3.txtMissingValue.Text = "-9999"
-        step3.txtStationPrefix.Text = "stn"
-        step3.cmbStationDateFormat.SelectedIndex = 1
-        step3.txtStationSuffix.Text = ".csv"
-        step3.chkiregeoclim.Checked = False
-        step3.chkDIAGNOSTICOUTPUTS.Checked = False
-        step3.txtOutputFolder.Text = Output
-        step3.txtOutputPrefix.Text = "idw"
-        step3.cmbOutputDateFormat.SelectedIndex = 1
-        step3.txtOutputSuffix.Text = ".bil"
+        FillStationAndOutputBoxes(step3, "-9999")
         Dim asked As New List(Of String)
 
         Using tmr As New Timer With {.Interval = 100}
@@ -181,18 +186,7 @@ Public Class BatchPathCaseTests
         step2.cmbMonthTo.SelectedIndex = 0
         step2.cmbDekadTo.SelectedIndex = 0
         Run(step2, "cmdNext_Click")
-        step3.chkst1file.Checked = False
-        step3.txtStationFolder.Text = Dir
-        step3.txtMissingValue.Text = "-99"
-        step3.txtStationPrefix.Text = "stn"
-        step3.cmbStationDateFormat.SelectedIndex = 1
-        step3.txtStationSuffix.Text = ".csv"
-        step3.chkiregeoclim.Checked = False
-        step3.chkDIAGNOSTICOUTPUTS.Checked = False
-        step3.txtOutputFolder.Text = Output
-        step3.txtOutputPrefix.Text = "idw"
-        step3.cmbOutputDateFormat.SelectedIndex = 1
-        step3.txtOutputSuffix.Text = ".bil"
+        FillStationAndOutputBoxes(step3, "-99")
         step3.txtMinStns.Text = "2"
         step3.chkSampleGrid.Checked = True
         step3.txtSampleGridFile.Text = Rain & "rain202001.bil"

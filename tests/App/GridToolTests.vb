@@ -36,13 +36,19 @@ Public Class GridToolTests
         Return Dir & name
     End Function
 
-    <Fact>
-    Public Sub ColorTableEditor_InvertColors_ReversesTheColoursOfTheRows()
+    ''' <summary>The colour table editor, opened on a table of three rows coloured 10-12, 20-22 and 30-32.</summary>
+    Private Function OpenThreeRowColorTable() As frmColorTableEditor
         File.WriteAllLines(Dir & "three.clr", {"0" & vbTab & "1" & vbTab & "10" & vbTab & "11" & vbTab & "12" & vbTab & "a",
                                                "1" & vbTab & "2" & vbTab & "20" & vbTab & "21" & vbTab & "22" & vbTab & "b",
                                                "2" & vbTab & "3" & vbTab & "30" & vbTab & "31" & vbTab & "32" & vbTab & "c"})
         Dim frm As New frmColorTableEditor With {.OpenWithFile = Dir & "three.clr"}
         Run(frm, "frmColorTableEditor_Load")
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub ColorTableEditor_InvertColors_ReversesTheColoursOfTheRows()
+        Dim frm As frmColorTableEditor = OpenThreeRowColorTable()
         Run(frm, "btnInvertColors_Click")
         Assert.Equal({"30", "20", "10"}, frm.ListView1.Items.Cast(Of ListViewItem).Select(Function(item) item.SubItems(2).Text).ToArray())
         Assert.Equal(Color.FromArgb(255, 10, 11, 12), frm.ListView1.Items(2).SubItems(6).BackColor)
@@ -50,11 +56,7 @@ Public Class GridToolTests
 
     <Fact>
     Public Sub ColorTableEditor_GreenToBlueRamp_ColoursTheRowsFromGreenToBlue()
-        File.WriteAllLines(Dir & "three.clr", {"0" & vbTab & "1" & vbTab & "10" & vbTab & "11" & vbTab & "12" & vbTab & "a",
-                                               "1" & vbTab & "2" & vbTab & "20" & vbTab & "21" & vbTab & "22" & vbTab & "b",
-                                               "2" & vbTab & "3" & vbTab & "30" & vbTab & "31" & vbTab & "32" & vbTab & "c"})
-        Dim frm As New frmColorTableEditor With {.OpenWithFile = Dir & "three.clr"}
-        Run(frm, "frmColorTableEditor_Load")
+        Dim frm As frmColorTableEditor = OpenThreeRowColorTable()
         frm.cmbSelectColorRamp.SelectedItem = "Green to Blue"
         Run(frm, "btnColorRamp_Click")
         Assert.Equal(Color.FromArgb(255, 50, 255, 50), frm.ListView1.Items(0).SubItems(6).BackColor)
